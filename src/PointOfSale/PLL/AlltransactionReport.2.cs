@@ -1,13 +1,11 @@
 using System;
 using System.Linq;
 using System.Windows.Forms;
-using C1.Win.C1Sizer;
 using CrystalDecisions.Shared;
 using CrystalDecisions.CrystalReports.Engine;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Data.OleDb;
-using DataAccessLayer;
 
 
 

@@ -7,7 +7,6 @@ using Microsoft.Win32;
 using System.Management;
 using System.IO;
 using PointofSale.DAL;
-using C1.Win.C1Sizer;
 
 namespace PointofSale.PLL
 {

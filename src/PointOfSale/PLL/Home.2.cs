@@ -5,12 +5,10 @@ using System.Windows.Forms;
 using System.Media;
 using System.Net.Sockets;
 using System.Management;
-using C1.Win.C1Sizer;
 using System.Resources;
 using System.Linq;
 using PointofSale.PLL;
 using PointofSale.BLL;
-using PointofSale.BLL.General;
 namespace PointofSale.PLL
 {
     public partial class Home : Form

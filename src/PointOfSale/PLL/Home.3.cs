@@ -6,7 +6,6 @@ using System.IO.Ports;
 using System.Management;
 
 using PointofSale.DAL;
-using PointofSale.ChangeLanguage;
 
 using PointofSale;
 

@@ -9,7 +9,6 @@ using System.Runtime.CompilerServices;
 
 using System.Windows.Forms;
 using PointofSale.PLL;
-using PointofSale.PLL.Report;
 using PointofSale;
 using System.Management;
 
@@ -208,7 +207,7 @@ namespace PointofSale.PLL
                     y++;
                     // printoption[9, 1] equal to "TRUE" adds the Arabic line under each English
                     // label throughout the receipt.
-                    if (this.printoption[9, 1].ToString().Trim() == "TRUE")
+                    if (printoption[9, 1].ToString().Trim() == "TRUE")
                     {
                         size3 = TextRenderer.MeasureText("فاتورة الضريبة", printFonthead, proposedSize);
                         h = topMargin + (float)y * printFont.GetHeight(ev.Graphics);
@@ -222,7 +221,7 @@ namespace PointofSale.PLL
                     h =topMargin + (float)y * printFont.GetHeight(ev.Graphics);
                     ev.Graphics.DrawString("INVOICE", printFonthead, Brushes.Black, 95f, h, new StringFormat());
                     y++;
-                    if (this.printoption[9, 1].ToString().Trim() == "TRUE")
+                    if (printoption[9, 1].ToString().Trim() == "TRUE")
                     {
                         size3 = TextRenderer.MeasureText("فاتورة ", printFonthead, proposedSize);
                         h = topMargin + (float)y * printFont.GetHeight(ev.Graphics);
@@ -299,7 +298,7 @@ namespace PointofSale.PLL
                 // and so on. j counts elements and k is the row, so odd j are the [k,1] flags and
                 // printoption[k,0] is that row's label. j stops at 10, so only rows 0 to 4 are
                 // handled here.
-                foreach (string text in this.printoption)
+                foreach (string text in printoption)
                 {
                     string textoption = "";
                     if (text.Trim() == "TRUE")
@@ -340,7 +339,7 @@ namespace PointofSale.PLL
                         {
                             textoption = PointofSale.PLL.Print.Billprint.dt_data.Rows[0][7].ToString();
                         }
-                        str = this.printoption[k, 0];
+                        str = printoption[k, 0];
                         size3 = TextRenderer.MeasureText(str, printFonthead, proposedSize);
                         h = (float)(this.topMargin + (float)y * printFont.GetHeight(ev.Graphics));
                         ev.Graphics.DrawString(str, printFontother, Brushes.Black, (float) num4, h, new StringFormat());
@@ -426,7 +425,7 @@ namespace PointofSale.PLL
                 h = topMargin + (float)y * printFont.GetHeight(ev.Graphics);
                 ev.Graphics.DrawString("AMT", printFontaddress, Brushes.Black, (float)240, h, new StringFormat());
                 y++;
-                if (this.printoption[9, 1].ToString().Trim() == "TRUE")
+                if (printoption[9, 1].ToString().Trim() == "TRUE")
                 {
                     size3 = TextRenderer.MeasureText("اسم الصنف", printFontaddress, proposedSize);
                     h = topMargin + (float)y * printFont.GetHeight(ev.Graphics);
@@ -627,7 +626,7 @@ namespace PointofSale.PLL
                             ev.Graphics.DrawString(str, printFontother, Brushes.Black, 0f, h - 25, new StringFormat());
                             y++;
                         }
-                        if (this.printoption[10, 1].ToString().Trim() == "TRUE")
+                        if (printoption[10, 1].ToString().Trim() == "TRUE")
                         {
                             str = PointofSale.PLL.Print.Billprint.dttrans.Rows[rcou][24].ToString();
                             size3 = TextRenderer.MeasureText(str, printFontother, proposedSize);
@@ -753,7 +752,7 @@ namespace PointofSale.PLL
                 cutsts = 1;
             }
             // The VAT breakdown runs whenever taxsts is "TAX". It is not gated by newwcnt.
-            if (this.taxsts == "TAX")
+            if (taxsts == "TAX")
             {
                 Size size3 = TextRenderer.MeasureText("Tax Code", printFontitem, proposedSize);
                 h = this.topMargin + (float)y * this.printFonthead.GetHeight(ev.Graphics);
@@ -768,7 +767,7 @@ namespace PointofSale.PLL
                 h = this.topMargin + (float)y * this.printFonthead.GetHeight(ev.Graphics);
                 ev.Graphics.DrawString("Net Amt", printFontitem, Brushes.Black, 230f, h - 45, new StringFormat());
                 y++;
-                if (this.printoption[9, 1].ToString().Trim() == "TRUE")
+                if (printoption[9, 1].ToString().Trim() == "TRUE")
                 {
                     size3 = TextRenderer.MeasureText("الخاضع للضريبة", printFontitem, proposedSize);
                     h = topMargin + (float)y * printFonthead.GetHeight(ev.Graphics);
@@ -876,7 +875,7 @@ namespace PointofSale.PLL
                         y++;
                         // The Arabic Balance label is added only after the row whose label text is
                         // exactly "Balance".
-                        if (this.printoption[9, 1].ToString().Trim() == "TRUE")
+                        if (printoption[9, 1].ToString().Trim() == "TRUE")
                         {
                             if (Convert.ToString(str) == "Balance")
                             {

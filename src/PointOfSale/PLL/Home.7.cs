@@ -1,4 +1,3 @@
-using C1.Win.C1Sizer;
 
 using System;
 using System.Data;

@@ -3,8 +3,6 @@ using System.Drawing;
 using System.Data;
 using System.Windows.Forms;
 using System.IO;
-using Resources;
-using PointofSale.DLL;
 using PointofSale.DAL;
 using System.Linq;
 using System.Management;

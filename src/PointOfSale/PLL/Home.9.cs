@@ -8,7 +8,6 @@ using System.Drawing.Drawing2D;
 using System.IO;
 using System.IO.Ports;
 using System.Xml.Serialization;
-using PointOfSale.Report;
 using CrystalDecisions.CrystalReports.Engine;
 using CrystalDecisions.Shared;
 using CrystalDecisions.CrystalReports;
@@ -16,7 +15,6 @@ using CrystalDecisions.ReportSource;
 using CrystalDecisions.Windows.Forms;
 using System.Management;
 using System.Net.NetworkInformation;
-using C1.Win.C1Sizer;
 
 
 namespace PointofSale.PLL

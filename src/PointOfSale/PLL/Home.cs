@@ -1,4 +1,3 @@
-using C1.Win.C1Sizer;
 using System;
 using System.ComponentModel;
 using System.Data;
@@ -39,7 +38,7 @@ namespace PointofSale.PLL
 
         private void Home_Load(object sender, EventArgs e)
         {
-            this.tmpitem = this.db1.search_product("", "", "", "", "", "", "", 2, "", fyid);
+            tmpitem = this.db1.search_product("", "", "", "", "", "", "", 2, "", fyid);
             this.dtdeliverycharges.Rows.Clear();
             this.dtdeliverycharges.Columns.Clear();
             this.dtdeliverycharges.Columns.Add("Id", typeof (string));
@@ -64,20 +63,20 @@ namespace PointofSale.PLL
             // With no currency row, the name and unit keep whatever they held before.
             if (this.dt.Rows.Count > 0)
             {
-                this.curencyname = this.dt.Rows[0][0].ToString();
-                this.curencyunit = this.dt.Rows[0][1].ToString();
+                curencyname = this.dt.Rows[0][0].ToString();
+                curencyunit = this.dt.Rows[0][1].ToString();
             }
             this.panel6.Visible = false;
             this.panelPRINT.Visible = false;
-            this.taxsts = "TAX";
+            taxsts = "TAX";
             // Only the file's presence is checked, here and for the other switch files below;
             // their contents are not read.
             if (File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NoTax.txt")))
-                this.taxsts = "";
+                taxsts = "";
             // These saved copies let loads() put dayid and shiftid back at every reset for a new
             // sale.
-            this.tmpdayid = this.dayid;
-            this.tmpshiftid = this.shiftid;
+            tmpdayid = dayid;
+            tmpshiftid = shiftid;
             this.customersts = 0;
             if (File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "custcode.txt")))
                 this.customersts = 1;
@@ -87,7 +86,7 @@ namespace PointofSale.PLL
                 this.panelbalancests = 1;
             // When arabicsts is 1, LanguagePOs needs at least one row with at least 49 columns,
             // since loadarabic reads columns 0 to 48 of the first row.
-            if (this.arabicsts == 1)
+            if (arabicsts == 1)
                 this.loadarabic();
             if (File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "lndcostvat.txt")))
                 this.lndvatsts = 1;
@@ -97,36 +96,36 @@ namespace PointofSale.PLL
             // Splitting on both CR and LF with RemoveEmptyEntries drops blank lines, so an
             // option's position counts only non-empty lines. An option left blank shifts every
             // later option up by one.
-            this.printoption1 = streamReader1.ReadToEnd().Split("\r\n".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
+            printoption1 = streamReader1.ReadToEnd().Split("\r\n".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
             streamReader1.Close();
             int num = 0;
-            foreach (string str in this.printoption1)
+            foreach (string str in printoption1)
             {
                 // Positions 0 to 10 get a name in column 0; the line's text always goes to column
                 // 1.
                 if (num == 0)
-                    this.printoption[num, 0] = "Counter";
+                    printoption[num, 0] = "Counter";
                 if (num == 1)
-                    this.printoption[num, 0] = "Time";
+                    printoption[num, 0] = "Time";
                 if (num == 2)
-                    this.printoption[num, 0] = "User";
+                    printoption[num, 0] = "User";
                 if (num == 3)
-                    this.printoption[num, 0] = "Shift";
+                    printoption[num, 0] = "Shift";
                 if (num == 4)
-                    this.printoption[num, 0] = "Emp";
+                    printoption[num, 0] = "Emp";
                 if (num == 5)
-                    this.printoption[num, 0] = "Customer";
+                    printoption[num, 0] = "Customer";
                 if (num == 6)
-                    this.printoption[num, 0] = "TRN";
+                    printoption[num, 0] = "TRN";
                 if (num == 7)
-                    this.printoption[num, 0] = "Itemno";
+                    printoption[num, 0] = "Itemno";
                 if (num == 8)
-                    this.printoption[num, 0] = "Credit";
+                    printoption[num, 0] = "Credit";
                 if (num == 9)
-                    this.printoption[num, 0] = "Arabic";
+                    printoption[num, 0] = "Arabic";
                 if (num == 10)
-                    this.printoption[num, 0] = "ProductArabic";
-                this.printoption[num, 1] = str;
+                    printoption[num, 0] = "ProductArabic";
+                printoption[num, 1] = str;
                 ++num;
             }
             // There is no else branch, so without lndcost.txt these controls keep their designer
@@ -140,56 +139,56 @@ namespace PointofSale.PLL
                 this.printbtnsts = 1;
             this.txtafterroundoffs = this.cls.decimals(new decimal(0));
             this.qry = "select b.Currencysymbol  from Tblcompany as a join Currencymaster as b on a.c_name =b.Id ";
-            this.currency = this.dl.excScalar(this.qry);
+            currency = this.dl.excScalar(this.qry);
             // refreash must run before the grid setup below. It fills inclpricests and
             // gridbarcodests from printerconfig.txt, and those decide the Incl Price and barcode
             // columns in the checks further down.
             this.refreash();
             // Columns are added without any check, so this method must run once per form. Adding
             // an existing column name to a DataTable throws DuplicateNameException.
-            this.dtbatch.Columns.Add("Batch", typeof (string));
-            this.dtbatch.Columns.Add("Expiry Date", typeof (string));
-            this.dtbatch.Columns.Add("Stock", typeof (string));
-            this.dtbatch.Columns.Add("baseval", typeof (string));
-            this.dtbatch.Columns.Add("id", typeof (string));
-            this.dttrans.Columns.Add("No.", typeof (string));
-            this.dttrans.Columns.Add("Product", typeof (string));
-            this.dttrans.Columns.Add("itemid", typeof (string));
-            this.dttrans.Columns.Add("Code", typeof (string));
-            this.dttrans.Columns.Add("Unit", typeof (string));
-            this.dttrans.Columns.Add("unitid", typeof (string));
-            this.dttrans.Columns.Add("Quantity", typeof (string));
-            this.dttrans.Columns.Add("Price", typeof (string));
-            this.dttrans.Columns.Add("Amount", typeof (string));
-            this.dttrans.Columns.Add("Disc(%)", typeof (string));
-            this.dttrans.Columns.Add("Disc Amt1", typeof (float));
-            this.dttrans.Columns.Add("Net Value", typeof (string));
-            this.dttrans.Columns.Add("VAT(%)", typeof (string));
-            this.dttrans.Columns.Add("VATid", typeof (string));
-            this.dttrans.Columns.Add("VAT Amt1", typeof (float));
-            this.dttrans.Columns.Add("Net Amount1", typeof (float));
-            this.dttrans.Columns.Add("Pricetemp", typeof (string));
-            this.dttrans.Columns.Add("Batch", typeof (string));
-            this.dttrans.Columns.Add("Batch Date", typeof (string));
-            this.dttrans.Columns.Add("Pack Date", typeof (string));
-            this.dttrans.Columns.Add("vatincl", typeof (string));
-            this.dttrans.Columns.Add("PCode", typeof (string));
-            this.dttrans.Columns.Add("sprice", typeof (string));
-            this.dttrans.Columns.Add("barcode", typeof (string));
-            this.dttrans.Columns.Add("arabic", typeof (string));
-            this.dttrans.Columns.Add("Margin", typeof (Decimal));
-            this.dttrans.Columns.Add("Incl Price", typeof (string));
-            this.dttrans.Columns.Add("Quantity1", typeof (Decimal));
-            this.dttrans.Columns.Add("Amount1", typeof (float));
-            this.dttrans.Columns.Add("Disc Amt", typeof (float));
-            this.dttrans.Columns.Add("Net Value1", typeof (float));
-            this.dttrans.Columns.Add("VAT Amt", typeof (float));
-            this.dttrans.Columns.Add("Net Amount", typeof (float));
-            this.dttrans.Columns.Add("Cost", typeof (float));
+            dtbatch.Columns.Add("Batch", typeof (string));
+            dtbatch.Columns.Add("Expiry Date", typeof (string));
+            dtbatch.Columns.Add("Stock", typeof (string));
+            dtbatch.Columns.Add("baseval", typeof (string));
+            dtbatch.Columns.Add("id", typeof (string));
+            dttrans.Columns.Add("No.", typeof (string));
+            dttrans.Columns.Add("Product", typeof (string));
+            dttrans.Columns.Add("itemid", typeof (string));
+            dttrans.Columns.Add("Code", typeof (string));
+            dttrans.Columns.Add("Unit", typeof (string));
+            dttrans.Columns.Add("unitid", typeof (string));
+            dttrans.Columns.Add("Quantity", typeof (string));
+            dttrans.Columns.Add("Price", typeof (string));
+            dttrans.Columns.Add("Amount", typeof (string));
+            dttrans.Columns.Add("Disc(%)", typeof (string));
+            dttrans.Columns.Add("Disc Amt1", typeof (float));
+            dttrans.Columns.Add("Net Value", typeof (string));
+            dttrans.Columns.Add("VAT(%)", typeof (string));
+            dttrans.Columns.Add("VATid", typeof (string));
+            dttrans.Columns.Add("VAT Amt1", typeof (float));
+            dttrans.Columns.Add("Net Amount1", typeof (float));
+            dttrans.Columns.Add("Pricetemp", typeof (string));
+            dttrans.Columns.Add("Batch", typeof (string));
+            dttrans.Columns.Add("Batch Date", typeof (string));
+            dttrans.Columns.Add("Pack Date", typeof (string));
+            dttrans.Columns.Add("vatincl", typeof (string));
+            dttrans.Columns.Add("PCode", typeof (string));
+            dttrans.Columns.Add("sprice", typeof (string));
+            dttrans.Columns.Add("barcode", typeof (string));
+            dttrans.Columns.Add("arabic", typeof (string));
+            dttrans.Columns.Add("Margin", typeof (Decimal));
+            dttrans.Columns.Add("Incl Price", typeof (string));
+            dttrans.Columns.Add("Quantity1", typeof (Decimal));
+            dttrans.Columns.Add("Amount1", typeof (float));
+            dttrans.Columns.Add("Disc Amt", typeof (float));
+            dttrans.Columns.Add("Net Value1", typeof (float));
+            dttrans.Columns.Add("VAT Amt", typeof (float));
+            dttrans.Columns.Add("Net Amount", typeof (float));
+            dttrans.Columns.Add("Cost", typeof (float));
             // Grid columns are generated from dttrans, so the numeric indexes below follow the Add
             // order above: 7 Price, 23 barcode, 26 Incl Price, 29 Disc Amt, 31 VAT Amt, 32 Net
             // Amount. Adding, removing or reordering a column shifts every index after it.
-            this.Gridtrans.DataSource = this.dttrans;
+            this.Gridtrans.DataSource = dttrans;
             this.Gridtrans.Columns[2].Visible = false;
             this.Gridtrans.Columns[5].Visible = false;
             this.Gridtrans.Columns[8].Visible = false;
@@ -438,12 +437,12 @@ namespace PointofSale.PLL
                 {
                     // A value of "0" means no port and is stored as an empty string.
                     if (str == "0")
-                        this.comport = "";
+                        comport = "";
                     else
-                        this.comport = str;
+                        comport = str;
                 }
                 if (num == 6)
-                    this.shiftprintsts = str;
+                    shiftprintsts = str;
                 if (num == 7)
                     this.gridbarcodests = str;
                 // Kept as text. Home_Load compares this and gridbarcodests with the exact string
@@ -451,41 +450,41 @@ namespace PointofSale.PLL
                 if (num == 8)
                     this.inclpricests = str;
                 if (num == 9)
-                    this.displayitem = str;
+                    displayitem = str;
                 if (num == 10)
-                    this.margindaysts = str;
+                    margindaysts = str;
                 ++num;
             }
             streamReader.Close();
             StreamReader streamReader1 = new StreamReader(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "printingoptions.txt"));
-            this.printoption1 = streamReader1.ReadToEnd().Split("\r\n".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
+            printoption1 = streamReader1.ReadToEnd().Split("\r\n".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
             streamReader1.Close();
             int index = 0;
-            foreach (string str in this.printoption1)
+            foreach (string str in printoption1)
             {
                 if (index == 0)
-                    this.printoption[index, 0] = "Counter";
+                    printoption[index, 0] = "Counter";
                 if (index == 1)
-                    this.printoption[index, 0] = "Time";
+                    printoption[index, 0] = "Time";
                 if (index == 2)
-                    this.printoption[index, 0] = "User";
+                    printoption[index, 0] = "User";
                 if (index == 3)
-                    this.printoption[index, 0] = "Shift";
+                    printoption[index, 0] = "Shift";
                 if (index == 4)
-                    this.printoption[index, 0] = "Emp";
+                    printoption[index, 0] = "Emp";
                 if (index == 5)
-                    this.printoption[index, 0] = "Customer";
+                    printoption[index, 0] = "Customer";
                 if (index == 6)
-                    this.printoption[index, 0] = "TRN";
+                    printoption[index, 0] = "TRN";
                 if (index == 7)
-                    this.printoption[index, 0] = "Itemno";
+                    printoption[index, 0] = "Itemno";
                 if (index == 8)
-                    this.printoption[index, 0] = "Credit";
+                    printoption[index, 0] = "Credit";
                 if (index == 9)
-                    this.printoption[index, 0] = "Arabic";
+                    printoption[index, 0] = "Arabic";
                 if (index == 10)
-                    this.printoption[index, 0] = "ProductArabic";
-                this.printoption[index, 1] = str;
+                    printoption[index, 0] = "ProductArabic";
+                printoption[index, 1] = str;
                 ++index;
             }
             streamReader.Close();
@@ -496,13 +495,13 @@ namespace PointofSale.PLL
             // Takes the voucher number of the newest sale in this series. isnull(...,0) makes the
             // subquery 0 when the series has no sale, and the empty result then falls through to
             // the series start number.
-            this.qry = "select vchno from Tbl_itemtransactionlog where seriesid ='" + this.seriesid + "' and Transaction_id=(select isnull( max(Transactionid),0) from Tbl_salemaster WHERE voucher_seriesid='" + this.seriesid + "')";
+            this.qry = "select vchno from Tbl_itemtransactionlog where seriesid ='" + seriesid + "' and Transaction_id=(select isnull( max(Transactionid),0) from Tbl_salemaster WHERE voucher_seriesid='" + seriesid + "')";
             string str = this.dl.excScalar(this.qry);
-            this.qry = "select Prefix from Tbl_Voucher_Series where id='" + this.seriesid + "'";
+            this.qry = "select Prefix from Tbl_Voucher_Series where id='" + seriesid + "'";
             string old = this.dl.excScalar(this.qry);
             if (str == "")
             {
-                this.qry = "select startNum from Tbl_Voucher_Series where id='" + this.seriesid + "'";
+                this.qry = "select startNum from Tbl_Voucher_Series where id='" + seriesid + "'";
                 str = this.dl.excScalar(this.qry);
             }
             else
@@ -517,7 +516,7 @@ namespace PointofSale.PLL
             // Both branches carry the prefix, so a start number of 100 with prefix "INV" gives
             // "INV100".
             this.txtvchno.Text = old + str;
-            this.voucherno = this.txtvchno.Text;
+            voucherno = this.txtvchno.Text;
         }
 
         /// <summary>
@@ -526,12 +525,12 @@ namespace PointofSale.PLL
         /// </summary>
         private void loads()
         {
-            this.adminid = this.returnid = 0;
+            adminid = returnid = 0;
             this.totallandingcost = 0f;
-            this.dayid = this.tmpdayid;
-            this.shiftid = this.tmpshiftid;
-            this.editdayid = this.editshiftid = 0;
-            this.editdate = "";
+            dayid = tmpdayid;
+            shiftid = tmpshiftid;
+            editdayid = editshiftid = 0;
+            editdate = "";
             this.LISTCODE.Visible = false;
             // codevalidests stays 0 while the screen is reset and becomes 1 once the item search
             // box has focus at the end.
@@ -542,7 +541,7 @@ namespace PointofSale.PLL
             // The thread is never started and is used only for its culture. On .NET Framework 4.0
             // a new thread takes its culture from the system settings, not from a culture set on
             // the current thread.
-            this.sysUIFormat = x.CurrentCulture.DateTimeFormat.ShortTimePattern;
+            sysUIFormat = x.CurrentCulture.DateTimeFormat.ShortTimePattern;
             if (this.customersts == 0)
                 this.rdbname.Checked = true;
             else
@@ -586,21 +585,21 @@ namespace PointofSale.PLL
             this.cmbemployee.ValueMember = "Id";
             this.cmbemployee.DisplayMember = "Name";
             this.cmbemployee.SelectedIndex = 0;
-            this.employee = 2;
+            employee = 2;
             this.custtype = 3;
-            this.returnseries = 5;
-            this.returnvchno = "0";
+            returnseries = 5;
+            returnvchno = "0";
             // vchcalc reads seriesid, so seriesid must be set before the first reset.
             this.vchcalc();
-            this.txtseries.Text = this.seriesname;
+            this.txtseries.Text = seriesname;
             this.todaydatepicker.Value = DateTime.Now;
             this.txtcustomer.Text = this.textBox1.Text = "";
             this.txtbilldiscper.Text = "0";
             this.returnsts = 0;
             this.btnreturn.BackgroundImage = Properties.Resources.F1u8Hy;
-            this.customerid = 52;
-            this.dtbatch.Rows.Clear();
-            this.dttrans.Rows.Clear();
+            customerid = 52;
+            dtbatch.Rows.Clear();
+            dttrans.Rows.Clear();
             if (Paymode.savests == 1)
             {
                 // When savests is 1 but showprevbalance.txt was not found, the panel keeps its
@@ -611,7 +610,7 @@ namespace PointofSale.PLL
                     // The previous-bill text reads txtafterroundoff before the totals are zeroed
                     // further down, so this block has to stay above those resets.
                     this.textBoxamount.Text = "PREVIOUS BILL AMOUNT : " + this.txtafterroundoff.Text;
-                    this.textBoxbalanceamount.Text = "BALANCE AMOUNT : " + this.billbalanceamnt;
+                    this.textBoxbalanceamount.Text = "BALANCE AMOUNT : " + billbalanceamnt;
                 }
             }
             else
