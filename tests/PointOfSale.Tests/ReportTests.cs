@@ -1,0 +1,302 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using PointofSale;
+using PointofSale.BLL;
+using PointofSale.DAL;
+using PointofSale.PLL;
+using PointofSale.PLL.Print;
+using Xunit;
+
+namespace PointOfSale.Tests
+{
+    /// <summary>
+    /// The account, settings and report screens: vouchers, cash in and out, the in-house account,
+    /// shift and day end, settings, privileges and the reports, on a day opened through the
+    /// opening-balance screen.
+    /// </summary>
+    [Collection("db")]
+    public class ReportTests
+    {
+        static readonly Paramlayer db = new Paramlayer();
+
+        public ReportTests(SqlServerFixture fixture)
+        {
+            Login.dbcon = Login.getDb("Dbaccounting");
+            // Logs in (again once a test has ended the shift), as the cashier does.
+            if (Home.shiftid == 0 || db.excScalar("select status from DAYSHIFT where shiftid=@p0", Home.shiftid) != "O")
+            {
+                var login = new Login();
+                login.Show();
+                Ui.Click(login, "Login_Load");
+                Ui.Get<ComboBox>(login, "cmbcompany").SelectedIndex = 0;
+                Ui.Click(login, "cmbcompany_Validated");
+                Ui.Get<ComboBox>(login, "cmbusername").Text = "admin";
+                Ui.Get<TextBox>(login, "txtpwd").Text = "1234";
+                Ui.Get<ComboBox>(login, "cmbseries").SelectedValue = 1;
+                Ui.Get<ComboBox>(login, "cmbcounter").SelectedValue = 1;
+                Ui.OnDialog<OpeningBalance>(f =>
+                {
+                    Ui.Get<TextBox>(f, "txtamount").Text = "500";
+                    Ui.Click(f, "btnsave_Click");
+                });
+                Ui.OnDialog<Home>(Close);
+                Ui.Click(login, "btnlogin_Click");
+                login.Dispose();
+            }
+        }
+
+        /// <summary>Closes a bill screen without its exit prompt (which ends the process).</summary>
+        static void Close(Home home)
+        {
+            home.FormClosing -= (FormClosingEventHandler)Delegate.CreateDelegate(typeof(FormClosingEventHandler), home, "Home_FormClosing");
+            home.Close();
+        }
+
+        /// <summary>
+        /// Answers the message boxes the code under test shows, in order: each gets the next
+        /// result (OK, Yes or No). Call before the action that shows them.
+        /// </summary>
+        static void Answer(params DialogResult[] answers)
+        {
+            var handled = new HashSet<Form>();
+            int next = 0;
+            var timer = new Timer { Interval = 50 };
+            timer.Tick += (s, e) =>
+            {
+                foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
+                {
+                    if (f.Visible && f.Modal && f.GetType().Name.Contains("MessageBox") && handled.Add(f))
+                    {
+                        f.DialogResult = answers[next++];
+                        if (next == answers.Length)
+                        {
+                            timer.Stop();
+                            timer.Dispose();
+                        }
+                        return;
+                    }
+                }
+            };
+            timer.Start();
+        }
+
+        static void Click(object form, Type type, string handler)
+        {
+            try
+            {
+                type.GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).Invoke(form, new object[] { form, EventArgs.Empty });
+            }
+            catch (TargetInvocationException e) { throw e.InnerException; }
+        }
+
+        static T Get<T>(object form, Type type, string name)
+        {
+            return (T)type.GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(form);
+        }
+
+        static int Customer()
+        {
+            return Convert.ToInt32(db.excScalar("select min(id) from tblAccounts where cust_vend='Customer' and status<>'Inactive'"));
+        }
+
+        /// <summary>The account's credit total less its debit total.</summary>
+        static double Balance(int account)
+        {
+            return Convert.ToDouble(db.excScalar("select isnull(sum(case when dr_cr='C' then amount_rs else -amount_rs end),0) from Tbl_transactions where ac_id=@p0 and cancel_sts=''", account));
+        }
+
+        [Fact]
+        public void Receipt_voucher_is_saved_found_and_deleted()
+        {
+            int customer = Customer();
+            var form = new Receipts();
+            form.Show();
+            var cmbaccount = Ui.Get<ComboBox>(form, "cmbaccount");
+            Ui.Get<TextBox>(form, "txtref").Text = "R-" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            cmbaccount.SelectedValue = customer;
+            Ui.Get<TextBox>(form, "txtamnt").Text = "150";
+            Ui.Click(form, "btnadd_Click");
+            // The cash line is prefilled with the credit total.
+            Ui.Click(form, "btnadd_Click");
+            Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
+            Ui.Click(form, "btnsave_Click");
+            string vch = db.excScalar("select max(vchno) from Tbl_receiptdetails where Credit_acnt=@p0 and dayid=@p1", customer, Home.dayid);
+            int transid = Convert.ToInt32(db.excScalar("select transactionid from Tbl_receiptdetails where vchno=@p0", vch));
+            Assert.Equal("150", db.excScalar("select Debitamnt from Tbl_receiptdetails where transactionid=@p0", transid));
+
+            Ui.OnDialog<ViewReceipt>(v =>
+            {
+                var grid = Get<DataGridView>(v, typeof(Viewvoucher), "Gridvoucher");
+                DataGridViewRow row = grid.Rows.Cast<DataGridViewRow>().First(r => Convert.ToInt32(r.Cells[0].Value) == transid);
+                grid.CurrentCell = row.Cells[1];
+                Click(v, typeof(Viewvoucher), "btnok_Click");
+            });
+            Ui.Click(form, "Btnsearch_Click");
+            Assert.Equal(transid.ToString(), Ui.Get<Label>(form, "lbltransid").Text);
+            Assert.Equal(vch, Ui.Get<TextBox>(form, "txtvchno").Text);
+            Assert.Equal(2, Ui.Get<DataGridView>(form, "gridtrans").Rows.Count);
+
+            Answer(DialogResult.Yes, DialogResult.OK);
+            Ui.Click(form, "Btndelete_Click");
+            Assert.Equal("0", db.excScalar("select count(*) from Tbl_receiptdetails where transactionid=@p0", transid));
+            Assert.Equal("0", db.excScalar("select count(*) from Tbl_transactions where Trans_id=@p0", transid));
+            form.Close();
+        }
+
+        [Fact]
+        public void Payment_voucher_is_saved_found_and_deleted()
+        {
+            int expense = Convert.ToInt32(db.excScalar("select min(id) from tblAccounts where grp<>'11' and grp<>'13' and status<>'Inactive'"));
+            var form = new Payment();
+            form.Show();
+            Ui.Get<TextBox>(form, "txtref").Text = "P-" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            Ui.Get<ComboBox>(form, "cmbdrcr").Text = "Dr";
+            Ui.Call(form, "updateaccounts");
+            Ui.Get<ComboBox>(form, "cmbaccount").SelectedValue = expense;
+            Ui.Get<TextBox>(form, "txtamnt").Text = "40";
+            Ui.Click(form, "btnadd_Click");
+            // The cash credit line comes preselected with the balance.
+            Ui.Click(form, "btnadd_Click");
+            Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
+            Ui.Click(form, "btnsave_Click");
+            int transid = Convert.ToInt32(db.excScalar("select max(transactionid) from Tbl_paymentdetails where Debit_acnt=@p0", expense));
+            Assert.Equal("40", db.excScalar("select Creditamnt from Tbl_paymentdetails where transactionid=@p0", transid));
+
+            Ui.OnDialog<Viewpayment>(v =>
+            {
+                var grid = Get<DataGridView>(v, typeof(Viewvoucher), "Gridvoucher");
+                DataGridViewRow row = grid.Rows.Cast<DataGridViewRow>().First(r => Convert.ToInt32(r.Cells[0].Value) == transid);
+                grid.CurrentCell = row.Cells[1];
+                Click(v, typeof(Viewvoucher), "btnok_Click");
+            });
+            Ui.Click(form, "Btnsearch_Click");
+            Assert.Equal(transid.ToString(), Ui.Get<Label>(form, "lbltransid").Text);
+            Assert.Equal(2, Ui.Get<DataGridView>(form, "gridtrans").Rows.Count);
+
+            Answer(DialogResult.Yes, DialogResult.OK);
+            Ui.Click(form, "Btndelete_Click");
+            Assert.Equal("0", db.excScalar("select count(*) from Tbl_payment where Transactionid=@p0", transid));
+            form.Close();
+        }
+
+        [Fact]
+        public void Cash_in_and_cash_out_are_recorded_for_the_shift()
+        {
+            foreach (string type in new[] { "CASH IN", "CASH OUT" })
+            {
+                Cashinout.type = type;
+                var form = new Cashinout();
+                form.Show();
+                Ui.Get<TextBox>(form, "txtdescription").Text = "float " + type;
+                Ui.Get<TextBox>(form, "txtamount").Text = "25";
+                Answer(DialogResult.OK);
+                Ui.Click(form, "btnsave_Click");
+                Assert.True(form.IsDisposed);
+            }
+            DataTable rows = db.dts("select type,description,amount from cashinout where dayid=@p0 and shiftid=@p1 and description like 'float %' order by id", Home.dayid, Home.shiftid);
+            Assert.Equal(new[] { "CASH IN", "CASH OUT" }, rows.Rows.Cast<DataRow>().Select(r => r[0].ToString()).Skip(rows.Rows.Count - 2));
+        }
+
+        [Fact]
+        public void Inhouse_entry_is_counted_for_the_day_and_credited_to_the_customer()
+        {
+            int customer = Customer();
+            double before = Balance(customer);
+            var form = new Inhouseaccount();
+            form.Show();
+            Ui.Get<ComboBox>(form, "cmbcustomer").SelectedValue = customer;
+            var paymode = Ui.Get<ComboBox>(form, "cmbpaymode");
+            paymode.SelectedValue = 6;
+            Ui.Get<TextBox>(form, "txtamount").Text = "60";
+            Answer(DialogResult.OK);
+            Ui.Click(form, "btnsave_Click");
+            Assert.Equal(before + 60, Balance(customer));
+            Assert.Equal("60", db.excScalar("select sum(amount) from inhouse where dayid=@p0 and typeid=6 and custid=@p1", Home.dayid, customer));
+        }
+
+        [Fact]
+        public void Settings_are_saved_and_read_again()
+        {
+            string config = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "printerconfig.txt");
+            string[] printerconfig = File.ReadAllLines(config);
+            try
+            {
+                var form = new Settings();
+                form.Show();
+                Assert.Equal(printerconfig[0], Ui.Get<ComboBox>(form, "cmbprinter").Text);
+                Ui.Get<ComboBox>(form, "cmbdefaultprice").Text = "VAT Exclusive";
+                Ui.Get<ComboBox>(form, "cmbprinter").Text = "OtherPrinter";
+                Ui.Get<ComboBox>(form, "cmblanguage").SelectedIndex = 1;
+                Answer(DialogResult.OK);
+                Ui.Click(form, "btnsave_Click");
+                Assert.Equal("VAT Exclusive", db.excScalar("select defaultsaleprice from Tbl_configuration"));
+                Assert.Equal("OtherPrinter", File.ReadLines(config).First());
+                Assert.Equal(printerconfig.Skip(1), File.ReadAllLines(config).Skip(1));
+                Assert.Equal(1, Home.arabicsts);
+
+                form = new Settings();
+                form.Show();
+                Assert.Equal("VAT Exclusive", Ui.Get<ComboBox>(form, "cmbdefaultprice").Text);
+                Assert.Equal(1, Ui.Get<ComboBox>(form, "cmblanguage").SelectedIndex);
+                form.Close();
+            }
+            finally
+            {
+                File.WriteAllLines(config, printerconfig);
+                File.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "arabic.txt"));
+                Home.arabicsts = 0;
+                db.excQry("update Tbl_configuration set defaultsaleprice='VAT Inclusive'");
+            }
+        }
+
+        [Fact]
+        public void Privilege_set_to_no_asks_for_the_admin_password()
+        {
+            int user = Convert.ToInt32(db.excScalar("select min(id) from Tbl_user where id>2"));
+            // The report privilege (10) set to NO for the user on the privilege screen.
+            var privileges = new Previllages();
+            privileges.Show();
+            var users = Ui.Get<ComboBox>(privileges, "cmbuser");
+            users.SelectedValue = user;
+            Ui.Call(privileges, "cmbuser_SelectedIndexChanged", users, EventArgs.Empty);
+            var grid = Ui.Get<DataGridView>(privileges, "Gridreport");
+            int row = grid.Rows.Cast<DataGridViewRow>().First(r => Convert.ToString(r.Cells[0].Value) == "10").Index;
+            if (Convert.ToString(grid.Rows[row].Cells[1].Value) == "YES")
+            {
+                Ui.Call(privileges, "Gridreport_CellMouseDoubleClick", grid, new DataGridViewCellMouseEventArgs(1, row, 0, 0, new MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)));
+            }
+            Answer(DialogResult.OK);
+            Ui.Click(privileges, "btnsave_Click");
+            Assert.Equal("NO", db.excScalar("select sts from posprivillage where userid=@p0 and id=10", user));
+
+            string admin = db.excScalar("select pwd from Tbl_user where id=2");
+            int userid = Home.userid;
+            Home.userid = user;
+            try
+            {
+                var home = new Home();
+                home.Show();
+                bool reportOpened = false;
+                Ui.OnDialog<qtnpassword>(p =>
+                {
+                    Ui.Get<TextBox>(p, "txtpwd").Text = admin;
+                    Ui.OnDialog<AlltransactionReport>(r => { reportOpened = true; r.Close(); });
+                    Ui.Click(p, "btnenter_Click");
+                });
+                Ui.Click(home, "brnreport_Click");
+                Assert.Equal(2, Home.adminid);
+                Assert.True(reportOpened);
+                home.Dispose();
+            }
+            finally
+            {
+                Home.userid = userid;
+            }
+        }
+    }
+}
