@@ -32,6 +32,10 @@ for s in "$@"; do
       fi
       ;;
     cups)
+      lpstat -r 2>/dev/null | grep -qx "scheduler is running" || cupsd
+      for i in $(seq 50); do lpstat -r 2>/dev/null | grep -qx "scheduler is running" && break; sleep 0.2; done
+      lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd
+      lpadmin -d PDF
       ;;
   esac
 done

@@ -253,7 +253,7 @@ Partial Class frmEditarLineaCompra
         Me.MinimizeBox = False
         Me.Name = "frmEditarLineaCompra"
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Editar Línea"
         Me.Panel1.ResumeLayout(False)
         Me.Panel1.PerformLayout()

@@ -1,6 +1,7 @@
 // Stand-in for the Crystal Reports runtime (CrystalDecisions.CrystalReports.Engine), which can't
-// be had here. A report file is only a name: the report is the data tables the program hands it.
-// PrintToPrinter prints their rows through System.Drawing printing, one paragraph a row.
+// be had here. The program's .rpt files are blank placeholders, so a report is only the data
+// tables the program hands it: the viewer shows them and PrintToPrinter prints their rows through
+// System.Drawing printing, one paragraph a row.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

@@ -141,6 +141,9 @@ namespace PointOfSale.Tests
         public void HomePrintsTheBillThroughItsPrintDocument()
         {
             Bill(3);
+            // Home_Load builds the columns of these shared tables, as once per run of the program.
+            Home.dttrans = new DataTable();
+            Home.dtbatch = new DataTable();
             var home = new Home();
             Ui.Call(home, "Home_Load", home, EventArgs.Empty);
             // What printsbills sets up for each copy before pd.Print().

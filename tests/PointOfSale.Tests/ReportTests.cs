@@ -37,8 +37,8 @@ namespace PointOfSale.Tests
                 Ui.Click(login, "cmbcompany_Validated");
                 Ui.Get<ComboBox>(login, "cmbusername").Text = "admin";
                 Ui.Get<TextBox>(login, "txtpwd").Text = "1234";
-                Ui.Get<ComboBox>(login, "cmbseries").SelectedValue = 1;
-                Ui.Get<ComboBox>(login, "cmbcounter").SelectedValue = 1;
+                Ui.Get<ComboBox>(login, "cmbseries").SelectedIndex = 0;
+                Ui.Get<ComboBox>(login, "cmbcounter").SelectedIndex = 0;
                 Ui.OnDialog<OpeningBalance>(f =>
                 {
                     Ui.Get<TextBox>(f, "txtamount").Text = "500";
@@ -55,6 +55,85 @@ namespace PointOfSale.Tests
         {
             home.FormClosing -= (FormClosingEventHandler)Delegate.CreateDelegate(typeof(FormClosingEventHandler), home, "Home_FormClosing");
             home.Close();
+        }
+
+        /// <summary>
+        /// A bill screen on the session. Home builds its static line tables in its Load, as the
+        /// program opens it once a process, so each new screen here starts them anew.
+        /// </summary>
+        static Home NewHome()
+        {
+            Home.dttrans = new DataTable();
+            Home.dtbatch = new DataTable();
+            var home = new Home();
+            home.Show();
+            return home;
+        }
+
+        static void Scan(Home home, string code)
+        {
+            Ui.Get<TextBox>(home, "txtitemsearch").Text = code;
+            Ui.Call(home, "txtitemsearch_KeyDown", home, new KeyEventArgs(Keys.Return));
+        }
+
+        /// <summary>Settles the bill in full with the pay mode and saves it.</summary>
+        static void Settle(Home home, int paymode)
+        {
+            Ui.Click(home, "btnsettle_Click");
+            Ui.Call(home, "paymodeclick", Ui.Get<Panel>(home, "panelpaymode1").Controls["btnpaymode" + paymode], EventArgs.Empty);
+            Ui.Get<TextBox>(home, "txtpayamnt").Text = Ui.Get<TextBox>(home, "txtpaygrandtot").Text;
+            Ui.Click(home, "btnpaysave_Click");
+        }
+
+        /// <summary>
+        /// A day's trade on the bill screen: water sold for cash (1.05), bread on credit to a new
+        /// customer (4.20) and milk returned for cash (6.30). Returns the customer's name.
+        /// </summary>
+        static string Trade()
+        {
+            string customer = "Credit " + Guid.NewGuid().ToString("N").Substring(0, 6);
+            Home home = NewHome();
+            Scan(home, "1001");
+            Settle(home, 1);
+            Ui.OnDialog<Customercreation>(f =>
+            {
+                Ui.Get<TextBox>(f, "txtname").Text = customer;
+                Ui.Click(f, "btnsave_Click");
+            });
+            Ui.Click(home, "btnnewcust_Click");
+            Ui.Get<TextBox>(home, "txtcustsearch").Text = customer;
+            Ui.Get<ListBox>(home, "listitem").SelectedIndex = 0;
+            Ui.Call(home, "listitem_KeyDown", home, new KeyEventArgs(Keys.Return));
+            Scan(home, "1002");
+            Settle(home, 2);
+            Ui.Click(home, "btnreturn_Click");
+            Scan(home, "1003");
+            Ui.Click(home, "btnsettle_Click");
+            Ui.Click(home, "btnpaysave_Click");
+            Close(home);
+            return customer;
+        }
+
+        /// <summary>Runs a report of the report screen and returns its lines.</summary>
+        static DataTable Report(string button)
+        {
+            var form = new AlltransactionReport();
+            form.Show();
+            Ui.Click(form, button);
+            DataTable lines = ((DataTable)Ui.Get<DataGridView>(form, "Gridreport").DataSource).Copy();
+            lines.ExtendedProperties["total"] = Ui.Get<TextBox>(form, "txtamnt").Text;
+            form.Close();
+            return lines;
+        }
+
+        static decimal Line(DataTable report, string particular)
+        {
+            return decimal.Parse(report.Rows.Cast<DataRow>().First(r => r[1].ToString().Trim().StartsWith(particular))[2].ToString());
+        }
+
+        static decimal Total(DataTable report)
+        {
+            return decimal.Parse(report.ExtendedProperties["total"].ToString());
         }
 
         /// <summary>
@@ -257,7 +336,12 @@ namespace PointOfSale.Tests
         [Fact]
         public void Privilege_set_to_no_asks_for_the_admin_password()
         {
-            int user = Convert.ToInt32(db.excScalar("select min(id) from Tbl_user where id>2"));
+            // A cashier besides the administrator (no screen adds users).
+            if (db.excScalar("select count(*) from Tbl_user where id=3") == "0")
+            {
+                db.excQry("insert into Tbl_user (id,user_name,pwd,ACTIVE,location,Discount,Salesseries,Counter,isdayend) values (3,'cashier','5678','Active',2,0,1,1,'False')");
+            }
+            int user = 3;
             // The report privilege (10) set to NO for the user on the privilege screen.
             var privileges = new Previllages();
             privileges.Show();
@@ -279,8 +363,7 @@ namespace PointOfSale.Tests
             Home.userid = user;
             try
             {
-                var home = new Home();
-                home.Show();
+                Home home = NewHome();
                 bool reportOpened = false;
                 Ui.OnDialog<qtnpassword>(p =>
                 {
@@ -291,12 +374,134 @@ namespace PointOfSale.Tests
                 Ui.Click(home, "brnreport_Click");
                 Assert.Equal(2, Home.adminid);
                 Assert.True(reportOpened);
-                home.Dispose();
+                Close(home);
             }
             finally
             {
                 Home.userid = userid;
             }
+        }
+
+        [Fact]
+        public void All_transaction_summary_shows_cash_credit_and_returns()
+        {
+            DataTable before = Report("btnalltrans_Click");
+            Trade();
+            DataTable after = Report("btnalltrans_Click");
+            Assert.Equal(1.05m, Line(after, "Cash Sale") - Line(before, "Cash Sale"));
+            Assert.Equal(4.20m, Line(after, "Credit Sale") - Line(before, "Credit Sale"));
+            Assert.Equal(6.30m, Line(after, "Sales Return") - Line(before, "Sales Return"));
+            Assert.Equal(5.25m, Line(after, "TOTAL SALE") - Line(before, "TOTAL SALE"));
+        }
+
+        [Fact]
+        public void Grouped_reports_add_up_the_days_bills()
+        {
+            string[] reports = { "button1_Click", "btnempl_Click", "btnuser_Click", "btncategory_Click", "btnitem_Click", "btnsales_Click" };
+            decimal[] before = reports.Select(r => Total(Report(r))).ToArray();
+            Trade();
+            decimal[] after = reports.Select(r => Total(Report(r))).ToArray();
+            // Bills, employees, users, categories and items count both sales; the sales list
+            // shows the walk-in customer's bills only.
+            Assert.Equal(new[] { 5.25m, 5.25m, 5.25m, 5.25m, 5.25m, 1.05m }, after.Zip(before, (a, b) => a - b));
+        }
+
+        [Fact]
+        public void Customer_ledger_lists_the_credit_sale()
+        {
+            string customer = Trade();
+            var form = new AlltransactionReport();
+            form.Show();
+            Ui.Click(form, "btncreditors_Click");
+            Ui.Get<TextBox>(form, "txtpartyname").Text = customer;
+            var list = Ui.Get<ListBox>(form, "listpartyname");
+            list.SelectedIndex = 0;
+            Ui.Call(form, "listpartyname_KeyDown", list, new KeyEventArgs(Keys.Return));
+            Ui.Click(form, "btnsearch_Click_1");
+            DataTable ledger = (DataTable)Ui.Get<DataGridView>(form, "Gridedit").DataSource;
+            DataRow sale = ledger.Rows.Cast<DataRow>().First(r => r["Voucher"].ToString() == "Sale");
+            Assert.Equal(4.20m, decimal.Parse(sale["Debit"].ToString()));
+            Assert.Equal("Dr 4.20", ledger.Rows.Cast<DataRow>().First(r => r["Voucher"].ToString() == "Total")["Balance"]);
+            form.Close();
+        }
+
+        [Fact]
+        public void Shift_end_closes_the_shift_with_the_counted_cash()
+        {
+            var form = new Closingbalance();
+            form.Show();
+            Ui.Get<TextBox>(form, "txtamount").Text = "530";
+            Ui.Click(form, "button1_Click");
+            // Shift end closes the shift, asks about the slip, then ends the program: the part
+            // before the end is run here.
+            Answer(DialogResult.No);
+            Ui.Call(form, "shiftends");
+            DataTable shift = db.dts("select status,CL_BALANCE,DIFFERENCE from DAYSHIFT where shiftid=@p0", Home.shiftid);
+            Assert.Equal("C", shift.Rows[0][0]);
+            Assert.Equal(530.0, Convert.ToDouble(shift.Rows[0][1]));
+            Assert.Equal(30.0, Convert.ToDouble(shift.Rows[0][2]));
+            form.Close();
+        }
+
+        [Fact]
+        public void Day_end_is_refused_while_another_counter_has_a_shift_open()
+        {
+            db.excQry("insert into DAYSHIFT (DAYID,shiftid,counter,branch,USERID,op_balance,status) values (@p0,999,99,99,3,0,'O')", Home.dayid);
+            try
+            {
+                var form = new Closingbalance();
+                form.Show();
+                Ui.Get<TextBox>(form, "txtamount").Text = "500";
+                Ui.Click(form, "button1_Click");
+                Assert.True(Ui.Get<Button>(form, "btndayend").Enabled);
+                string shown = null;
+                Ui.OnDialog<Warning>(w => { shown = Warning.txt; w.Close(); });
+                Answer(DialogResult.Yes);
+                Ui.Click(form, "btndayend_Click");
+                Assert.Equal("Shift opened in another Counter", shown);
+                Assert.Equal("O", db.excScalar("select status from DAYEND where DAYID=@p0", Home.dayid));
+                Assert.Equal("O", db.excScalar("select status from DAYSHIFT where shiftid=@p0", Home.shiftid));
+                form.Close();
+            }
+            finally
+            {
+                db.excQry("delete from DAYSHIFT where shiftid=999");
+            }
+        }
+
+        [Fact]
+        public void Day_end_slip_sums_the_day_and_shows_in_the_preview()
+        {
+            Cashinout.type = "CASH IN";
+            var cash = new Cashinout();
+            cash.Show();
+            Ui.Get<TextBox>(cash, "txtamount").Text = "12";
+            Answer(DialogResult.OK);
+            Ui.Click(cash, "btnsave_Click");
+            var form = new Closingbalance();
+            form.Show();
+            Ui.Get<TextBox>(form, "txtamount").Text = "500";
+            Ui.Click(form, "button1_Click");
+            // Day end closes the day and the shift, prints this slip, then ends the program:
+            // the slip is built here as day end builds it. Printing it may report no printer.
+            Answer(DialogResult.OK);
+            Ui.Call(form, "printdayend");
+            DataTable lines = Dayend.dt_reports;
+            Func<string, string> amount = p => lines.Rows.Cast<DataRow>().First(r => r[0].ToString() == p)[1].ToString();
+            Assert.Equal("DAY END REPORT", Dayend.dt_data.Rows[0][2]);
+            Assert.Contains(lines.Rows.Cast<DataRow>(), r => r[0].ToString() == "Cash in Hand");
+            Assert.Equal(decimal.Parse(amount("Cash in Hand")) + decimal.Parse(amount("Opening Cash")), decimal.Parse(amount("Cash Balance")));
+            form.Close();
+
+            string shown = null;
+            Ui.OnDialog<DayendPreview>(p =>
+            {
+                var viewer = p.Controls.OfType<CrystalDecisions.Windows.Forms.CrystalReportViewer>().First();
+                shown = string.Join(",", viewer.Controls.OfType<DataGridView>().Select(g => g.Name));
+                p.Close();
+            });
+            new DayendPreview().ShowDialog();
+            Assert.Contains("dayendtrans", shown);
         }
     }
 }

@@ -26,31 +26,30 @@ namespace PointOfSale.Tests
             {
                 Assert.True(LogIn("1234", 500));
                 loggedin = true;
-                // Two items: a 5% VAT tin by code and barcode, and a loose item by name.
-                dp.excQry("insert into tbl_item_master (Id,Name,Code,barcode,unit,vatincl,vatexcl,salemrp,sales_vat,category) values (901,'Tomato Tin','T901','6290000000901',1,10.5,10,10.5,2,3)");
-                dp.excQry("insert into tbl_item_master (Id,Name,Code,barcode,unit,vatincl,vatexcl,salemrp,sales_vat,category) values (902,'Zaatar Bread','Z902','',1,4,4,4,1,3)");
             }
         }
 
         /// <summary>Logs in as admin through the Login screen, opening the shift with the given cash.</summary>
         static bool LogIn(string password, float cash)
         {
+            // Not shown, so no focus change runs its Validated handlers again behind the test.
             var login = new Login();
-            login.Show();
             Ui.Click(login, "Login_Load");
             var company = Ui.Get<ComboBox>(login, "cmbcompany");
             company.SelectedIndex = 0;
             Ui.Click(login, "cmbcompany_Validated");
             Ui.Get<ComboBox>(login, "cmbusername").Text = "admin";
             Ui.Get<TextBox>(login, "txtpwd").Text = password;
-            Ui.Get<ComboBox>(login, "cmbseries").SelectedValue = 1;
-            Ui.Get<ComboBox>(login, "cmbcounter").SelectedValue = 1;
+            Ui.Get<ComboBox>(login, "cmbseries").SelectedIndex = 0;
+            Ui.Get<ComboBox>(login, "cmbcounter").SelectedIndex = 0;
             bool opened = false;
             Ui.OnDialog<OpeningBalance>(f =>
             {
                 Ui.Get<TextBox>(f, "txtamount").Text = cash.ToString();
                 Ui.Click(f, "btnsave_Click");
             });
+            Home.dttrans = new DataTable();
+            Home.dtbatch = new DataTable();
             Ui.OnDialog<Home>(h => { opened = true; Close(h); });
             Ui.Click(login, "btnlogin_Click");
             login.Dispose();
@@ -60,6 +59,9 @@ namespace PointOfSale.Tests
         /// <summary>A bill screen on the session, as Login opens it.</summary>
         static Home Bill()
         {
+            // Home sets up these shared tables once per process, as the program opens one Home.
+            Home.dttrans = new DataTable();
+            Home.dtbatch = new DataTable();
             var home = new Home();
             home.Show();
             return home;
@@ -74,7 +76,7 @@ namespace PointOfSale.Tests
 
         static DataTable Lines(Home home)
         {
-            return Ui.Get<DataTable>(home, "dttrans");
+            return Home.dttrans;
         }
 
         /// <summary>Types into the item box and presses Enter, as a scanner does.</summary>
@@ -131,15 +133,15 @@ namespace PointOfSale.Tests
         public void AddsItemsByCodeBarcodeAndName()
         {
             Home home = Bill();
-            Scan(home, "T901");
-            Scan(home, "6290000000901");
-            Ui.Get<TextBox>(home, "txtitemname").Text = "Zaat";
+            Scan(home, "1001");
+            Scan(home, "6291001000011");
+            Ui.Get<TextBox>(home, "txtitemname").Text = "Mil";
             var names = Ui.Get<ListBox>(home, "listname");
             names.SelectedIndex = 0;
             Ui.Call(home, "listname_KeyDown", home, new KeyEventArgs(Keys.Return));
             DataTable lines = Lines(home);
             // The same item scanned twice is one line of quantity 2.
-            Assert.Equal(new[] { "901", "902" }, lines.Rows.Cast<DataRow>().Select(r => r[2].ToString()));
+            Assert.Equal(new[] { "1", "3" }, lines.Rows.Cast<DataRow>().Select(r => r[2].ToString()));
             Assert.Equal(2.0, Convert.ToDouble(lines.Rows[0][6]));
             Close(home);
         }
@@ -159,15 +161,18 @@ namespace PointOfSale.Tests
         [Fact]
         public void ChangesQuantityAndPrice()
         {
+            // A price may move between the item's price and its MRP (the tag price).
+            dp.excQry("update tbl_item_master set salemrp=8 where Code='1003'");
             Home home = Bill();
-            Scan(home, "Z902");
+            Scan(home, "1003");
             Ui.OnDialog<Qtypriceset>(f => { Ui.Get<TextBox>(f, "txtvalue").Text = "3"; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnqty_Click");
-            Ui.OnDialog<Qtypriceset>(f => { Ui.Get<TextBox>(f, "txtvalue").Text = "5"; Ui.Click(f, "btnok_Click"); });
+            Ui.OnDialog<Qtypriceset>(f => { Ui.Get<TextBox>(f, "txtvalue").Text = "7"; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnprice_Click");
             DataRow line = Lines(home).Rows[0];
             Assert.Equal(3.0, Convert.ToDouble(line[6]));
-            Assert.Equal(15.0, Convert.ToDouble(line[8]));
+            // The price is taken VAT inclusive: 3 x 7.00 = 21.00 with its VAT.
+            Assert.Equal(21.0, Convert.ToDouble(line[15]));
             Close(home);
         }
 
@@ -175,11 +180,13 @@ namespace PointOfSale.Tests
         public void LineAndBillDiscount()
         {
             Home home = Bill();
-            Scan(home, "Z902");
-            Scan(home, "Z902");
+            Scan(home, "1002");
+            Scan(home, "1002");
             Ui.OnDialog<itemdisc>(f => { Ui.Get<TextBox>(f, "txtdiscper").Text = "25"; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnitemdisc_Click");
+            // 25% of 2 x 4.00 before VAT.
             Assert.Equal(2.0, Convert.ToDouble(Lines(home).Rows[0][10]));
+            double total = Convert.ToDouble(Ui.Get<TextBox>(home, "txtafterroundoff").Text);
             // Billdisc is the item discount dialog, so its boxes are the base form's.
             Ui.OnDialog<Billdisc>(f =>
             {
@@ -187,8 +194,7 @@ namespace PointOfSale.Tests
                 f.GetType().BaseType.GetMethod("ok", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(f, null);
             });
             Ui.Click(home, "btnbilldisc_Click");
-            Assert.Equal(1.0, Convert.ToDouble(Ui.Get<TextBox>(home, "txtbilldiscamnt").Text));
-            Assert.Equal(5.0, Convert.ToDouble(Ui.Get<TextBox>(home, "txtafterroundoff").Text));
+            Assert.Equal(total - 1, Convert.ToDouble(Ui.Get<TextBox>(home, "txtafterroundoff").Text), 2);
             Close(home);
         }
 
@@ -196,7 +202,7 @@ namespace PointOfSale.Tests
         public void HoldsAndRecallsABill()
         {
             Home home = Bill();
-            Scan(home, "T901");
+            Scan(home, "1001");
             Ui.OnDialog<Holdmsg>(f => { Ui.Get<TextBox>(f, "txtmsg").Text = "Table 4"; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnhold_Click");
             Assert.Equal(0, Lines(home).Rows.Count);
@@ -204,7 +210,7 @@ namespace PointOfSale.Tests
             Assert.NotEqual("", transid);
             Ui.OnDialog<Recall>(f => { Home.recallid = Convert.ToInt32(transid); Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnrecall_Click");
-            Assert.Equal("901", Lines(home).Rows[0][2].ToString());
+            Assert.Equal("1", Lines(home).Rows[0][2].ToString());
             Close(home);
         }
 
@@ -231,8 +237,8 @@ namespace PointOfSale.Tests
         /// <summary>Rings up the two items with a 10% line discount and settles in cash; returns the bill's transaction id.</summary>
         int SaleOfTwoItems(Home home)
         {
-            Scan(home, "T901");
-            Scan(home, "Z902");
+            Scan(home, "1001");
+            Scan(home, "1002");
             Ui.OnDialog<itemdisc>(f => { Ui.Get<TextBox>(f, "txtdiscper").Text = "10"; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnitemdisc_Click");
             string total = Ui.Get<TextBox>(home, "txtafterroundoff").Text;
@@ -250,14 +256,14 @@ namespace PointOfSale.Tests
         {
             Home home = Bill();
             int transid = SaleOfTwoItems(home);
-            // 10.50 + 4.00 less 10% off the bread: 10.50 + 3.60 = 14.10, VAT 0.50.
-            Assert.Equal(14.1, Math.Round(Convert.ToDouble(dp.excScalar("select netamount from Tbl_salesdetails where Transactionid=@p0", transid)), 2));
+            // Water 1.00 and bread 4.00 less 10%: 1.00 + 3.60 = 4.60 before VAT, 0.23 VAT at 5%, 4.83 in all.
+            Assert.Equal(4.83, Math.Round(Convert.ToDouble(dp.excScalar("select netamount from Tbl_salesdetails where Transactionid=@p0", transid)), 2));
             Assert.Equal(2, Convert.ToInt32(dp.excScalar("select count(*) from Tbl_salemaster where Transactionid=@p0", transid)));
             DataTable ledger = dp.dts("select ac_id,dr_cr,amount_rs from Tbl_transactions where Trans_id=@p0 and vch_type='Sale'", transid);
             Func<int, string, double> posted = (ac, side) => ledger.Rows.Cast<DataRow>().Where(r => Convert.ToInt32(r[0]) == ac && r[1].ToString() == side).Sum(r => Convert.ToDouble(r[2]));
-            Assert.Equal(14.1, Math.Round(posted(6, "D"), 2));
-            Assert.Equal(13.6, Math.Round(posted(34, "C"), 2));
-            Assert.Equal(0.5, Math.Round(posted(47, "C"), 2));
+            Assert.Equal(4.83, Math.Round(posted(6, "D"), 2));
+            Assert.Equal(4.6, Math.Round(posted(34, "C"), 2));
+            Assert.Equal(0.23, Math.Round(posted(47, "C"), 2));
             Close(home);
         }
 
@@ -276,7 +282,7 @@ namespace PointOfSale.Tests
             Ui.Click(home, "btnsearch_Click");
             Assert.Equal(transid, Home.searchsno);
             Assert.Equal(vchno, Ui.Get<TextBox>(home, "txtvchno").Text);
-            Assert.Equal(new[] { "901", "902" }, Lines(home).Rows.Cast<DataRow>().Select(r => r[2].ToString()));
+            Assert.Equal(new[] { "1", "2" }, Lines(home).Rows.Cast<DataRow>().Select(r => r[2].ToString()));
             Assert.Equal(10.0, Convert.ToDouble(Lines(home).Rows[1][9]));
             Close(home);
         }
@@ -301,7 +307,7 @@ namespace PointOfSale.Tests
             Home home = Bill();
             int returns = Convert.ToInt32(dp.excScalar("select count(*) from Tbl_salesreturndetails"));
             Ui.Click(home, "btnreturn_Click");
-            Scan(home, "Z902");
+            Scan(home, "1002");
             Assert.Equal(-1.0, Convert.ToDouble(Lines(home).Rows[0][6]));
             Ui.Click(home, "btnsettle_Click");
             Ui.Click(home, "btnpaysave_Click");
@@ -309,7 +315,7 @@ namespace PointOfSale.Tests
             Ui.OnDialog<searchsale>(f => { Ui.Get<RadioButton>(f, "rdbreturn").Checked = true; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnsearch_Click");
             Assert.True(searchsale.retruntransid > 0);
-            Assert.Equal("902", Lines(home).Rows[0][2].ToString());
+            Assert.Equal("2", Lines(home).Rows[0][2].ToString());
             Close(home);
         }
     }

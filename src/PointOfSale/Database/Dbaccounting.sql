@@ -121,8 +121,10 @@ CREATE TABLE posprivillage (
 )
 GO
 
+-- Login picks the user's counter and series by SelectedValue with the id as text, so the ids
+-- of these two lists are text.
 CREATE TABLE Tbl_Voucher_Series (
-    id int NOT NULL PRIMARY KEY,
+    id nvarchar(10) NOT NULL PRIMARY KEY,
     name nvarchar(100) NOT NULL,
     TransType nvarchar(50) NOT NULL,
     Prefix nvarchar(20) NOT NULL DEFAULT '',
@@ -131,7 +133,7 @@ CREATE TABLE Tbl_Voucher_Series (
 GO
 
 CREATE TABLE countersettings (
-    id int NOT NULL PRIMARY KEY,
+    id nvarchar(10) NOT NULL PRIMARY KEY,
     counter nvarchar(100) NOT NULL
 )
 GO
@@ -207,6 +209,9 @@ GO
 
 -- ===================================================================== items
 
+-- Units form chains through parentId up to a base unit that is its own parent and has Type 'S'
+-- (Module walks the chain until it meets both); unitdata and unitsymboldata list the values and
+-- symbols of the chain for the stock text.
 CREATE TABLE tbl_unit (
     UnitId int NOT NULL PRIMARY KEY,
     unitName nvarchar(100) NOT NULL,
@@ -1252,6 +1257,9 @@ VALUES ('True', 'True', 'True', 'True', 'Yes', 1, 'No', 'Yes', 'No', 'True', 'No
 GO
 INSERT INTO Tbl_configuration (defaultsaleprice, enableweihtscale, roundoffenable) VALUES ('VAT Inclusive', 'Disable', 'Disable')
 GO
+-- No weighing-scale barcodes (Home reads this row when a scanned code is no item).
+INSERT INTO weighingbarcodesettings (identitycode, weightdigits, pricedigits, totaldigits, identitycode2, weightdigits2, pricedigits2, totaldigits2) VALUES ('', 0, 0, 0, '', 0, 0, 0)
+GO
 INSERT INTO Tbl_printersettings (PRINTER, preview) VALUES ('PDF', 'False')
 GO
 INSERT INTO LanguagePOs VALUES (N'بحث المنتج', N'عميل جديد', N'حذف الصنف(F8)', N'خصم الفاتورة(F7)', N'خصم الصنف(F6)',
@@ -1285,10 +1293,10 @@ INSERT INTO posprivillage (id, sts, userid, name) VALUES (15, 'YES', 2, 'Return'
 INSERT INTO posprivillage (id, sts, userid, name) VALUES (16, 'YES', 2, 'Return Against')
 GO
 -- Series 1 numbers the sales, series 5 the sales returns (Home uses 5 for returns).
-INSERT INTO Tbl_Voucher_Series (id, name, TransType, Prefix, startNum) VALUES (1, 'Sales', 'Sale', '', '1')
-INSERT INTO Tbl_Voucher_Series (id, name, TransType, Prefix, startNum) VALUES (5, 'Sales Return', 'Sales Return', 'SR', '1')
+INSERT INTO Tbl_Voucher_Series (id, name, TransType, Prefix, startNum) VALUES ('1', 'Sales', 'Sale', '', '1')
+INSERT INTO Tbl_Voucher_Series (id, name, TransType, Prefix, startNum) VALUES ('5', 'Sales Return', 'Sales Return', 'SR', '1')
 GO
-INSERT INTO countersettings (id, counter) VALUES (1, 'Counter 1')
+INSERT INTO countersettings (id, counter) VALUES ('1', 'Counter 1')
 GO
 INSERT INTO Tbl_employee (Id, Name, code) VALUES (1, 'None', '0')
 INSERT INTO Tbl_employee (Id, Name, code) VALUES (2, 'Staff', 'E01')
@@ -1327,8 +1335,8 @@ GO
 INSERT INTO Tbl_billsundrymaster (id, name, Sale_purchase, ledgerid) VALUES (1, 'Delivery Charge', 'Sale', 41)
 GO
 
-INSERT INTO tbl_unit (UnitId, unitName, unitSymbol, parentId, Value, Type, unitdata, unitsymboldata) VALUES (1, 'Pieces', 'PCS', 1, 1, '', '1', 'PCS')
-INSERT INTO tbl_unit (UnitId, unitName, unitSymbol, parentId, Value, Type, unitdata, unitsymboldata) VALUES (2, 'Kilogram', 'KG', 2, 1, '', '1', 'KG')
+INSERT INTO tbl_unit (UnitId, unitName, unitSymbol, parentId, Value, Type, unitdata, unitsymboldata) VALUES (1, 'Pieces', 'PCS', 1, 1, 'S', '1', 'PCS')
+INSERT INTO tbl_unit (UnitId, unitName, unitSymbol, parentId, Value, Type, unitdata, unitsymboldata) VALUES (2, 'Kilogram', 'KG', 2, 1, 'S', '1', 'KG')
 GO
 INSERT INTO tbl_tax_master (Id, Name, Value) VALUES (1, 'VAT 0%', 0)
 INSERT INTO tbl_tax_master (Id, Name, Value) VALUES (2, 'VAT 5%', 5)

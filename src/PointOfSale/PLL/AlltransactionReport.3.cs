@@ -348,9 +348,8 @@ namespace PointofSale.PLL
         private void btnprint_Click(object sender, EventArgs e)
         {
             panelcreditors.Visible = false;
-            // Gives today with no time of day. The dd/MM/yyyy text is read back using the current
-            // culture's date order.
-            dayenddatepicker.Value = Convert.ToDateTime(DateTime.Now.ToString("dd/MM/yyyy"));
+            // Gives today with no time of day.
+            dayenddatepicker.Value = DateTime.Now.Date;
             panel2.Visible = true;
             if (Home.tmplocation == 1)
             {

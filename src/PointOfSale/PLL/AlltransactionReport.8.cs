@@ -566,8 +566,8 @@ public partial class AlltransactionReport : System.Windows.Forms.Form
         // Debit and Credit both start as the dr_cr flag and Balance starts as the amount cast to
         // text; the loop below rewrites all three with formatted strings.
         dtcreditors = dl.dts("select id as [Sl No.],Date,vch_type as [Voucher],vch_no [Vch.No],dr_cr as [Debit],dr_cr as [Credit],cast(amount_rs as varchar) as Balance,Trans_id,cancel_sts as [Cheque No]  from tbl_transactions where ac_id='" + custid + "'" +
-      " and (date between '" + fromdatepicker.Value.ToString("MM/dd/yyyy") + "' and '" + todatepicker.Value.ToString("MM/dd/yyyy") +
-                "' ) and (cancel_sts='' or cancel_sts='PDC') ORDER BY DATE,TRANS_ID");
+      " and (date between '" + fromdatepicker.Value.ToString("MM/dd/yyyy") + " 00:00:00' and '" + todatepicker.Value.ToString("MM/dd/yyyy") +
+                " 23:59:59' ) and (cancel_sts='' or cancel_sts='PDC') ORDER BY DATE,TRANS_ID");
         Gridedit.DataSource = (dtcreditors);
 
         Gridedit.EnableHeadersVisualStyles = false;
@@ -615,7 +615,7 @@ public partial class AlltransactionReport : System.Windows.Forms.Form
             {
                 dtcreditors.Rows[i][0] = (i + 1);
 
-                dtcreditors.Rows[i][1] = Convert.ToDateTime(dtcreditors.Rows[i][1]).ToString("dd/MM/yyyy");
+                dtcreditors.Rows[i][1] = Convert.ToDateTime(dtcreditors.Rows[i][1]).Date;
                 if (Convert.ToString(dtcreditors.Rows[i][4]) == "D")
                 {
                     dtcreditors.Rows[i][4] = cls.decimals(Convert.ToDecimal(dtcreditors.Rows[i][6]));

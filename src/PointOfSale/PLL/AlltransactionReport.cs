@@ -41,6 +41,10 @@ namespace PointofSale.PLL
         public AlltransactionReport()
         {
             InitializeComponent();
+            // Each report rebuilds the columns of dt_reports. Unbinding the grid when they change
+            // makes the next DataSource assignment lay out the new columns, on runtimes whose grid
+            // keeps the columns of the table it was first bound to.
+            dt_reports.Columns.CollectionChanged += delegate { Gridreport.DataSource = null; };
         }
 
 

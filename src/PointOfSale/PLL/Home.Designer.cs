@@ -32,6 +32,9 @@ namespace PointofSale.PLL
             this.txtdelamnt = new System.Windows.Forms.TextBox();
             this.btndeladd = new System.Windows.Forms.Button();
             this.Griddelivery = new System.Windows.Forms.DataGridView();
+            this.colid = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.colname = new System.Windows.Forms.DataGridViewTextBoxColumn();
+            this.colamount = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.label26 = new System.Windows.Forms.Label();
             this.txttotdeliveryamnt = new System.Windows.Forms.TextBox();
             this.btndelok = new System.Windows.Forms.Button();
@@ -411,9 +414,14 @@ namespace PointofSale.PLL
             // 
             // Griddelivery
             // 
+            this.Griddelivery.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] {
+            this.colid,
+            this.colname,
+            this.colamount});
             this.Griddelivery.AllowUserToAddRows = false;
             this.Griddelivery.AllowUserToDeleteRows = false;
             this.Griddelivery.AllowUserToResizeRows = false;
+            this.Griddelivery.AutoGenerateColumns = false;
             this.Griddelivery.BackgroundColor = System.Drawing.Color.White;
             this.Griddelivery.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.Griddelivery.Location = new System.Drawing.Point(15, 80);
@@ -426,6 +434,26 @@ namespace PointofSale.PLL
             this.Griddelivery.TabIndex = 5;
             this.Griddelivery.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.Griddelivery_CellClick);
             this.Griddelivery.KeyDown += new System.Windows.Forms.KeyEventHandler(this.Griddelivery_KeyDown);
+            // 
+            // colid
+            // 
+            this.colid.DataPropertyName = "Id";
+            this.colid.HeaderText = "Id";
+            this.colid.Name = "colid";
+            this.colid.Visible = false;
+            // 
+            // colname
+            // 
+            this.colname.DataPropertyName = "Name";
+            this.colname.HeaderText = "Name";
+            this.colname.Name = "colname";
+            this.colname.Width = 220;
+            // 
+            // colamount
+            // 
+            this.colamount.DataPropertyName = "Amount";
+            this.colamount.HeaderText = "Amount";
+            this.colamount.Name = "colamount";
             // 
             // label26
             // 
@@ -2214,6 +2242,9 @@ namespace PointofSale.PLL
         private System.Windows.Forms.TextBox txtdelamnt;
         private System.Windows.Forms.Button btndeladd;
         private System.Windows.Forms.DataGridView Griddelivery;
+        private System.Windows.Forms.DataGridViewTextBoxColumn colid;
+        private System.Windows.Forms.DataGridViewTextBoxColumn colname;
+        private System.Windows.Forms.DataGridViewTextBoxColumn colamount;
         private System.Windows.Forms.Label label26;
         private System.Windows.Forms.TextBox txttotdeliveryamnt;
         private System.Windows.Forms.Button btndelok;

@@ -51,8 +51,8 @@ namespace PointofSale.PLL
             Home.shiftid = Home.tmpshiftid;
             lblcrdr.Visible = false;
             datepickercheck.Enabled = false;
-            datepickercheck.Value = Convert.ToDateTime(DateTime.Now.ToString("dd/MM/yyyy"));
-            datePickervch.Value = Convert.ToDateTime(DateTime.Now.ToString("dd/MM/yyyy"));
+            datepickercheck.Value = DateTime.Now.Date;
+            datePickervch.Value = DateTime.Now.Date;
             dt_trans.Rows.Clear();
             dt_trans.Columns.Clear();
             dt_trans.Columns.Add("Dr/Cr", typeof(string));
@@ -616,6 +616,7 @@ namespace PointofSale.PLL
                 if (i > 0)
                 {
                     MessageBox.Show("deleted Succussfully");
+                    Viewpayment.search = 0;
                     if (Home.formclose_flg != 0)
                     {
                         this.Close();

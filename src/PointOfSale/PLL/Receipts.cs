@@ -96,10 +96,9 @@ namespace PointofSale.PLL
             Home.dayid = Home.tmpdayid;
             Home.shiftid = Home.tmpshiftid;
             datepickercheck.Enabled = false;
-            // The date is formatted and then parsed back to drop the time of day. The parse reads
-            // the text in the current culture, so that culture must accept dd/MM/yyyy.
-            datepickercheck.Value = Convert.ToDateTime(DateTime.Now.ToString("dd/MM/yyyy"));
-            datePickervch.Value = Convert.ToDateTime(DateTime.Now.ToString("dd/MM/yyyy"));
+            // Today with no time of day.
+            datepickercheck.Value = DateTime.Now.Date;
+            datePickervch.Value = DateTime.Now.Date;
 
             // Fixed column order used by index throughout: 0 Dr/Cr, 1 Particulars, 2 account id, 3
             // Debit, 4 Credit. Amounts are stored as text formatted by cls.decimals.
