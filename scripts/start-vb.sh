@@ -5,5 +5,6 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 dotnet build src/App.vbproj >/dev/null
 bash scripts/services.sh mariadb estimados cups
+mkdir -p "$HOME/Desktop"  # Mono's file dialog opens in it
 cd src/bin/Debug/net48
 MONO_IOMAP=all exec mono App.exe

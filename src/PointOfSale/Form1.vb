@@ -8,34 +8,23 @@ Public Class Form1
         VariablesClases.CargarConfiguracion()
     End Sub
 
-    Private Sub mnuAbrirCajon_Click(sender As Object, e As EventArgs) Handles mnuAbrirCajon.Click
-        frmAbrirCajon.MdiParent = Me
-        frmAbrirCajon.Show()
-    End Sub
-
-    Private Sub mnuDownloadEstimados_Click(sender As Object, e As EventArgs) Handles mnuDownloadEstimados.Click
-        frmDownloadEstimados.MdiParent = Me
-        frmDownloadEstimados.Show()
-    End Sub
-
-    Private Sub mnuImportarClientes_Click(sender As Object, e As EventArgs) Handles mnuImportarClientes.Click
-        frmImportarClientes.MdiParent = Me
-        frmImportarClientes.Show()
-    End Sub
-
-    Private Sub mnuImportarProductos_Click(sender As Object, e As EventArgs) Handles mnuImportarProductos.Click
-        frmImportarProductos.MdiParent = Me
-        frmImportarProductos.Show()
-    End Sub
-
-    Private Sub mnuImportarProveedores_Click(sender As Object, e As EventArgs) Handles mnuImportarProveedores.Click
-        frmImportarProveedores.MdiParent = Me
-        frmImportarProveedores.Show()
-    End Sub
-
-    Private Sub mnuAbout_Click(sender As Object, e As EventArgs) Handles mnuAbout.Click
-        frmAbout.MdiParent = Me
-        frmAbout.Show()
+    ' Cada opción del menú muestra su pantalla (su instancia por defecto) dentro de esta ventana.
+    Private Sub mnuPantalla_Click(sender As Object, e As EventArgs) Handles mnuCompraManual.Click, mnuAjusteInventario.Click,
+            mnuAbrirCajon.Click, mnuDownloadEstimados.Click, mnuImportarClientes.Click, mnuImportarProductos.Click,
+            mnuImportarProveedores.Click, mnuAbout.Click
+        Dim frm As Form
+        Select Case True
+            Case sender Is mnuCompraManual : frm = frmCompraManual
+            Case sender Is mnuAjusteInventario : frm = frmAjusteInventario
+            Case sender Is mnuAbrirCajon : frm = frmAbrirCajon
+            Case sender Is mnuDownloadEstimados : frm = frmDownloadEstimados
+            Case sender Is mnuImportarClientes : frm = frmImportarClientes
+            Case sender Is mnuImportarProductos : frm = frmImportarProductos
+            Case sender Is mnuImportarProveedores : frm = frmImportarProveedores
+            Case Else : frm = frmAbout
+        End Select
+        frm.MdiParent = Me
+        frm.Show()
     End Sub
 
 End Class

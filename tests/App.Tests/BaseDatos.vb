@@ -34,6 +34,11 @@ Public Class BaseDatos
         Return dt.Rows
     End Function
 
+    ''' <summary>Ejecuta una orden sobre la base de pruebas.</summary>
+    Public Sub Ejecutar(sql As String)
+        Ejecutar(ConexionDB.CadenaConexion, sql)
+    End Sub
+
     Private Shared Sub Ejecutar(cadena As String, sql As String)
         Using cn As New MySqlConnection(cadena)
             cn.Open()

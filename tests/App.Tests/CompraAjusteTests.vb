@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports MySql.Data.MySqlClient
 Imports PointOfSale
 
 ''' <summary>
@@ -19,12 +18,12 @@ Public Class CompraAjusteTests
 
     Public Sub New(db As BaseDatos)
         Me.db = db
-        Ejecutar("TRUNCATE proveedores; TRUNCATE productos; TRUNCATE kardex; TRUNCATE compra; TRUNCATE compradetalle; TRUNCATE abonocompra; " &
-                 "TRUNCATE salida; TRUNCATE salidadetalle; TRUNCATE ajusteinventario; TRUNCATE ajusteinventariodetalle")
-        Ejecutar("INSERT INTO proveedores (Id, NombreComercial, MedioPago, Condicion, Plazo) VALUES " &
-                 "(1, 'Distribuidora Central', 'Transferencia', 'Crédito', '30'), (2, 'Mayoreo Contado', 'Efectivo', 'Contado', '0')")
-        Ejecutar("INSERT INTO productos (Codigo, Detalle, UnidadMedida, Costo, Utilidad1, Utilidad2, Utilidad3, Tarifa, Existencia) VALUES " &
-                 "('P001', 'Cafe molido 500 g', 'Unid', 1000, 30, 20, 10, 13, 10), ('P002', 'Arroz 1 kg', 'Unid', 500, 25, 15, 5, 0, 20)")
+        db.Ejecutar("TRUNCATE proveedores; TRUNCATE productos; TRUNCATE kardex; TRUNCATE compra; TRUNCATE compradetalle; TRUNCATE abonocompra; " &
+                    "TRUNCATE salida; TRUNCATE salidadetalle; TRUNCATE ajusteinventario; TRUNCATE ajusteinventariodetalle")
+        db.Ejecutar("INSERT INTO proveedores (Id, NombreComercial, MedioPago, Condicion, Plazo) VALUES " &
+                    "(1, 'Distribuidora Central', 'Transferencia', 'Crédito', '30'), (2, 'Mayoreo Contado', 'Efectivo', 'Contado', '0')")
+        db.Ejecutar("INSERT INTO productos (Codigo, Detalle, UnidadMedida, Costo, Utilidad1, Utilidad2, Utilidad3, Tarifa, Existencia) VALUES " &
+                    "('P001', 'Cafe molido 500 g', 'Unid', 1000, 30, 20, 10, 13, 10), ('P002', 'Arroz 1 kg', 'Unid', 500, 25, 15, 5, 0, 20)")
         VariablesClases.CargarConfiguracion()
         principal.Show()
     End Sub
@@ -80,8 +79,8 @@ Public Class CompraAjusteTests
     <Fact>
     Public Sub ConteoDesdeArchivo_GuardaAjusteLineasExistenciasYKardex()
         ' P001 entró 10 por compra y no tiene inventario inicial; P002 tiene un inventario inicial de 20.
-        Ejecutar("INSERT INTO kardex (Fecha, IdTransaccion, IdFactura, Doc, IdProducto, Cantidad, Nota) VALUES " &
-                 "(NOW(), 1, 1, 'Compra', 'P001', 10, 'Compra de merdaderia'), (NOW(), 3, 1, 'Ajuste', 'P002', 20, 'Inventario inicial')")
+        db.Ejecutar("INSERT INTO kardex (Fecha, IdTransaccion, IdFactura, Doc, IdProducto, Cantidad, Nota) VALUES " &
+                    "(NOW(), 1, 1, 'Compra', 'P001', 10, 'Compra de merdaderia'), (NOW(), 3, 1, 'Ajuste', 'P002', 20, 'Inventario inicial')")
         Dim archivo = Path.Combine(Path.GetTempPath(), "conteo_" & db.Nombre & ".txt")
         File.WriteAllText(archivo, "P001,12" & vbLf & "linea sin conteo" & vbLf & "P002,18" & vbLf)
         Try
@@ -163,13 +162,6 @@ Public Class CompraAjusteTests
         CType(lista.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
     End Sub
 
-    Private Sub Ejecutar(sql As String)
-        Using cn As New MySqlConnection(ConexionDB.CadenaConexion)
-            cn.Open()
-            Call New MySqlCommand(sql, cn).ExecuteNonQuery()
-        End Using
-    End Sub
-
     Private Function Consultar(sql As String) As Object
         Return db.Filas(sql)(0)(0)
     End Function
@@ -178,33 +170,4 @@ Public Class CompraAjusteTests
         modales.Dispose()
         principal.Close()
     End Sub
-
-    ''' <summary>
-    ''' Contesta las ventanas modales de Mono: de cada MessageBox anota el texto y lo cierra; al
-    ''' diálogo de abrir archivo le escribe Archivo y pulsa Open.
-    ''' </summary>
-    Private Class Ventanas
-        Implements IDisposable
-        Public ReadOnly Mensajes As New List(Of String)
-        Public Archivo As String
-        Private ReadOnly vistas As New HashSet(Of Form)
-        Private WithEvents reloj As New Timer With {.Interval = 50, .Enabled = True}
-
-        Private Sub reloj_Tick(sender As Object, e As EventArgs) Handles reloj.Tick
-            Dim abiertas = Application.OpenForms.Cast(Of Form).Where(Function(v) v.Visible).ToList()
-            For Each f In abiertas.Where(Function(v) v.GetType().Name = "MessageBoxForm" AndAlso vistas.Add(v)).ToList()
-                Mensajes.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.Close()
-            Next
-            If abiertas.Any(Function(v) v.GetType().Name = "MessageBoxForm") Then Exit Sub
-            For Each f In abiertas.Where(Function(v) v.GetType().Name = "DialogForm" AndAlso vistas.Add(v)).ToList()
-                f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Archivo
-                f.BeginInvoke(New MethodInvoker(AddressOf f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick))
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            reloj.Dispose()
-        End Sub
-    End Class
 End Class

@@ -1,7 +1,5 @@
 Imports System.Diagnostics
 Imports System.IO
-Imports System.Reflection
-Imports MySql.Data.MySqlClient
 Imports Newtonsoft.Json.Linq
 Imports PointOfSale
 Imports Xunit
@@ -19,11 +17,11 @@ Public Class EstimadosImportTests
     Private ReadOnly raiz As String = BuscarRaiz()
     Private ReadOnly datosServidor As String = Path.GetTempFileName()
     Private ReadOnly servidor As Process
-    Private ReadOnly ventanas As New Dialogos
+    Private ReadOnly ventanas As New Ventanas
 
     Public Sub New(db As BaseDatos)
         Me.db = db
-        Ejecutar("TRUNCATE estimado; TRUNCATE estimadodetalle; TRUNCATE clientes; TRUNCATE productos; TRUNCATE proveedores")
+        db.Ejecutar("TRUNCATE estimado; TRUNCATE estimadodetalle; TRUNCATE clientes; TRUNCATE productos; TRUNCATE proveedores")
         VariablesClases.CargarConfiguracion()
 
         File.Copy(Path.Combine(raiz, "stubs/EstimadosApi/estimados.json"), datosServidor, True)
@@ -36,10 +34,10 @@ Public Class EstimadosImportTests
 
     <Fact>
     Public Sub BajarDosEstimados_GuardaEstimadosConSusLineasYLosMarcaEnElServidor()
-        Ejecutar("INSERT INTO clientes (Id, NombreComercial, MedioPago, Condicion, Precio, Plazo) VALUES " &
-                 "(1, 'Pulperia La Esquina', 'Efectivo', 'Contado', 'Precio 1', '0'), (2, 'Abastecedor El Sol', 'Tarjeta', 'Crédito', 'Precio 2', '30')")
-        Ejecutar("INSERT INTO productos (Codigo, Detalle, Tarifa, Precio1, Precio2, Precio3) VALUES " &
-                 "('P001', 'Cafe molido 500 g', 13, 1000, 900, 800), ('P002', 'Arroz 1 kg', 0, 500, 450, 400)")
+        db.Ejecutar("INSERT INTO clientes (Id, NombreComercial, MedioPago, Condicion, Precio, Plazo) VALUES " &
+                    "(1, 'Pulperia La Esquina', 'Efectivo', 'Contado', 'Precio 1', '0'), (2, 'Abastecedor El Sol', 'Tarjeta', 'Crédito', 'Precio 2', '30')")
+        db.Ejecutar("INSERT INTO productos (Codigo, Detalle, Tarifa, Precio1, Precio2, Precio3) VALUES " &
+                    "('P001', 'Cafe molido 500 g', 13, 1000, 900, 800), ('P002', 'Arroz 1 kg', 0, 500, 450, 400)")
 
         Using frm As New frmDownloadEstimados
             frm.Show()
@@ -108,13 +106,6 @@ Public Class EstimadosImportTests
         Return CType(frm.Controls.Find(nombre, True)(0), Button)
     End Function
 
-    Private Sub Ejecutar(sql As String)
-        Using cn As New MySqlConnection(ConexionDB.CadenaConexion)
-            cn.Open()
-            Call New MySqlCommand(sql, cn).ExecuteNonQuery()
-        End Using
-    End Sub
-
     Private Function Consultar(sql As String) As String
         Return CStr(db.Filas(sql)(0)(0))
     End Function
@@ -133,36 +124,4 @@ Public Class EstimadosImportTests
         servidor.WaitForExit()
         File.Delete(datosServidor)
     End Sub
-
-    ''' <summary>
-    ''' Contesta las ventanas modales que abren las pantallas (Mono): al diálogo de abrir archivo le
-    ''' escribe Archivo y pulsa Open; de cada MessageBox anota el texto y lo cierra.
-    ''' </summary>
-    Private Class Dialogos
-        Implements IDisposable
-        Public ReadOnly Mensajes As New List(Of String)
-        Public Archivo As String
-        Private ReadOnly vistas As New HashSet(Of Form)
-        Private WithEvents reloj As New Timer With {.Interval = 50, .Enabled = True}
-
-        Private Sub reloj_Tick(sender As Object, e As EventArgs) Handles reloj.Tick
-            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If Not f.Visible OrElse Not vistas.Add(f) Then Continue For
-                Select Case f.GetType().Name
-                    Case "MessageBoxForm"
-                        Mensajes.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                        f.Close()
-                    Case "DialogForm"
-                        For Each combo In f.Controls.OfType(Of ComboBox).Where(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                            combo.Text = Archivo
-                        Next
-                        f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
-                End Select
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            reloj.Dispose()
-        End Sub
-    End Class
 End Class

@@ -1,0 +1,30 @@
+Imports System.Reflection
+
+''' <summary>
+''' Contesta las ventanas modales que abren las pantallas (Mono): de cada MessageBox anota el texto
+''' y lo cierra; al diálogo de abrir archivo le escribe Archivo y pulsa Open.
+''' </summary>
+Public Class Ventanas
+    Implements IDisposable
+    Public ReadOnly Mensajes As New List(Of String)
+    Public Archivo As String
+    Private ReadOnly vistas As New HashSet(Of Form)
+    Private WithEvents reloj As New Timer With {.Interval = 50, .Enabled = True}
+
+    Private Sub reloj_Tick(sender As Object, e As EventArgs) Handles reloj.Tick
+        Dim abiertas = Application.OpenForms.Cast(Of Form).Where(Function(v) v.Visible).ToList()
+        For Each f In abiertas.Where(Function(v) v.GetType().Name = "MessageBoxForm" AndAlso vistas.Add(v)).ToList()
+            Mensajes.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+            f.Close()
+        Next
+        If abiertas.Any(Function(v) v.GetType().Name = "MessageBoxForm") Then Exit Sub
+        For Each f In abiertas.Where(Function(v) v.GetType().Name = "DialogForm" AndAlso vistas.Add(v)).ToList()
+            f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Archivo
+            f.BeginInvoke(New MethodInvoker(AddressOf f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick))
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        reloj.Dispose()
+    End Sub
+End Class
