@@ -7,4 +7,4 @@ dotnet build -c Release stubs/SqlServer/SqlServer.csproj >/dev/null
 dotnet build src/PointOfSale/PointOfSale.csproj >/dev/null
 bash scripts/services.sh sqlserver cups
 cd src/PointOfSale/bin/Debug/net48
-MONO_IOMAP=all exec mono PointOfSale.exe
+LANG=en_GB.UTF-8 MONO_IOMAP=all exec mono PointOfSale.exe

@@ -21,6 +21,9 @@ namespace PointOfSale.Tests
 
         public SqlServerFixture()
         {
+            // An exception in a form's handler would open Mono's modal exception dialog and hang the
+            // run: let it fail the test instead.
+            System.Windows.Forms.Application.ThreadException += (s, e) => { throw new InvalidOperationException("unhandled in the program: " + e.Exception.Message, e.Exception); };
             string root = Repo();
             var listener = new TcpListener(IPAddress.Loopback, 0);
             listener.Start();

@@ -27,6 +27,8 @@ namespace PointOfSale.Tests
         public ReportTests(SqlServerFixture fixture)
         {
             Login.dbcon = Login.getDb("Dbaccounting");
+            answering.ForEach(t => t.Dispose());
+            answering.Clear();
             // Logs in (again once a test has ended the shift), as the cashier does.
             if (Home.shiftid == 0 || db.excScalar("select status from DAYSHIFT where shiftid=@p0", Home.shiftid) != "O")
             {
@@ -45,6 +47,8 @@ namespace PointOfSale.Tests
                     Ui.Click(f, "btnsave_Click");
                 });
                 Ui.OnDialog<Home>(Close);
+                Home.dttrans = new DataTable();
+                Home.dtbatch = new DataTable();
                 Ui.Click(login, "btnlogin_Click");
                 login.Dispose();
             }
@@ -136,6 +140,9 @@ namespace PointOfSale.Tests
             return decimal.Parse(report.ExtendedProperties["total"].ToString());
         }
 
+        /// <summary>Answers still waiting for a message box; a test's own end with it.</summary>
+        static readonly List<Timer> answering = new List<Timer>();
+
         /// <summary>
         /// Answers the message boxes the code under test shows, in order: each gets the next
         /// result (OK, Yes or No). Call before the action that shows them.
@@ -145,6 +152,7 @@ namespace PointOfSale.Tests
             var handled = new HashSet<Form>();
             int next = 0;
             var timer = new Timer { Interval = 50 };
+            answering.Add(timer);
             timer.Tick += (s, e) =>
             {
                 foreach (Form f in Application.OpenForms.Cast<Form>().ToList())

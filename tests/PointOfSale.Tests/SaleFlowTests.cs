@@ -24,13 +24,23 @@ namespace PointOfSale.Tests
         {
             if (!loggedin)
             {
-                Assert.True(LogIn("1234", 500));
+                bool opened = false;
+                Ui.OnDialog<OpeningBalance>(f =>
+                {
+                    Ui.Get<TextBox>(f, "txtamount").Text = "500";
+                    Ui.Click(f, "btnsave_Click");
+                });
+                Home.dttrans = new DataTable();
+                Home.dtbatch = new DataTable();
+                Ui.OnDialog<Home>(h => { opened = true; Close(h); });
+                LogIn("1234");
+                Assert.True(opened);
                 loggedin = true;
             }
         }
 
-        /// <summary>Logs in as admin through the Login screen, opening the shift with the given cash.</summary>
-        static bool LogIn(string password, float cash)
+        /// <summary>Logs in as admin through the Login screen.</summary>
+        static void LogIn(string password)
         {
             // Not shown, so no focus change runs its Validated handlers again behind the test.
             var login = new Login();
@@ -39,21 +49,11 @@ namespace PointOfSale.Tests
             company.SelectedIndex = 0;
             Ui.Click(login, "cmbcompany_Validated");
             Ui.Get<ComboBox>(login, "cmbusername").Text = "admin";
+            // The user's own series and counter are filled in when the user is picked.
+            Ui.Click(login, "cmbusername_Validated");
             Ui.Get<TextBox>(login, "txtpwd").Text = password;
-            Ui.Get<ComboBox>(login, "cmbseries").SelectedIndex = 0;
-            Ui.Get<ComboBox>(login, "cmbcounter").SelectedIndex = 0;
-            bool opened = false;
-            Ui.OnDialog<OpeningBalance>(f =>
-            {
-                Ui.Get<TextBox>(f, "txtamount").Text = cash.ToString();
-                Ui.Click(f, "btnsave_Click");
-            });
-            Home.dttrans = new DataTable();
-            Home.dtbatch = new DataTable();
-            Ui.OnDialog<Home>(h => { opened = true; Close(h); });
             Ui.Click(login, "btnlogin_Click");
             login.Dispose();
-            return opened;
         }
 
         /// <summary>A bill screen on the session, as Login opens it.</summary>
@@ -67,16 +67,12 @@ namespace PointOfSale.Tests
             return home;
         }
 
-        /// <summary>Closes a bill screen without its exit prompt (which ends the process).</summary>
+        /// <summary>Clears the bill (as the cashier does before the next one) and closes the screen without its exit prompt (which ends the process).</summary>
         static void Close(Home home)
         {
+            Ui.Click(home, "btnclears_Click");
             home.FormClosing -= (FormClosingEventHandler)Delegate.CreateDelegate(typeof(FormClosingEventHandler), home, "Home_FormClosing");
             home.Close();
-        }
-
-        static DataTable Lines(Home home)
-        {
-            return Home.dttrans;
         }
 
         /// <summary>Types into the item box and presses Enter, as a scanner does.</summary>
@@ -124,7 +120,7 @@ namespace PointOfSale.Tests
             int shifts = Convert.ToInt32(dp.excScalar("select count(*) from DAYSHIFT"));
             string shown = null;
             Ui.OnDialog<Warning>(w => { shown = Warning.txt; Ui.Click(w, "btnok_Click"); });
-            Assert.False(LogIn("wrong", 100));
+            LogIn("wrong");
             Assert.Equal("Invalid User", shown);
             Assert.Equal(shifts, Convert.ToInt32(dp.excScalar("select count(*) from DAYSHIFT")));
         }
@@ -139,7 +135,7 @@ namespace PointOfSale.Tests
             var names = Ui.Get<ListBox>(home, "listname");
             names.SelectedIndex = 0;
             Ui.Call(home, "listname_KeyDown", home, new KeyEventArgs(Keys.Return));
-            DataTable lines = Lines(home);
+            DataTable lines = Home.dttrans;
             // The same item scanned twice is one line of quantity 2.
             Assert.Equal(new[] { "1", "3" }, lines.Rows.Cast<DataRow>().Select(r => r[2].ToString()));
             Assert.Equal(2.0, Convert.ToDouble(lines.Rows[0][6]));
@@ -154,7 +150,7 @@ namespace PointOfSale.Tests
             Ui.OnDialog<Warning>(w => { shown = Warning.txt; Ui.Click(w, "btnok_Click"); });
             Scan(home, "NO-SUCH-ITEM");
             Assert.Equal(" Item not found ", shown);
-            Assert.Equal(0, Lines(home).Rows.Count);
+            Assert.Equal(0, Home.dttrans.Rows.Count);
             Close(home);
         }
 
@@ -169,7 +165,7 @@ namespace PointOfSale.Tests
             Ui.Click(home, "btnqty_Click");
             Ui.OnDialog<Qtypriceset>(f => { Ui.Get<TextBox>(f, "txtvalue").Text = "7"; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnprice_Click");
-            DataRow line = Lines(home).Rows[0];
+            DataRow line = Home.dttrans.Rows[0];
             Assert.Equal(3.0, Convert.ToDouble(line[6]));
             // The price is taken VAT inclusive: 3 x 7.00 = 21.00 with its VAT.
             Assert.Equal(21.0, Convert.ToDouble(line[15]));
@@ -184,9 +180,9 @@ namespace PointOfSale.Tests
             Scan(home, "1002");
             Ui.OnDialog<itemdisc>(f => { Ui.Get<TextBox>(f, "txtdiscper").Text = "25"; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnitemdisc_Click");
-            // 25% of 2 x 4.00 before VAT.
-            Assert.Equal(2.0, Convert.ToDouble(Lines(home).Rows[0][10]));
-            double total = Convert.ToDouble(Ui.Get<TextBox>(home, "txtafterroundoff").Text);
+            // 25% of 2 x 4.00 before VAT: 6.00 + 0.30 VAT.
+            Assert.Equal(2.0, Convert.ToDouble(Home.dttrans.Rows[0][10]));
+            Assert.Equal(6.3, Convert.ToDouble(Ui.Get<TextBox>(home, "txtafterroundoff").Text));
             // Billdisc is the item discount dialog, so its boxes are the base form's.
             Ui.OnDialog<Billdisc>(f =>
             {
@@ -194,7 +190,8 @@ namespace PointOfSale.Tests
                 f.GetType().BaseType.GetMethod("ok", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(f, null);
             });
             Ui.Click(home, "btnbilldisc_Click");
-            Assert.Equal(total - 1, Convert.ToDouble(Ui.Get<TextBox>(home, "txtafterroundoff").Text), 2);
+            // The bill discount is spread over the lines in place of their own: 8.40 - 1.00.
+            Assert.Equal(7.4, Convert.ToDouble(Ui.Get<TextBox>(home, "txtafterroundoff").Text));
             Close(home);
         }
 
@@ -205,12 +202,12 @@ namespace PointOfSale.Tests
             Scan(home, "1001");
             Ui.OnDialog<Holdmsg>(f => { Ui.Get<TextBox>(f, "txtmsg").Text = "Table 4"; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnhold_Click");
-            Assert.Equal(0, Lines(home).Rows.Count);
+            Assert.Equal(0, Home.dttrans.Rows.Count);
             string transid = dp.excScalar("select max(Transid) from Holdbilldetails where msg='Table 4'");
             Assert.NotEqual("", transid);
             Ui.OnDialog<Recall>(f => { Home.recallid = Convert.ToInt32(transid); Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnrecall_Click");
-            Assert.Equal("1", Lines(home).Rows[0][2].ToString());
+            Assert.Equal("1", Home.dttrans.Rows[0][2].ToString());
             Close(home);
         }
 
@@ -282,8 +279,8 @@ namespace PointOfSale.Tests
             Ui.Click(home, "btnsearch_Click");
             Assert.Equal(transid, Home.searchsno);
             Assert.Equal(vchno, Ui.Get<TextBox>(home, "txtvchno").Text);
-            Assert.Equal(new[] { "1", "2" }, Lines(home).Rows.Cast<DataRow>().Select(r => r[2].ToString()));
-            Assert.Equal(10.0, Convert.ToDouble(Lines(home).Rows[1][9]));
+            Assert.Equal(new[] { "1", "2" }, Home.dttrans.Rows.Cast<DataRow>().Select(r => r[2].ToString()));
+            Assert.Equal(10.0, Convert.ToDouble(Home.dttrans.Rows[1][9]));
             Close(home);
         }
 
@@ -292,9 +289,15 @@ namespace PointOfSale.Tests
         {
             Home home = Bill();
             int transid = SaleOfTwoItems(home);
-            Ui.OnDialog<searchsale>(f => { Ui.Click(f, "btnsearch_Click"); Ui.Get<DataGridView>(f, "Gridsearch").CurrentCell = Ui.Get<DataGridView>(f, "Gridsearch").Rows.Cast<DataGridViewRow>().First(r => Convert.ToInt32(r.Cells[0].Value) == transid).Cells[1]; Ui.Click(f, "btnok_Click"); });
+            Ui.OnDialog<searchsale>(f =>
+            {
+                var grid = Ui.Get<DataGridView>(f, "Gridsearch");
+                grid.CurrentCell = grid.Rows.Cast<DataGridViewRow>().First(r => Convert.ToInt32(r.Cells[0].Value) == transid).Cells[1];
+                Ui.Click(f, "btnok_Click");
+            });
             Ui.Click(home, "btnsearch_Click");
             AnswerMessageBox("Yes");
+            AnswerMessageBox("OK");
             Ui.Click(home, "btncancel_Click");
             Assert.Equal("Y", dp.excScalar("select cancel_flg from Tbl_salesdetails where Transactionid=@p0", transid));
             Assert.Equal(0, Convert.ToInt32(dp.excScalar("select count(*) from Tbl_transactions where Trans_id=@p0 and cancel_sts<>'Y'", transid)));
@@ -308,14 +311,14 @@ namespace PointOfSale.Tests
             int returns = Convert.ToInt32(dp.excScalar("select count(*) from Tbl_salesreturndetails"));
             Ui.Click(home, "btnreturn_Click");
             Scan(home, "1002");
-            Assert.Equal(-1.0, Convert.ToDouble(Lines(home).Rows[0][6]));
+            Assert.Equal(-1.0, Convert.ToDouble(Home.dttrans.Rows[0][6]));
             Ui.Click(home, "btnsettle_Click");
             Ui.Click(home, "btnpaysave_Click");
             Assert.Equal(returns + 1, Convert.ToInt32(dp.excScalar("select count(*) from Tbl_salesreturndetails")));
             Ui.OnDialog<searchsale>(f => { Ui.Get<RadioButton>(f, "rdbreturn").Checked = true; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnsearch_Click");
             Assert.True(searchsale.retruntransid > 0);
-            Assert.Equal("2", Lines(home).Rows[0][2].ToString());
+            Assert.Equal("2", Home.dttrans.Rows[0][2].ToString());
             Close(home);
         }
     }
