@@ -46,6 +46,8 @@ namespace PointOfSale.Tests
                     Ui.Get<TextBox>(f, "txtamount").Text = "500";
                     Ui.Click(f, "btnsave_Click");
                 });
+                // A bill screen another test left open would take the answer meant for this one.
+                Application.OpenForms.OfType<Home>().ToList().ForEach(Close);
                 Ui.OnDialog<Home>(Close);
                 Home.dttrans = new DataTable();
                 Home.dtbatch = new DataTable();
