@@ -699,12 +699,12 @@ CREATE TABLE Tbl_paymentdetails (
     vchno nvarchar(50) NOT NULL DEFAULT '',
     transactionid int NOT NULL,
     narration nvarchar(500) NOT NULL DEFAULT '',
-    counter int NOT NULL DEFAULT 0,
+    Location int NOT NULL DEFAULT 0,
     userid int NOT NULL DEFAULT 0,
     refno nvarchar(100) NOT NULL DEFAULT '',
     dayid int NOT NULL DEFAULT 0,
     shiftid int NOT NULL DEFAULT 0,
-    Location int NOT NULL DEFAULT 0,
+    counter int NOT NULL DEFAULT 0,
     vch_series int NOT NULL DEFAULT 1,
     invno nvarchar(50) NOT NULL DEFAULT ''
 )
@@ -733,12 +733,12 @@ CREATE TABLE Tbl_receiptdetails (
     Creditamnt float NOT NULL DEFAULT 0,
     vchno nvarchar(50) NOT NULL DEFAULT '',
     transactionid int NOT NULL,
-    counter int NOT NULL DEFAULT 0,
+    Location int NOT NULL DEFAULT 0,
     userid int NOT NULL DEFAULT 0,
     refno nvarchar(100) NOT NULL DEFAULT '',
     dayid int NOT NULL DEFAULT 0,
     shiftid int NOT NULL DEFAULT 0,
-    Location int NOT NULL DEFAULT 0,
+    counter int NOT NULL DEFAULT 0,
     vch_series int NOT NULL DEFAULT 1,
     invno nvarchar(50) NOT NULL DEFAULT ''
 )

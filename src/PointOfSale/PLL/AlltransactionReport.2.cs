@@ -257,7 +257,7 @@ namespace PointofSale.PLL
                 else
                 {
                     qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_receiptdetails as p on t.Trans_id =p.transactionid " +
-                        " where t.ac_id ='6' and t.dr_cr ='D' and t.fyid ='" + Home.company_id + "' and t.vch_type='Receipt' and t.cancel_sts='' and p.dayid='" + dayid + "' and p.counter='" + Home.counter + "' and p.dayid <>'0' and p.Location='" + Home.location + "'";
+                        " where t.ac_id ='6' and t.dr_cr ='D' and t.fyid ='" + Home.company_id + "' and t.vch_type='Receipt' and t.cancel_sts='' and p.dayid='" + dayid + "' and p.counter='" + Home.location + "' and p.dayid <>'0' and p.Location='" + Home.counter + "'";
                 }
             }
             else
@@ -272,7 +272,7 @@ namespace PointofSale.PLL
                 {
                     qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_receiptdetails as p on t.Trans_id =p.transactionid " +
                         " where t.ac_id ='6' and t.dr_cr ='D' and t.fyid ='" + Home.company_id + "' and t.vch_type='Receipt' and t.cancel_sts='' " +
-                        "and (t.date between '" + fromdate + "' and '" + todate + "') and p.counter='" + Home.counter + "' and p.dayid <>'0' and p.Location='" + Home.location + "'";
+                        "and (t.date between '" + fromdate + "' and '" + todate + "') and p.counter='" + Home.location + "' and p.dayid <>'0' and p.Location='" + Home.counter + "'";
                 }
             }
             cashreceipt = Convert.ToDecimal(dl.excScalar(qry));
@@ -286,7 +286,7 @@ namespace PointofSale.PLL
                 else
                 {
                     qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_receiptdetails as p on t.Trans_id =p.transactionid " +
-                        " where t.ac_id <>'6' and t.dr_cr ='D' and t.fyid ='" + Home.company_id + "' and t.vch_type='Receipt' and t.cancel_sts='' and p.dayid='" + dayid + "' and p.counter='" + Home.counter + "' and p.dayid <>'0'  and p.Location='" + Home.location + "'";
+                        " where t.ac_id <>'6' and t.dr_cr ='D' and t.fyid ='" + Home.company_id + "' and t.vch_type='Receipt' and t.cancel_sts='' and p.dayid='" + dayid + "' and p.counter='" + Home.location + "' and p.dayid <>'0'  and p.Location='" + Home.counter + "'";
                 }
             }
             else
@@ -301,7 +301,7 @@ namespace PointofSale.PLL
                 {
                     qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_receiptdetails as p on t.Trans_id =p.transactionid " +
                        " where t.ac_id <>'6' and t.dr_cr ='D' and t.fyid ='" + Home.company_id + "' and t.vch_type='Receipt' and t.cancel_sts='' " +
-                       "and (t.date between '" + fromdate + "' and '" + todate + "') and p.dayid <>'0' and p.Location='" + Home.location + "' and p.counter='" + Home.counter + "'";
+                       "and (t.date between '" + fromdate + "' and '" + todate + "') and p.dayid <>'0' and p.Location='" + Home.counter + "' and p.counter='" + Home.location + "'";
                 }
             }
             progressBar1.Value = 6;
@@ -317,7 +317,7 @@ namespace PointofSale.PLL
                 else
                 {
                     qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_paymentdetails as p on t.Trans_id =p.transactionid " +
-                        " where t.ac_id ='6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' and p.dayid='" + dayid + "' and p.counter='" + Home.counter + "' and p.Location ='" + Home.location + "' and p.dayid <>'0'";
+                        " where t.ac_id ='6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' and p.dayid='" + dayid + "' and p.counter='" + Home.location + "' and p.Location ='" + Home.counter + "' and p.dayid <>'0'";
                 }
             }
             else
@@ -332,7 +332,7 @@ namespace PointofSale.PLL
                 {
                     qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_paymentdetails as p on t.Trans_id =p.transactionid " +
                        " where t.ac_id ='6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' " +
-                       "and (t.date between '" + fromdate + "' and '" + todate + "') and p.counter='" + Home.counter + "' and  p.Location ='" + Home.location + "'  and p.dayid <>'0'";
+                       "and (t.date between '" + fromdate + "' and '" + todate + "') and p.counter='" + Home.location + "' and  p.Location ='" + Home.counter + "'  and p.dayid <>'0'";
                 }
             }
             cashpayment = Convert.ToDecimal(dl.excScalar(qry));
@@ -346,7 +346,7 @@ namespace PointofSale.PLL
                 else
                 {
                     qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_paymentdetails as p on t.Trans_id =p.transactionid " +
-                       " where t.ac_id <>'6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' and p.dayid='" + dayid + "' and p.counter='" + Home.counter + "' and p.location='" + Home.location + "' and p.dayid <>'0'";
+                       " where t.ac_id <>'6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' and p.dayid='" + dayid + "' and p.counter='" + Home.location + "' and p.location='" + Home.counter + "' and p.dayid <>'0'";
                 }
             }
             else
@@ -361,7 +361,7 @@ namespace PointofSale.PLL
                 {
                     qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_paymentdetails as p on t.Trans_id =p.transactionid " +
                        " where t.ac_id <>'6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' " +
-                       "and (t.date between '" + fromdate + "' and '" + todate + "') and p.counter='" + Home.counter + "' and p.location='" + Home.location + "' and p.dayid <>'0'";
+                       "and (t.date between '" + fromdate + "' and '" + todate + "') and p.counter='" + Home.location + "' and p.location='" + Home.counter + "' and p.dayid <>'0'";
                 }
             }
             chequepayment = Convert.ToDecimal(dl.excScalar(qry));
@@ -382,20 +382,20 @@ namespace PointofSale.PLL
             opening += Convert.ToDecimal(dl.excScalar(qry));
             if (Home.tmplocation == 1)
             {
-                qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_receiptdetails as p on t.Trans_id =p.transactionid where ac_id ='6' and dr_cr ='D' and fyid ='" + Home.company_id + "' and vch_type='Receipt' and cancel_sts='' and date <'" + fromdate + "' and p.counter='" + Home.counter + "' and p.dayid <>'0' ";
+                qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_receiptdetails as p on t.Trans_id =p.transactionid where ac_id ='6' and dr_cr ='D' and fyid ='" + Home.company_id + "' and vch_type='Receipt' and cancel_sts='' and date <'" + fromdate + "' and p.counter='" + Home.location + "' and p.dayid <>'0' ";
             }
             else
             {
-                qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_receiptdetails as p on t.Trans_id =p.transactionid where ac_id ='6' and dr_cr ='D' and fyid ='" + Home.company_id + "' and vch_type='Receipt' and cancel_sts='' and date <'" + fromdate + "' and p.counter='" + Home.counter + "' and p.location='" + Home.location + "'  and p.dayid <>'0' ";
+                qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_receiptdetails as p on t.Trans_id =p.transactionid where ac_id ='6' and dr_cr ='D' and fyid ='" + Home.company_id + "' and vch_type='Receipt' and cancel_sts='' and date <'" + fromdate + "' and p.counter='" + Home.location + "' and p.location='" + Home.counter + "'  and p.dayid <>'0' ";
             }
             opening += Convert.ToDecimal(dl.excScalar(qry));
             if (Home.tmplocation == 1)
             {
-                qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_paymentdetails as p on t.Trans_id =p.transactionid where t.ac_id ='6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' and t.date < '" + fromdate + "' and p.Location='" + Home.location + "' and p.dayid <>'0'";
+                qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_paymentdetails as p on t.Trans_id =p.transactionid where t.ac_id ='6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' and t.date < '" + fromdate + "' and p.Location='" + Home.counter + "' and p.dayid <>'0'";
             }
             else
             {
-                qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_paymentdetails as p on t.Trans_id =p.transactionid where t.ac_id ='6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' and t.date < '" + fromdate + "' and p.Location='" + Home.location + "' and p.counter ='" + Home.counter + "' and   p.dayid <>'0'";
+                qry = "select ISNULL(sum(cast(amount_rs as float)),0) from Tbl_transactions as t join Tbl_paymentdetails as p on t.Trans_id =p.transactionid where t.ac_id ='6' and t.dr_cr ='C' and t.fyid ='" + Home.company_id + "' and t.vch_type='Payment' and t.cancel_sts='' and t.date < '" + fromdate + "' and p.Location='" + Home.counter + "' and p.counter ='" + Home.location + "' and   p.dayid <>'0'";
             }
             opening -= Convert.ToDecimal(dl.excScalar(qry));
             if (Home.tmplocation == 1)
