@@ -141,11 +141,7 @@ namespace PointOfSale.Tests
         public void HomePrintsTheBillThroughItsPrintDocument()
         {
             Bill(3);
-            // Home_Load builds the columns of these shared tables, as once per run of the program.
-            Home.dttrans = new DataTable();
-            Home.dtbatch = new DataTable();
-            var home = new Home();
-            Ui.Call(home, "Home_Load", home, EventArgs.Empty);
+            Home home = Pos.Bill();
             // What printsbills sets up for each copy before pd.Print().
             Set(home, "printFontotheritem", new Font("Times New Roman", 9, FontStyle.Bold));
             Set(home, "printFonthead", new Font("Times New Roman", 12, FontStyle.Bold));
@@ -160,6 +156,7 @@ namespace PointOfSale.Tests
             pd.PrinterSettings.PrinterName = Printer();
             pd.PrintPage += (PrintPageEventHandler)Delegate.CreateDelegate(typeof(PrintPageEventHandler), home, "pd_PrintPagespay");
             pd.Print();
+            Pos.Close(home);
             Assert.NotEmpty(recorder.Pages);
             Assert.True(PageRecorder.Inked(recorder.Pages[0]));
         }

@@ -1,11 +1,8 @@
 using System;
-using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
-using PointofSale;
 using PointofSale.BLL;
 using PointofSale.DAL;
 using PointofSale.PLL;
@@ -26,69 +23,7 @@ namespace PointOfSale.Tests
 
         public ReportTests(SqlServerFixture fixture)
         {
-            Login.dbcon = Login.getDb("Dbaccounting");
-            answering.ForEach(t => t.Dispose());
-            answering.Clear();
-            // Logs in (again once a test has ended the shift), as the cashier does.
-            if (Home.shiftid == 0 || db.excScalar("select status from DAYSHIFT where shiftid=@p0", Home.shiftid) != "O")
-            {
-                var login = new Login();
-                login.Show();
-                Ui.Click(login, "Login_Load");
-                Ui.Get<ComboBox>(login, "cmbcompany").SelectedIndex = 0;
-                Ui.Click(login, "cmbcompany_Validated");
-                Ui.Get<ComboBox>(login, "cmbusername").Text = "admin";
-                Ui.Get<TextBox>(login, "txtpwd").Text = "1234";
-                Ui.Get<ComboBox>(login, "cmbseries").SelectedIndex = 0;
-                Ui.Get<ComboBox>(login, "cmbcounter").SelectedIndex = 0;
-                Ui.OnDialog<OpeningBalance>(f =>
-                {
-                    Ui.Get<TextBox>(f, "txtamount").Text = "500";
-                    Ui.Click(f, "btnsave_Click");
-                });
-                // A bill screen another test left open would take the answer meant for this one.
-                Application.OpenForms.OfType<Home>().ToList().ForEach(Close);
-                Ui.OnDialog<Home>(Close);
-                Home.dttrans = new DataTable();
-                Home.dtbatch = new DataTable();
-                Ui.Click(login, "btnlogin_Click");
-                login.Dispose();
-            }
-        }
-
-        /// <summary>Closes a bill screen without its exit prompt (which ends the process).</summary>
-        static void Close(Home home)
-        {
-            home.FormClosing -= (FormClosingEventHandler)Delegate.CreateDelegate(typeof(FormClosingEventHandler), home, "Home_FormClosing");
-            home.Close();
-        }
-
-        /// <summary>
-        /// A bill screen on the session. Home builds its static line tables in its Load, as the
-        /// program opens it once a process, so each new screen here starts them anew.
-        /// </summary>
-        static Home NewHome()
-        {
-            Home.dttrans = new DataTable();
-            Home.dtbatch = new DataTable();
-            var home = new Home();
-            home.Show();
-            return home;
-        }
-
-        static void Scan(Home home, string code)
-        {
-            Ui.Get<TextBox>(home, "txtitemsearch").Text = code;
-            Ui.Call(home, "txtitemsearch_KeyDown", home, new KeyEventArgs(Keys.Return));
-        }
-
-        /// <summary>Settles the bill in full with the pay mode and saves it.</summary>
-        static void Settle(Home home, int paymode)
-        {
-            Ui.Click(home, "btnsettle_Click");
-            Ui.Call(home, "paymodeclick", Ui.Get<Panel>(home, "panelpaymode1").Controls["btnpaymode" + paymode], EventArgs.Empty);
-            Ui.Get<TextBox>(home, "txtpayamnt").Text = Ui.Get<TextBox>(home, "txtpaygrandtot").Text;
-            Ui.Click(home, "btnpaysave_Click");
+            Pos.Session();
         }
 
         /// <summary>
@@ -98,9 +33,9 @@ namespace PointOfSale.Tests
         static string Trade()
         {
             string customer = "Credit " + Guid.NewGuid().ToString("N").Substring(0, 6);
-            Home home = NewHome();
-            Scan(home, "1001");
-            Settle(home, 1);
+            Home home = Pos.Bill();
+            Pos.Scan(home, "1001");
+            Pos.Pay(home, 1);
             Ui.OnDialog<Customercreation>(f =>
             {
                 Ui.Get<TextBox>(f, "txtname").Text = customer;
@@ -110,13 +45,12 @@ namespace PointOfSale.Tests
             Ui.Get<TextBox>(home, "txtcustsearch").Text = customer;
             Ui.Get<ListBox>(home, "listitem").SelectedIndex = 0;
             Ui.Call(home, "listitem_KeyDown", home, new KeyEventArgs(Keys.Return));
-            Scan(home, "1002");
-            Settle(home, 2);
+            Pos.Scan(home, "1002");
+            Pos.Pay(home, 2);
             Ui.Click(home, "btnreturn_Click");
-            Scan(home, "1003");
-            Ui.Click(home, "btnsettle_Click");
-            Ui.Click(home, "btnpaysave_Click");
-            Close(home);
+            Pos.Scan(home, "1003");
+            Pos.Pay(home);
+            Pos.Close(home);
             return customer;
         }
 
@@ -140,52 +74,6 @@ namespace PointOfSale.Tests
         static decimal Total(DataTable report)
         {
             return decimal.Parse(report.ExtendedProperties["total"].ToString());
-        }
-
-        /// <summary>Answers still waiting for a message box; a test's own end with it.</summary>
-        static readonly List<Timer> answering = new List<Timer>();
-
-        /// <summary>
-        /// Answers the message boxes the code under test shows, in order: each gets the next
-        /// result (OK, Yes or No). Call before the action that shows them.
-        /// </summary>
-        static void Answer(params DialogResult[] answers)
-        {
-            var handled = new HashSet<Form>();
-            int next = 0;
-            var timer = new Timer { Interval = 50 };
-            answering.Add(timer);
-            timer.Tick += (s, e) =>
-            {
-                foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
-                {
-                    if (f.Visible && f.Modal && f.GetType().Name.Contains("MessageBox") && handled.Add(f))
-                    {
-                        f.DialogResult = answers[next++];
-                        if (next == answers.Length)
-                        {
-                            timer.Stop();
-                            timer.Dispose();
-                        }
-                        return;
-                    }
-                }
-            };
-            timer.Start();
-        }
-
-        static void Click(object form, Type type, string handler)
-        {
-            try
-            {
-                type.GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).Invoke(form, new object[] { form, EventArgs.Empty });
-            }
-            catch (TargetInvocationException e) { throw e.InnerException; }
-        }
-
-        static T Get<T>(object form, Type type, string name)
-        {
-            return (T)type.GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(form);
         }
 
         static int Customer()
@@ -212,25 +100,18 @@ namespace PointOfSale.Tests
             Ui.Click(form, "btnadd_Click");
             // The cash line is prefilled with the credit total.
             Ui.Click(form, "btnadd_Click");
-            Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
+            Ui.Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
             Ui.Click(form, "btnsave_Click");
             string vch = db.excScalar("select max(vchno) from Tbl_receiptdetails where Credit_acnt=@p0 and dayid=@p1", customer, Home.dayid);
             int transid = Convert.ToInt32(db.excScalar("select transactionid from Tbl_receiptdetails where vchno=@p0", vch));
             Assert.Equal("150", db.excScalar("select Debitamnt from Tbl_receiptdetails where transactionid=@p0", transid));
 
-            Ui.OnDialog<ViewReceipt>(v =>
-            {
-                var grid = Get<DataGridView>(v, typeof(Viewvoucher), "Gridvoucher");
-                DataGridViewRow row = grid.Rows.Cast<DataGridViewRow>().First(r => Convert.ToInt32(r.Cells[0].Value) == transid);
-                grid.CurrentCell = row.Cells[1];
-                Click(v, typeof(Viewvoucher), "btnok_Click");
-            });
-            Ui.Click(form, "Btnsearch_Click");
+            Ui.Pick<ViewReceipt>(form, "Btnsearch_Click", "Gridvoucher", transid);
             Assert.Equal(transid.ToString(), Ui.Get<Label>(form, "lbltransid").Text);
             Assert.Equal(vch, Ui.Get<TextBox>(form, "txtvchno").Text);
             Assert.Equal(2, Ui.Get<DataGridView>(form, "gridtrans").Rows.Count);
 
-            Answer(DialogResult.Yes, DialogResult.OK);
+            Ui.Answer(DialogResult.Yes, DialogResult.OK);
             Ui.Click(form, "Btndelete_Click");
             Assert.Equal("0", db.excScalar("select count(*) from Tbl_receiptdetails where transactionid=@p0", transid));
             Assert.Equal("0", db.excScalar("select count(*) from Tbl_transactions where Trans_id=@p0", transid));
@@ -251,23 +132,16 @@ namespace PointOfSale.Tests
             Ui.Click(form, "btnadd_Click");
             // The cash credit line comes preselected with the balance.
             Ui.Click(form, "btnadd_Click");
-            Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
+            Ui.Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
             Ui.Click(form, "btnsave_Click");
             int transid = Convert.ToInt32(db.excScalar("select max(transactionid) from Tbl_paymentdetails where Debit_acnt=@p0", expense));
             Assert.Equal("40", db.excScalar("select Creditamnt from Tbl_paymentdetails where transactionid=@p0", transid));
 
-            Ui.OnDialog<Viewpayment>(v =>
-            {
-                var grid = Get<DataGridView>(v, typeof(Viewvoucher), "Gridvoucher");
-                DataGridViewRow row = grid.Rows.Cast<DataGridViewRow>().First(r => Convert.ToInt32(r.Cells[0].Value) == transid);
-                grid.CurrentCell = row.Cells[1];
-                Click(v, typeof(Viewvoucher), "btnok_Click");
-            });
-            Ui.Click(form, "Btnsearch_Click");
+            Ui.Pick<Viewpayment>(form, "Btnsearch_Click", "Gridvoucher", transid);
             Assert.Equal(transid.ToString(), Ui.Get<Label>(form, "lbltransid").Text);
             Assert.Equal(2, Ui.Get<DataGridView>(form, "gridtrans").Rows.Count);
 
-            Answer(DialogResult.Yes, DialogResult.OK);
+            Ui.Answer(DialogResult.Yes, DialogResult.OK);
             Ui.Click(form, "Btndelete_Click");
             Assert.Equal("0", db.excScalar("select count(*) from Tbl_payment where Transactionid=@p0", transid));
             form.Close();
@@ -283,7 +157,7 @@ namespace PointOfSale.Tests
                 form.Show();
                 Ui.Get<TextBox>(form, "txtdescription").Text = "float " + type;
                 Ui.Get<TextBox>(form, "txtamount").Text = "25";
-                Answer(DialogResult.OK);
+                Ui.Answer(DialogResult.OK);
                 Ui.Click(form, "btnsave_Click");
                 Assert.True(form.IsDisposed);
             }
@@ -302,7 +176,7 @@ namespace PointOfSale.Tests
             var paymode = Ui.Get<ComboBox>(form, "cmbpaymode");
             paymode.SelectedValue = 6;
             Ui.Get<TextBox>(form, "txtamount").Text = "60";
-            Answer(DialogResult.OK);
+            Ui.Answer(DialogResult.OK);
             Ui.Click(form, "btnsave_Click");
             Assert.Equal(before + 60, Balance(customer));
             Assert.Equal("60", db.excScalar("select sum(amount) from inhouse where dayid=@p0 and typeid=6 and custid=@p1", Home.dayid, customer));
@@ -321,7 +195,7 @@ namespace PointOfSale.Tests
                 Ui.Get<ComboBox>(form, "cmbdefaultprice").Text = "VAT Exclusive";
                 Ui.Get<ComboBox>(form, "cmbprinter").Text = "OtherPrinter";
                 Ui.Get<ComboBox>(form, "cmblanguage").SelectedIndex = 1;
-                Answer(DialogResult.OK);
+                Ui.Answer(DialogResult.OK);
                 Ui.Click(form, "btnsave_Click");
                 Assert.Equal("VAT Exclusive", db.excScalar("select defaultsaleprice from Tbl_configuration"));
                 Assert.Equal("OtherPrinter", File.ReadLines(config).First());
@@ -364,7 +238,7 @@ namespace PointOfSale.Tests
             {
                 Ui.Call(privileges, "Gridreport_CellMouseDoubleClick", grid, new DataGridViewCellMouseEventArgs(1, row, 0, 0, new MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)));
             }
-            Answer(DialogResult.OK);
+            Ui.Answer(DialogResult.OK);
             Ui.Click(privileges, "btnsave_Click");
             Assert.Equal("NO", db.excScalar("select sts from posprivillage where userid=@p0 and id=10", user));
 
@@ -373,7 +247,7 @@ namespace PointOfSale.Tests
             Home.userid = user;
             try
             {
-                Home home = NewHome();
+                Home home = Pos.Bill();
                 bool reportOpened = false;
                 Ui.OnDialog<qtnpassword>(p =>
                 {
@@ -384,7 +258,7 @@ namespace PointOfSale.Tests
                 Ui.Click(home, "brnreport_Click");
                 Assert.Equal(2, Home.adminid);
                 Assert.True(reportOpened);
-                Close(home);
+                Pos.Close(home);
             }
             finally
             {
@@ -435,16 +309,23 @@ namespace PointOfSale.Tests
             form.Close();
         }
 
-        [Fact]
-        public void Shift_end_closes_the_shift_with_the_counted_cash()
+        /// <summary>The closing-balance screen with the cash counted in the drawer entered.</summary>
+        static Closingbalance Counted(string cash)
         {
             var form = new Closingbalance();
             form.Show();
-            Ui.Get<TextBox>(form, "txtamount").Text = "530";
+            Ui.Get<TextBox>(form, "txtamount").Text = cash;
             Ui.Click(form, "button1_Click");
+            return form;
+        }
+
+        [Fact]
+        public void Shift_end_closes_the_shift_with_the_counted_cash()
+        {
+            Closingbalance form = Counted("530");
             // Shift end closes the shift, asks about the slip, then ends the program: the part
             // before the end is run here.
-            Answer(DialogResult.No);
+            Ui.Answer(DialogResult.No);
             Ui.Call(form, "shiftends");
             DataTable shift = db.dts("select status,CL_BALANCE,DIFFERENCE from DAYSHIFT where shiftid=@p0", Home.shiftid);
             Assert.Equal("C", shift.Rows[0][0]);
@@ -459,16 +340,10 @@ namespace PointOfSale.Tests
             db.excQry("insert into DAYSHIFT (DAYID,shiftid,counter,branch,USERID,op_balance,status) values (@p0,999,99,99,3,0,'O')", Home.dayid);
             try
             {
-                var form = new Closingbalance();
-                form.Show();
-                Ui.Get<TextBox>(form, "txtamount").Text = "500";
-                Ui.Click(form, "button1_Click");
+                Closingbalance form = Counted("500");
                 Assert.True(Ui.Get<Button>(form, "btndayend").Enabled);
-                string shown = null;
-                Ui.OnDialog<Warning>(w => { shown = Warning.txt; w.Close(); });
-                Answer(DialogResult.Yes);
-                Ui.Click(form, "btndayend_Click");
-                Assert.Equal("Shift opened in another Counter", shown);
+                Ui.Answer(DialogResult.Yes);
+                Assert.Equal("Shift opened in another Counter", Pos.Warned(() => Ui.Click(form, "btndayend_Click")));
                 Assert.Equal("O", db.excScalar("select status from DAYEND where DAYID=@p0", Home.dayid));
                 Assert.Equal("O", db.excScalar("select status from DAYSHIFT where shiftid=@p0", Home.shiftid));
                 form.Close();
@@ -486,15 +361,12 @@ namespace PointOfSale.Tests
             var cash = new Cashinout();
             cash.Show();
             Ui.Get<TextBox>(cash, "txtamount").Text = "12";
-            Answer(DialogResult.OK);
+            Ui.Answer(DialogResult.OK);
             Ui.Click(cash, "btnsave_Click");
-            var form = new Closingbalance();
-            form.Show();
-            Ui.Get<TextBox>(form, "txtamount").Text = "500";
-            Ui.Click(form, "button1_Click");
+            Closingbalance form = Counted("500");
             // Day end closes the day and the shift, prints this slip, then ends the program:
             // the slip is built here as day end builds it. Printing it may report no printer.
-            Answer(DialogResult.OK);
+            Ui.Answer(DialogResult.OK);
             Ui.Call(form, "printdayend");
             DataTable lines = Dayend.dt_reports;
             Func<string, string> amount = p => lines.Rows.Cast<DataRow>().First(r => r[0].ToString() == p)[1].ToString();
