@@ -34,15 +34,18 @@ namespace PointOfSale.Tests
         /// <summary>
         /// Answers the next modal dialog of type T that the code under test opens: once it is shown,
         /// answer runs on it (fill its boxes, click its buttons). Call before the action that opens it.
+        /// A form still in its Load (whose Application.DoEvents lets the timer in) is answered later,
+        /// as a user only can.
         /// </summary>
         public static void OnDialog<T>(Action<T> answer) where T : Form
         {
             var timer = new Timer { Interval = 50 };
             timer.Tick += (s, e) =>
             {
+                bool loading = new System.Diagnostics.StackTrace().GetFrames().Any(fr => fr.GetMethod().Name == "OnLoad" && fr.GetMethod().DeclaringType == typeof(Form));
                 foreach (Form f in Application.OpenForms)
                 {
-                    if (f is T && f.Visible)
+                    if (f is T && f.Visible && !loading)
                     {
                         timer.Stop();
                         timer.Dispose();
