@@ -85,8 +85,6 @@ Public Class CompraAjusteTests
         File.WriteAllText(archivo, "P001,12" & vbLf & "linea sin conteo" & vbLf & "P002,18" & vbLf)
         Try
             Dim ajuste = Abrir(Of frmAjusteInventario)(principal.mnuAjusteInventario)
-            ' El diálogo de archivo de Mono parte del Escritorio y no abre nada si esa carpeta no existe.
-            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Path.GetTempPath())
             modales.Archivo = archivo
             ajuste.btnArchivo.PerformClick()
             Assert.Equal(2, ajuste.dgvDatos.RowCount)

@@ -9,6 +9,18 @@ Public Class Ventanas
     Public ReadOnly Mensajes As New List(Of String)
     Public Archivo As String
     Private ReadOnly vistas As New HashSet(Of Form)
+    Private ReadOnly esperas As New Dictionary(Of Form, Integer)
+    ' El diálogo de archivo de Mono parte del Escritorio (y no abre nada si esa carpeta no existe) y
+    ' lo lee en otro hilo, que tumba el proceso si el diálogo se cierra antes: una carpeta vacía, y
+    ' Open unos ticks después de verlo.
+    Private Shared ReadOnly escritorio As String = CrearEscritorio()
+
+    Private Shared Function CrearEscritorio() As String
+        Dim carpeta = IO.Path.Combine(IO.Path.GetTempPath(), "pos-escritorio-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(carpeta)
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", carpeta)
+        Return carpeta
+    End Function
     Private WithEvents reloj As New Timer With {.Interval = 50, .Enabled = True}
 
     Private Sub reloj_Tick(sender As Object, e As EventArgs) Handles reloj.Tick
@@ -18,7 +30,10 @@ Public Class Ventanas
             f.Close()
         Next
         If abiertas.Any(Function(v) v.GetType().Name = "MessageBoxForm") Then Exit Sub
-        For Each f In abiertas.Where(Function(v) v.GetType().Name = "DialogForm" AndAlso vistas.Add(v)).ToList()
+        For Each f In abiertas.Where(Function(v) v.GetType().Name = "DialogForm" AndAlso Not vistas.Contains(v)).ToList()
+            esperas(f) = If(esperas.ContainsKey(f), esperas(f), 0) + 1
+            If esperas(f) < 6 Then Continue For
+            vistas.Add(f)
             f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Archivo
             f.BeginInvoke(New MethodInvoker(AddressOf f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick))
         Next
