@@ -25,6 +25,7 @@ Public Class Form1
         End Select
         frm.MdiParent = Me
         frm.Show()
+        frm.Activate()
     End Sub
 
 End Class

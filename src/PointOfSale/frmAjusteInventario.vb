@@ -797,7 +797,7 @@ Public Class frmAjusteInventario
             End If
 
             ConteoFisico = cantidad
-            codigo = VariablesClases.Producto.Codigo
+            codigo = dgvDatos.Rows(rowIndex).Cells(0).Value
 
             Call ObtenerEntradasKardex(codigo)
             Call ObtenerSalidasKardex(codigo)

@@ -1464,6 +1464,7 @@ Public Class frmCompraManual
             dgvDatos.Rows.Item(e.RowIndex).Cells(8).Value = Detalle.Impuesto.ToString("0.000")
             dgvDatos.Rows.Item(e.RowIndex).Cells(9).Value = Detalle.MontoDescuento.ToString("0.000")
             dgvDatos.Rows.Item(e.RowIndex).Cells(10).Value = Detalle.TotalLinea.ToString("0.000")
+            fr.Dispose()
             Call SumarTotales()
             txtCodigo.Focus()
         Catch ex As Exception

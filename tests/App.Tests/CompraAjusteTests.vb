@@ -105,6 +105,25 @@ Public Class CompraAjusteTests
     End Sub
 
     <Fact>
+    Public Sub ConteoEditadoEnLaGrilla_GuardaLaDiferenciaDeSuProducto()
+        ' P001 entró 10 por compra; P002 tiene un inventario inicial de 20.
+        db.Ejecutar("INSERT INTO kardex (Fecha, IdTransaccion, IdFactura, Doc, IdProducto, Cantidad, Nota) VALUES " &
+                    "(NOW(), 1, 1, 'Compra', 'P001', 10, 'Compra de merdaderia'), (NOW(), 3, 1, 'Ajuste', 'P002', 20, 'Inventario inicial')")
+        Dim ajuste = Abrir(Of frmAjusteInventario)(principal.mnuAjusteInventario)
+        For Each conteo In {({"P001", "12"}), ({"P002", "18"})}
+            Elegir(Of frmListaProductos)(ajuste.btnProductos, "Codigo", conteo(0))
+            ajuste.txtCantidad.Text = conteo(1)
+            Enter(ajuste.txtCantidad)
+        Next
+        modales.Respuesta = "11"
+        Invocar(ajuste.dgvDatos, "OnCellClick", New DataGridViewCellEventArgs(2, 0))
+        Assert.Equal("1.00", ajuste.dgvDatos.Rows(0).Cells(7).Value)
+        ajuste.btnCobro.PerformClick()
+
+        Assert.Equal("P001|1;P002|-2", Consultar("SELECT GROUP_CONCAT(CONCAT_WS('|', IdProducto, Cantidad) ORDER BY Id SEPARATOR ';') FROM kardex WHERE Id > 2"))
+    End Sub
+
+    <Fact>
     Public Sub CantidadNoNumericaYCompraSinProveedor_SeRechazanSinGuardar()
         Dim ajuste = Abrir(Of frmAjusteInventario)(principal.mnuAjusteInventario)
         Elegir(Of frmListaProductos)(ajuste.btnProductos, "Codigo", "P002")

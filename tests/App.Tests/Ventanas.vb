@@ -2,12 +2,14 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Contesta las ventanas modales que abren las pantallas (Mono): de cada MessageBox anota el texto
-''' y lo cierra; al diálogo de abrir archivo le escribe Archivo y pulsa Open.
+''' y lo cierra; al diálogo de abrir archivo le escribe Archivo y pulsa Open; al InputBox le escribe
+''' Respuesta y pulsa OK.
 ''' </summary>
 Public Class Ventanas
     Implements IDisposable
     Public ReadOnly Mensajes As New List(Of String)
     Public Archivo As String
+    Public Respuesta As String
     Private ReadOnly vistas As New HashSet(Of Form)
     Private ReadOnly esperas As New Dictionary(Of Form, Integer)
     ' El diálogo de archivo de Mono parte del Escritorio (y no abre nada si esa carpeta no existe) y
@@ -30,6 +32,10 @@ Public Class Ventanas
             f.Close()
         Next
         If abiertas.Any(Function(v) v.GetType().Name = "MessageBoxForm") Then Exit Sub
+        For Each f In abiertas.Where(Function(v) v.GetType() Is GetType(Form) AndAlso vistas.Add(v)).ToList()
+            f.Controls.OfType(Of TextBox).Single().Text = Respuesta
+            f.BeginInvoke(New MethodInvoker(AddressOf f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick))
+        Next
         For Each f In abiertas.Where(Function(v) v.GetType().Name = "DialogForm" AndAlso Not vistas.Contains(v)).ToList()
             esperas(f) = If(esperas.ContainsKey(f), esperas(f), 0) + 1
             If esperas(f) < 6 Then Continue For
