@@ -41,6 +41,23 @@ namespace PointOfSale.Tests
             Pos.Close(home);
         }
 
+        [Fact]
+        public void VoidedLineLeavesTheBillAndIsNotSaved()
+        {
+            Home home = Pos.Bill();
+            Pos.Scan(home, "1001");
+            Pos.Scan(home, "1002");
+            // The first line (water) is clicked and voided; bread (4.20) stays.
+            Ui.Call(home, "Gridtrans_CellClick", home, new DataGridViewCellEventArgs(0, 0));
+            Ui.Click(home, "button5_Click");
+            Assert.Equal(4.2, Pos.Total(home), 2);
+            int transid = Pos.Pay(home);
+            Assert.Equal("2", dp.excScalar("select item_id from Tbl_salemaster where Transactionid=@p0", transid));
+            Assert.Equal("1", dp.excScalar("select count(*) from Tbl_salemaster where Transactionid=@p0", transid));
+            Assert.Equal(4.2, Convert.ToDouble(dp.excScalar("select netamount from Tbl_salesdetails where Transactionid=@p0", transid)), 2);
+            Pos.Close(home);
+        }
+
         /// <summary>Picks a saved bill on the Return Against panel, as a double click on its row does.</summary>
         void Against(Home home, int sale)
         {

@@ -1,6 +1,10 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
+using System.Diagnostics;
+using System.IO;
 using System.Linq;
+using System.Threading;
 using System.Windows.Forms;
 using PointofSale;
 using PointofSale.DAL;
@@ -107,6 +111,32 @@ namespace PointOfSale.Tests
             }
             Ui.Click(home, "btnpaysave_Click");
             return LastBill();
+        }
+
+        /// <summary>
+        /// Runs the action and returns the text of each print job it sent to the printer: the CUPS
+        /// printer writes each job as a PDF in ~/PDF, read back with pdftotext.
+        /// </summary>
+        public static string[] Printed(Action action)
+        {
+            string dir = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF");
+            Directory.CreateDirectory(dir);
+            // Jobs still queued from earlier prints land first.
+            Action landed = () => { for (int i = 0; i < 150 && Run("lpstat", "-o") != ""; i++) Thread.Sleep(200); };
+            landed();
+            var before = new HashSet<string>(Directory.GetFiles(dir));
+            action();
+            landed();
+            return Directory.GetFiles(dir).Where(f => !before.Contains(f)).OrderBy(File.GetLastWriteTime)
+                .Select(f => Run("pdftotext", "-layout \"" + f + "\" -")).ToArray();
+        }
+
+        static string Run(string program, string arguments)
+        {
+            var run = Process.Start(new ProcessStartInfo(program, arguments) { UseShellExecute = false, RedirectStandardOutput = true });
+            string output = run.StandardOutput.ReadToEnd();
+            run.WaitForExit();
+            return output;
         }
 
         /// <summary>Runs the action and returns the text of the Warning it shows, closed with its OK.</summary>

@@ -90,12 +90,23 @@ namespace PointOfSale.Tests
         [Fact]
         public void Receipt_voucher_is_saved_found_and_deleted()
         {
-            int customer = Customer();
+            // A customer made on the bill screen's New Customer is credited.
+            string name = "Receipt " + Guid.NewGuid().ToString("N").Substring(0, 6);
+            Home home = Pos.Bill();
+            Ui.OnDialog<Customercreation>(f =>
+            {
+                Ui.Get<TextBox>(f, "txtname").Text = name;
+                Ui.Click(f, "btnsave_Click");
+            });
+            Ui.Click(home, "btnnewcust_Click");
+            Pos.Close(home);
+            int customer = Convert.ToInt32(db.excScalar("select id from tblAccounts where name=@p0", name));
             var form = new Receipts();
             form.Show();
             var cmbaccount = Ui.Get<ComboBox>(form, "cmbaccount");
             Ui.Get<TextBox>(form, "txtref").Text = "R-" + Guid.NewGuid().ToString("N").Substring(0, 8);
             cmbaccount.SelectedValue = customer;
+            Assert.Equal(customer, cmbaccount.SelectedValue);
             Ui.Get<TextBox>(form, "txtamnt").Text = "150";
             Ui.Click(form, "btnadd_Click");
             // The cash line is prefilled with the credit total.
@@ -132,10 +143,14 @@ namespace PointOfSale.Tests
             Ui.Click(form, "btnadd_Click");
             // The cash credit line comes preselected with the balance.
             Ui.Click(form, "btnadd_Click");
-            Ui.Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
-            Ui.Click(form, "btnsave_Click");
+            Ui.Answer(DialogResult.Yes, DialogResult.OK, DialogResult.Yes);
+            string[] printed = Pos.Printed(() => Ui.Click(form, "btnsave_Click"));
             int transid = Convert.ToInt32(db.excScalar("select max(transactionid) from Tbl_paymentdetails where Debit_acnt=@p0", expense));
             Assert.Equal("40", db.excScalar("select Creditamnt from Tbl_paymentdetails where transactionid=@p0", transid));
+            // The voucher's slip: its title and amount.
+            Assert.Single(printed);
+            Assert.Contains("CASH PAYMENT", printed[0]);
+            Assert.Contains("40.00 BD", printed[0]);
 
             Ui.Pick<Viewpayment>(form, "Btnsearch_Click", "Gridvoucher", transid);
             Assert.Equal(transid.ToString(), Ui.Get<Label>(form, "lbltransid").Text);
@@ -218,14 +233,49 @@ namespace PointOfSale.Tests
         }
 
         [Fact]
+        public void Category_deleted_with_the_button_or_the_key_leaves_only_the_other()
+        {
+            if (db.excScalar("select count(*) from item_category where Id=4") == "0")
+            {
+                db.excQry("insert into item_category (Id,Name) values (4,'Beverages')");
+            }
+            try
+            {
+                foreach (bool key in new[] { false, true })
+                {
+                    // Grocery is listed; Beverages is added, then Grocery clicked and deleted.
+                    Ui.OnDialog<categorycategorise>(f =>
+                    {
+                        Ui.Get<ComboBox>(f, "cmbcat").SelectedValue = 4;
+                        Ui.Click(f, "btnadd_Click");
+                        var grid = Ui.Get<DataGridView>(f, "Gridcatgry");
+                        int row = grid.Rows.Cast<DataGridViewRow>().First(r => r.Cells[1].Value.ToString() == "Grocery").Index;
+                        grid.CurrentCell = grid.Rows[row].Cells[1];
+                        Ui.Call(f, "Gridcatgry_CellClick", grid, new DataGridViewCellEventArgs(1, row));
+                        if (key) Ui.Call(grid, "OnKeyDown", new KeyEventArgs(Keys.Delete));
+                        else Ui.Click(f, "btndelete_Click");
+                        Assert.Equal(1, grid.Rows.Count);
+                        Ui.Answer(DialogResult.OK);
+                        Ui.Click(f, "btnsave_Click");
+                    });
+                    Ui.Click(new Settings(), "btncategory_Click");
+                    Assert.Equal(new[] { "Beverages" }, db.dts("select name from ListCategory").Rows.Cast<DataRow>().Select(r => r[0].ToString()));
+                    db.excQry("delete from ListCategory");
+                    db.excQry("insert into ListCategory (id,name) values (3,'Grocery')");
+                }
+            }
+            finally
+            {
+                db.excQry("delete from ListCategory");
+                db.excQry("insert into ListCategory (id,name) values (3,'Grocery')");
+            }
+        }
+
+        [Fact]
         public void Privilege_set_to_no_asks_for_the_admin_password()
         {
-            // A cashier besides the administrator (no screen adds users).
-            if (db.excScalar("select count(*) from Tbl_user where id=3") == "0")
-            {
-                db.excQry("insert into Tbl_user (id,user_name,pwd,ACTIVE,location,Discount,Salesseries,Counter,isdayend) values (3,'cashier','5678','Active',2,0,1,1,'False')");
-            }
-            int user = 3;
+            // The setup's cashier.
+            int user = Convert.ToInt32(db.excScalar("select id from Tbl_user where user_name='cashier'"));
             // The report privilege (10) set to NO for the user on the privilege screen.
             var privileges = new Previllages();
             privileges.Show();
@@ -288,6 +338,27 @@ namespace PointOfSale.Tests
             // Bills, employees, users, categories and items count both sales; the sales list
             // shows the walk-in customer's bills only.
             Assert.Equal(new[] { 5.25m, 5.25m, 5.25m, 5.25m, 5.25m, 1.05m }, after.Zip(before, (a, b) => a - b));
+        }
+
+        [Fact]
+        public void Category_report_prints_from_a_day_after_the_12th()
+        {
+            Trade();
+            // From the 13th of last month to today: a day-first date that no month can be.
+            DateTime from = DateTime.Today.AddMonths(-1);
+            from = new DateTime(from.Year, from.Month, 13);
+            var form = new AlltransactionReport();
+            form.Show();
+            Ui.Get<DateTimePicker>(form, "fromdatepicker").Value = from;
+            Ui.Get<DateTimePicker>(form, "todatepicker").Value = DateTime.Today;
+            Ui.Click(form, "btncategory_Click");
+            // A print that fails shows its message.
+            Ui.Answer(DialogResult.OK);
+            string[] printed = Pos.Printed(() => Ui.Click(form, "btnprints_Click"));
+            form.Close();
+            Assert.Single(printed);
+            Assert.Contains(from.ToString("dd/MM/yyyy"), printed[0]);
+            Assert.Contains("Grocery", printed[0]);
         }
 
         [Fact]

@@ -1292,6 +1292,13 @@ INSERT INTO posprivillage (id, sts, userid, name) VALUES (14, 'YES', 2, 'Item Vo
 INSERT INTO posprivillage (id, sts, userid, name) VALUES (15, 'YES', 2, 'Return')
 INSERT INTO posprivillage (id, sts, userid, name) VALUES (16, 'YES', 2, 'Return Against')
 GO
+-- A cashier, user cashier, password 5678: the user the privilege screen lists (it leaves out ids
+-- 1 and 2), with the administrator's privileges until they are set there.
+INSERT INTO Tbl_user (id, user_name, pwd, ACTIVE, location, Discount, Salesseries, Counter, isdayend)
+VALUES (3, 'cashier', '5678', 'Active', 2, 0, 1, 1, 'False')
+GO
+INSERT INTO posprivillage (id, sts, userid, name) SELECT id, sts, 3, name FROM posprivillage WHERE userid = 2
+GO
 -- Series 1 numbers the sales, series 5 the sales returns (Home uses 5 for returns).
 INSERT INTO Tbl_Voucher_Series (id, name, TransType, Prefix, startNum) VALUES ('1', 'Sales', 'Sale', '', '1')
 INSERT INTO Tbl_Voucher_Series (id, name, TransType, Prefix, startNum) VALUES ('5', 'Sales Return', 'Sales Return', 'SR', '1')
@@ -1313,7 +1320,8 @@ INSERT INTO tblaccount_grp (id, name, under_grp, primary_grp) VALUES (23, 'Sales
 INSERT INTO tblaccount_grp (id, name, under_grp, primary_grp) VALUES (26, 'Sundry Debtors', 1, 'N')
 GO
 -- The ledgers the program names by id: cash 6, card 7, round off 31, sales 34, delivery
--- charges 41, VAT 47, sales return 49, and 52 the cash customer a new bill starts with.
+-- charges 41, VAT 47, sales return 49, 52 the cash customer a new bill starts with, and 53 the
+-- post-dated cheques received, which Receipts debits beside cash and bank. New accounts follow.
 INSERT INTO tblAccounts (id, name, print_name, grp, p_id, cust_vend) VALUES (6, 'CASH', 'CASH', 11, 1, '')
 INSERT INTO tblAccounts (id, name, print_name, grp, p_id, cust_vend) VALUES (7, 'CARD', 'CARD', 13, 1, '')
 INSERT INTO tblAccounts (id, name, print_name, grp, p_id, cust_vend) VALUES (31, 'ROUND OFF', 'ROUND OFF', 16, 9, '')
@@ -1322,6 +1330,7 @@ INSERT INTO tblAccounts (id, name, print_name, grp, p_id, cust_vend) VALUES (41,
 INSERT INTO tblAccounts (id, name, print_name, grp, p_id, cust_vend) VALUES (47, 'VAT', 'VAT', 14, 3, '')
 INSERT INTO tblAccounts (id, name, print_name, grp, p_id, cust_vend) VALUES (49, 'SALES RETURN', 'SALES RETURN', 23, 9, '')
 INSERT INTO tblAccounts (id, name, print_name, grp, p_id, cust_vend) VALUES (52, 'CASH CUSTOMER', 'CASH CUSTOMER', 26, 1, 'Customer')
+INSERT INTO tblAccounts (id, name, print_name, grp, p_id, cust_vend) VALUES (53, 'PDC RECEIVABLE', 'PDC RECEIVABLE', 1, 1, '')
 GO
 INSERT INTO custdetails (custid, Code) VALUES (52, 'CASH')
 GO

@@ -87,7 +87,7 @@ public partial class AlltransactionReport : System.Windows.Forms.Form
             linecount++;
 
             yPos = topMargin + (linecount * printFont.GetHeight(ev.Graphics));
-            ev.Graphics.DrawString(Convert.ToDateTime(fromdate).ToString("dd/MM/yyyy") + "  To " + Convert.ToDateTime(todate).ToString("dd/MM/yyyy"), printFonthead1, System.Drawing.Brushes.Black,
+            ev.Graphics.DrawString(fromdatepicker.Value.ToString("dd/MM/yyyy") + "  To " + todatepicker.Value.ToString("dd/MM/yyyy"), printFonthead1, System.Drawing.Brushes.Black,
                50, yPos, new StringFormat());
             linecount++;
             textSize = System.Windows.Forms.TextRenderer.MeasureText("--------------------------------------------------------------------", printFonthead1, sz);

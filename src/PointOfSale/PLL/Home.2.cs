@@ -699,9 +699,9 @@ namespace PointofSale.PLL
             }
             if ((selectedrow != -1) && (selectedrow < Gridtrans.Rows.Count))
             {
-                // The grid is bound to dttrans, so removing the grid row also removes the data
-                // row. loadgrid then renumbers the lines and recomputes the totals.
-                Gridtrans.Rows.RemoveAt(selectedrow);
+                // The line leaves dttrans, which the grid shows. loadgrid then renumbers the lines
+                // and recomputes the totals.
+                dttrans.Rows.RemoveAt(selectedrow);
                 loadgrid();
             }
             itemdisc.discper = 0;

@@ -43,7 +43,7 @@ namespace PointofSale.PLL
             {
                 if (selectedrow != -1 && selectedrow < Gridtrans.Rows.Count)
                 {
-                    Gridtrans.Rows.RemoveAt(selectedrow);
+                    dttrans.Rows.RemoveAt(selectedrow);
                     loadgrid();
                 }
                 itemdisc.discper = 0;

@@ -680,7 +680,7 @@ namespace PointofSale.PLL
             this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow;
             this.KeyPreview = true;
             this.Name = "Payment";
-            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
             this.Text = "Payment";
             this.Load += new System.EventHandler(this.Payment_Load);
             this.KeyDown += new System.Windows.Forms.KeyEventHandler(this.Payment_KeyDown);

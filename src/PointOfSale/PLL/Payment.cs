@@ -328,6 +328,7 @@ namespace PointofSale.PLL
                         DialogResult result = cls.Question_msg(errMsg, status);
                         if (result == DialogResult.Yes)
                         {
+                            print();
                         }
                         Viewpayment.search = 0;
                         
@@ -450,6 +451,7 @@ namespace PointofSale.PLL
                         DialogResult result = cls.Question_msg(errMsg, status);
                         if (result == DialogResult.Yes)
                         {
+                            print();
                         }
                         Viewpayment.search = 0;
                         searchno = 0;
@@ -982,6 +984,18 @@ namespace PointofSale.PLL
 
         private void Btnprint_Click(object sender, EventArgs e)
         {
+        }
+
+        /// <summary>
+        /// Prints the voucher just saved on Receipts' slip: paid to the account of its last debit
+        /// line (party), for the debit total.
+        /// </summary>
+        private void print()
+        {
+            using (Receipts slip = new Receipts())
+            {
+                slip.print("CASH  PAYMENT", dt_trans.Select("acid = '" + party + "'")[0][1].ToString(), party, float.Parse(lbldebit.Text), txtvchno.Text, datePickervch.Value);
+            }
         }
     }
 }

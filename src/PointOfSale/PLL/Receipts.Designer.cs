@@ -710,7 +710,7 @@ namespace PointofSale.PLL
             this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow;
             this.KeyPreview = true;
             this.Name = "Receipts";
-            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
             this.Load += new System.EventHandler(this.Receipts_Load);
             this.KeyDown += new System.Windows.Forms.KeyEventHandler(this.Receipts_KeyDown);
             ((System.ComponentModel.ISupportInitialize)(this.gridtrans)).EndInit();

@@ -1051,11 +1051,16 @@ namespace PointofSale.PLL
         {
             print();
         }
-        /// <summary>
-        /// Fills row 0 of the shared Inhouseaccount.dtdata. pd_PrintPagess reads its columns by
-        /// index, so the column order here must match.
-        /// </summary>
         private void print()
+        {
+            print("CASH  RECEIPT", customer, custid, totamnt, txtvchno.Text, datePickervch.Value);
+        }
+        /// <summary>
+        /// Fills row 0 of the shared Inhouseaccount.dtdata and prints it: the voucher's title,
+        /// party, amount and number (Payment prints its vouchers on this slip too).
+        /// pd_PrintPagess reads its columns by index, so the column order here must match.
+        /// </summary>
+        internal void print(string title, string party, int partyid, float total, string vchno, DateTime date)
         {
             DataTable dt = new DataTable();
             Inhouseaccount.dtdata.Rows.Clear();
@@ -1077,17 +1082,17 @@ namespace PointofSale.PLL
             Inhouseaccount.dtdata.Rows[0][1] = dt.Rows[0][1];
             // Telephone and mobile are joined as "Tel,Mob" from company columns 3 and 4.
             Inhouseaccount.dtdata.Rows[0][2] = ("" + dt.Rows[0][3] + "," + dt.Rows[0][4]);
-            Inhouseaccount.dtdata.Rows[0][3] = "CASH  RECEIPT";
-            Inhouseaccount.dtdata.Rows[0][4] = datePickervch.Value.ToString("dd/MM/yyyy");
-            // customer, custid and totamnt are set during save, so the slip reflects the last
-            // saved receipt.
-            Inhouseaccount.dtdata.Rows[0][5] = customer;
-            Inhouseaccount.dtdata.Rows[0][6] = cls.decimals(Convert.ToDecimal(totamnt)) + " BD";
+            Inhouseaccount.dtdata.Rows[0][3] = title;
+            Inhouseaccount.dtdata.Rows[0][4] = date.ToString("dd/MM/yyyy");
+            // A receipt's customer, custid and totamnt are set during save, so the slip reflects
+            // the last saved receipt.
+            Inhouseaccount.dtdata.Rows[0][5] = party;
+            Inhouseaccount.dtdata.Rows[0][6] = cls.decimals(Convert.ToDecimal(total)) + " BD";
             // The account balance is shown with its sign flipped.
-            lblcrdr.Text = cls.decimals(Convert.ToDecimal(cls.calc_creditdebit(Convert.ToInt32(custid))) * -1);
+            lblcrdr.Text = cls.decimals(Convert.ToDecimal(cls.calc_creditdebit(partyid)) * -1);
             Inhouseaccount.dtdata.Rows[0][7] = lblcrdr.Text; 
-            Inhouseaccount.dtdata.Rows[0][8] = dl.excScalar("select adress from tblaccounts where id ='" + custid + "'");
-            Inhouseaccount.dtdata.Rows[0][9] = txtvchno.Text;
+            Inhouseaccount.dtdata.Rows[0][8] = dl.excScalar("select adress from tblaccounts where id ='" + partyid + "'");
+            Inhouseaccount.dtdata.Rows[0][9] = vchno;
             printreports();
         }
         private StreamReader streamToPrint;

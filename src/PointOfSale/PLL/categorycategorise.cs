@@ -79,7 +79,7 @@ namespace PointofSale.PLL
             // into that place.
             if (this.Gridcatgry.Rows.Count > this.rowsindex)
             {
-                this.Gridcatgry.Rows.RemoveAt(this.rowsindex);
+                this.dtcat.Rows.RemoveAt(this.rowsindex);
             }
         }
 
@@ -208,6 +208,7 @@ namespace PointofSale.PLL
             this.btnadd.UseVisualStyleBackColor = false;
             this.btnadd.Click += new EventHandler(this.btnadd_Click);
             this.Gridcatgry.AllowUserToAddRows = false;
+            this.Gridcatgry.AllowUserToDeleteRows = false;
             this.Gridcatgry.AllowUserToResizeRows = false;
             style.SelectionBackColor = Color.LightSkyBlue;
             this.Gridcatgry.AlternatingRowsDefaultCellStyle = style;

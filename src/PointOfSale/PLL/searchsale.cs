@@ -15,6 +15,7 @@ namespace PointofSale.PLL
     {
         public static int retruntransid;
         bussinesslayer bl = new bussinesslayer();
+        Module cls = new Module();
 
         public searchsale()
         {
@@ -59,6 +60,7 @@ namespace PointofSale.PLL
             if (Gridsearch.Columns.Count > 0)
             {
                 Gridsearch.Columns[0].Visible = false;
+                Gridsearch.Columns["Amount"].DefaultCellStyle.Format = cls.griddecimal();
             }
         }
 
