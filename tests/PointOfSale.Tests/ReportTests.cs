@@ -36,12 +36,7 @@ namespace PointOfSale.Tests
             Home home = Pos.Bill();
             Pos.Scan(home, "1001");
             Pos.Pay(home, 1);
-            Ui.OnDialog<Customercreation>(f =>
-            {
-                Ui.Get<TextBox>(f, "txtname").Text = customer;
-                Ui.Click(f, "btnsave_Click");
-            });
-            Ui.Click(home, "btnnewcust_Click");
+            NewCustomer(home, customer);
             Ui.Get<TextBox>(home, "txtcustsearch").Text = customer;
             Ui.Get<ListBox>(home, "listitem").SelectedIndex = 0;
             Ui.Call(home, "listitem_KeyDown", home, new KeyEventArgs(Keys.Return));
@@ -52,6 +47,17 @@ namespace PointOfSale.Tests
             Pos.Pay(home);
             Pos.Close(home);
             return customer;
+        }
+
+        /// <summary>Makes a customer with the bill screen's New Customer.</summary>
+        static void NewCustomer(Home home, string name)
+        {
+            Ui.OnDialog<Customercreation>(f =>
+            {
+                Ui.Get<TextBox>(f, "txtname").Text = name;
+                Ui.Click(f, "btnsave_Click");
+            });
+            Ui.Click(home, "btnnewcust_Click");
         }
 
         /// <summary>Runs a report of the report screen and returns its lines.</summary>
@@ -93,12 +99,7 @@ namespace PointOfSale.Tests
             // A customer made on the bill screen's New Customer is credited.
             string name = "Receipt " + Guid.NewGuid().ToString("N").Substring(0, 6);
             Home home = Pos.Bill();
-            Ui.OnDialog<Customercreation>(f =>
-            {
-                Ui.Get<TextBox>(f, "txtname").Text = name;
-                Ui.Click(f, "btnsave_Click");
-            });
-            Ui.Click(home, "btnnewcust_Click");
+            NewCustomer(home, name);
             Pos.Close(home);
             int customer = Convert.ToInt32(db.excScalar("select id from tblAccounts where name=@p0", name));
             var form = new Receipts();
@@ -239,9 +240,9 @@ namespace PointOfSale.Tests
             {
                 db.excQry("insert into item_category (Id,Name) values (4,'Beverages')");
             }
-            try
+            foreach (bool key in new[] { false, true })
             {
-                foreach (bool key in new[] { false, true })
+                try
                 {
                     // Grocery is listed; Beverages is added, then Grocery clicked and deleted.
                     Ui.OnDialog<categorycategorise>(f =>
@@ -260,14 +261,13 @@ namespace PointOfSale.Tests
                     });
                     Ui.Click(new Settings(), "btncategory_Click");
                     Assert.Equal(new[] { "Beverages" }, db.dts("select name from ListCategory").Rows.Cast<DataRow>().Select(r => r[0].ToString()));
+                }
+                finally
+                {
+                    // The setup's list again.
                     db.excQry("delete from ListCategory");
                     db.excQry("insert into ListCategory (id,name) values (3,'Grocery')");
                 }
-            }
-            finally
-            {
-                db.excQry("delete from ListCategory");
-                db.excQry("insert into ListCategory (id,name) values (3,'Grocery')");
             }
         }
 

@@ -1053,6 +1053,8 @@ namespace PointofSale.PLL
         }
         private void print()
         {
+            // customer, custid and totamnt are set during save, so the slip reflects the last
+            // saved receipt.
             print("CASH  RECEIPT", customer, custid, totamnt, txtvchno.Text, datePickervch.Value);
         }
         /// <summary>
@@ -1084,8 +1086,6 @@ namespace PointofSale.PLL
             Inhouseaccount.dtdata.Rows[0][2] = ("" + dt.Rows[0][3] + "," + dt.Rows[0][4]);
             Inhouseaccount.dtdata.Rows[0][3] = title;
             Inhouseaccount.dtdata.Rows[0][4] = date.ToString("dd/MM/yyyy");
-            // A receipt's customer, custid and totamnt are set during save, so the slip reflects
-            // the last saved receipt.
             Inhouseaccount.dtdata.Rows[0][5] = party;
             Inhouseaccount.dtdata.Rows[0][6] = cls.decimals(Convert.ToDecimal(total)) + " BD";
             // The account balance is shown with its sign flipped.
