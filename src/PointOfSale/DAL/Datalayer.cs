@@ -301,8 +301,8 @@ namespace PointofSale.DAL
                                        int returnid,int counter,string deliveryaddress,string vehicle,string againstno,float itemlevy,float levy,string descr,string delno,string deldate,string patient,
                                        string doctor,float roundoff,string mdate)
         {
-            // The row count is boxed as object and is 0 when the call failed. A line that failed
-            // therefore cannot be told apart from one the procedure skipped.
+            // The row count is boxed as object. A failed call shows the error and then rethrows
+            // it, so a failed line is not mistaken for one the procedure skipped.
             int cmd_st = 0;
             try
             {
@@ -390,13 +390,14 @@ namespace PointofSale.DAL
             catch (Exception ex)
             {
                 MessageBox.Show(ex.ToString());
+                throw;
             }
             return cmd_st;
         }
         /// <summary>
         /// Writes one ledger line per call. dr_cr marks the side, and the amount is sent as SQL
-        /// real. A failure returns 0 and is not rethrown, so a caller posting several lines for one
-        /// voucher receives no exception to stop on.
+        /// real. A failure is shown and then rethrown, so a caller posting several lines for one
+        /// voucher receives an exception to stop on.
         /// </summary>
         public object insert_transactions(string vch_typ, int vch_series, string vch_no, int ac_id,
                                             string dr_cr, float amount, string narration, int grp, int primary_grp,
@@ -429,6 +430,7 @@ namespace PointofSale.DAL
             catch (Exception ex)
             {
                 MessageBox.Show(ex.ToString());
+                throw;
             }
             return cmd_st;
         }
@@ -486,6 +488,7 @@ namespace PointofSale.DAL
             catch (Exception ex)
             {
                 MessageBox.Show(ex.ToString());
+                throw;
             }
             return cmd_st;
         }
@@ -652,6 +655,7 @@ namespace PointofSale.DAL
             catch (Exception ex)
             {
                 MessageBox.Show(ex.ToString());
+                throw;
             }
             return cmd_st;
         }
