@@ -357,7 +357,7 @@ namespace PointofSale
                         }
                     }
                     PointofSale.PLL.Home.userid = id;
-                    qry = "select isnull(max(fyid),0) from fydetails";
+                    qry = "select isnull(max(fyid),0) from fydetails where companyid='" + PLL.Home.company_id + "'";
                     PointofSale.PLL.Home.fyid = ci.intscalar(qry);
                     qry = "select fystart,fyend  from fydetails where fyid ='" + PLL.Home.fyid + "' and companyid='" + PLL.Home.company_id + "'";
                     dtfy = ci.dts(qry);
