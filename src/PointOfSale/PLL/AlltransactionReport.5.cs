@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.Data;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Printing;
@@ -224,11 +225,11 @@ namespace PointofSale.PLL
 
 		private void button3_Click(object sender, EventArgs e)
 		{
-			// Printing happens only after a row has been selected. The grid row index is used
-			// directly on dayend1, so the grid rows must stay in the table's order.
-			if (selectedrow > -1)
+			// Printing happens only after a row has been selected. The day id is read from the
+			// data row bound to the grid's current row, so the grid's sort order does not matter.
+			if (selectedrow > -1 && daygridview.CurrentRow != null && daygridview.CurrentRow.DataBoundItem is DataRowView)
 			{
-				dayid = Convert.ToInt32(dayend1.Rows[selectedrow][0].ToString());
+				dayid = Convert.ToInt32(((DataRowView)daygridview.CurrentRow.DataBoundItem).Row[0].ToString());
 				printdayend();
 			}
 		}
@@ -248,6 +249,7 @@ namespace PointofSale.PLL
 			// 23:59:59.
 			qry = "select * from DAYEND where STARTDATE between '" + dayenddatepicker.Value.ToString("MM/dd/yyyy") + " 00:00:00' and '" + dayenddatepicker.Value.ToString("MM/dd/yyyy") + " 23:59:59'";
 			dayend1 = dl.dts(qry);
+			selectedrow = -1;
 			daygridview.DataSource = dayend1;
 		}
 
