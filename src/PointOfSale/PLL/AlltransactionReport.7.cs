@@ -161,7 +161,7 @@ namespace PointofSale.PLL
                 // 48 lines fill a page. Resetting c and setting HasMorePages makes the print
                 // system call this handler again for a new page, and break leaves the remaining
                 // rows for that call.
-                if (c == 48)
+                if (c >= 48)
                 {
 
                     c = 0;
@@ -278,7 +278,7 @@ namespace PointofSale.PLL
                 }
                 c = c + 1;
                 itemrowcnt++;
-                if (c == 48)
+                if (c >= 48)
                 {
 
                     c = 0;
@@ -391,7 +391,7 @@ namespace PointofSale.PLL
                 }
                 c = c + 1;
                 itemrowcnt++;
-                if (c == 48)
+                if (c >= 48)
                 {
 
                     c = 0;
@@ -477,8 +477,8 @@ namespace PointofSale.PLL
             }
 
             // The loop runs two steps past the data. At rc == Count neither branch draws, which
-            // leaves a blank line. At rc == Count + 1 the total line is drawn. No line limit is
-            // checked in this loop, so all remaining rows and the total are drawn in one call.
+            // leaves a blank line. At rc == Count + 1 the total line is drawn. When 48 lines are
+            // used the page ends and the remaining rows and the total go to the next call.
             for (int rc = itemrowcnt; rc < dt_reports.Rows.Count + 2; rc++)
             {
 
@@ -546,6 +546,11 @@ namespace PointofSale.PLL
                     itemrowcnt++;
                 }
                 c = c + 1;
+                if (c >= 48 && rc <= dt_reports.Rows.Count)
+                {
+                    ev.HasMorePages = true;
+                    return;
+                }
 
             }
             if (itemrowcnt == dt_item.Rows.Count)
