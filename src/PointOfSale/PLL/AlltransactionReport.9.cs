@@ -381,6 +381,7 @@ namespace PointofSale.PLL
                 dayendtrans.Rows[kj][2] = "X";
                 kj++;
                 qry = "select sno,netamount from Tbl_salesdetails where dayid ='" + dayid + "'";
+                csd = 0;
 
                 dtpaymode = dl.dts(qry);
                 for (int j = 0; j < dtpaymode.Rows.Count; j++)
@@ -390,12 +391,13 @@ namespace PointofSale.PLL
                     dayendtrans.Rows.Add();
                     dayendtrans.Rows[kj][0] = dtpaymode.Rows[j][0].ToString();
                     dayendtrans.Rows[kj][1] = cls.decimals(Convert.ToDecimal(dtpaymode.Rows[j][1].ToString().Replace(",", "")));
+                    csd += float.Parse(dtpaymode.Rows[j][1].ToString().Replace(",", ""));
 
                     kj++;
                 }
                 dayendtrans.Rows.Add();
                 dayendtrans.Rows[kj][0] = "Total";
-                dayendtrans.Rows[kj][1] = cls.decimals(Convert.ToDecimal(emptot)).Replace(",", "");
+                dayendtrans.Rows[kj][1] = cls.decimals(Convert.ToDecimal(csd)).Replace(",", "");
                 kj++;
 
             }
