@@ -189,7 +189,7 @@ namespace PointofSale.PLL
                 if (comport.Trim() != "")
                 {
                     SerialPort mySerialPort = new SerialPort();
-                    mySerialPort.PortName = "COM2";
+                    mySerialPort.PortName = comport.Trim().ToUpper().StartsWith("COM") ? comport.Trim() : "COM" + comport.Trim();
                     mySerialPort.BaudRate = 9600;
                     mySerialPort.Parity = Parity.None;
                     mySerialPort.DataBits = 8;
