@@ -571,12 +571,13 @@ namespace PointofSale.PLL
                         totamln = cls.decimals(Convert.ToDecimal(qty) * Convert.ToDecimal(rate3));
                     }
                     tamt1 += Convert.ToDecimal(totamln);
-                    // Descriptions over 22 characters show their first 21 characters on the item
-                    // row. A continuation row below holds up to 21 more characters, starting at
-                    // index 22. A description of exactly 22 characters prints whole on one row.
+                    // Descriptions over 22 characters show their first 22 characters on the item
+                    // row. Continuation rows below hold the rest, starting at index 22, up to 21
+                    // characters each (22 on the last). A description of exactly 22 characters
+                    // prints whole on one row.
                     if (Print.Billprint.dttrans.Rows[x][1].ToString().Length > 22)
                     {
-                        desc = Print.Billprint.dttrans.Rows[x][1].ToString().Substring(0, 21);
+                        desc = Print.Billprint.dttrans.Rows[x][1].ToString().Substring(0, 22);
                     }
                     Size s = TextRenderer.MeasureText(desc, printFontitemSSSS, sh);
                     float yPos_ = topMargin + (itemcount * printFonthead.GetHeight(ev.Graphics));
@@ -604,18 +605,21 @@ namespace PointofSale.PLL
                     if (Print.Billprint.dttrans.Rows[x][1].ToString().Length > 22)
                     {
                         int lnmx = Print.Billprint.dttrans.Rows[x][1].ToString().Length;
-                        if (lnmx > 44)
+                        for (int st = 22; st < lnmx; st += desc.Length)
                         {
-                            desc = Print.Billprint.dttrans.Rows[x][1].ToString().Substring(22, 21);
+                            if (lnmx - st > 22)
+                            {
+                                desc = Print.Billprint.dttrans.Rows[x][1].ToString().Substring(st, 21);
+                            }
+                            else
+                            {
+                                desc = Print.Billprint.dttrans.Rows[x][1].ToString().Substring(st, lnmx - st);
+                            }
+                            Size s1 = TextRenderer.MeasureText(desc, printFontitemSSSS, sh);
+                            float yPos1 = topMargin + (itemcount * printFonthead.GetHeight(ev.Graphics));
+                            ev.Graphics.DrawString(desc, printFontitemSSSS, Brushes.Black, 0, yPos1 - 25, new StringFormat());
+                            itemcount++;
                         }
-                        else
-                        {
-                            desc = Print.Billprint.dttrans.Rows[x][1].ToString().Substring(22, Print.Billprint.dttrans.Rows[x][1].ToString().Length - 22);
-                        }
-                        Size s1 = TextRenderer.MeasureText(desc, printFontitemSSSS, sh);
-                        float yPos1 = topMargin + (itemcount * printFonthead.GetHeight(ev.Graphics));
-                        ev.Graphics.DrawString(desc, printFontitemSSSS, Brushes.Black, 0, yPos1 - 25, new StringFormat());
-                        itemcount++;
                     }
                     // printoption[10, 1] adds column 24 on its own row under each item.
                     if (printoption[10, 1].ToString().Trim() == "TRUE")

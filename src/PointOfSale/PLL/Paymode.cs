@@ -2014,7 +2014,7 @@ namespace PointofSale.PLL
 
                         if (Billprint.dttrans.Rows[k][1].ToString().Length > 22)
                         {
-                            itemname = Billprint.dttrans.Rows[k][1].ToString().Substring(0, 21);
+                            itemname = Billprint.dttrans.Rows[k][1].ToString().Substring(0, 22);
                         }
 
 
@@ -2059,21 +2059,24 @@ namespace PointofSale.PLL
                         if (Billprint.dttrans.Rows[k][1].ToString().Length > 22)
                         {
                             int length1 = Billprint.dttrans.Rows[k][1].ToString().Length;
-                            if (length1 > 44)
+                            for (int st = 22; st < length1; st += itemname.Length)
                             {
-                                itemname = Billprint.dttrans.Rows[k][1].ToString().Substring(22, 21);
+                                if (length1 - st > 22)
+                                {
+                                    itemname = Billprint.dttrans.Rows[k][1].ToString().Substring(st, 21);
+                                }
+                                else
+                                {
+                                    itemname = Billprint.dttrans.Rows[k][1].ToString().Substring(st, length1 - st);
+                                }
+
+                                nh1 = TextRenderer.MeasureText(itemname, printFontitemSSSS, amt);
+
+                                tokeny = topMargin + (total * printFonthead.GetHeight(ev.Graphics));
+                                ev.Graphics.DrawString(itemname, printFontitemSSSS, Brushes.Black, 0, tokeny - 25, new StringFormat());
+
+                                total++;
                             }
-                            else
-                            {
-                                itemname = Billprint.dttrans.Rows[k][1].ToString().Substring(22, Billprint.dttrans.Rows[k][1].ToString().Length - 22);
-                            }
-
-                            nh1 = TextRenderer.MeasureText(itemname, printFontitemSSSS, amt);
-
-                            tokeny = topMargin + (total * printFonthead.GetHeight(ev.Graphics));
-                            ev.Graphics.DrawString(itemname, printFontitemSSSS, Brushes.Black, 0, tokeny - 25, new StringFormat());
-
-                            total++;
                         }
 
                         if (Home.printoption[10, 1].ToString().Trim() == "TRUE")

@@ -1183,11 +1183,11 @@ namespace PointofSale.PLL
                         }
 
                         subtot += Convert.ToDecimal(amt);
-                        // Names over 22 characters print their first 21 characters on the item
-                        // row. The rest, from position 22 and cut to 21 characters, goes on the
-                        // next row.
+                        // Names over 22 characters print their first 22 characters on the item
+                        // row. The rest, from position 22, goes on the rows below, 21 characters
+                        // each (22 on the last).
                         if (PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Length > 22)
-                            barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(0, 21);
+                            barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(0, 22);
 
                         stringSize = TextRenderer.MeasureText(barcode, printFontitemSSSS, maxag);
                         yPos = topMargin + ((float)cnt * printFonthead.GetHeight(ev.Graphics));
@@ -1223,16 +1223,19 @@ namespace PointofSale.PLL
                         {
                             int length = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Length;
 
-                            if (length > 44)
-                                barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(22, 21);
-                            else
-                                barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(22, PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Length - 22);
+                            for (int st = 22; st < length; st += barcode.Length)
+                            {
+                                if (length - st > 22)
+                                    barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(st, 21);
+                                else
+                                    barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(st, length - st);
 
-                            stringSize = TextRenderer.MeasureText(barcode, printFontitemSSSS, maxag);
-                            yPos = topMargin + ((float)cnt * printFonthead.GetHeight(ev.Graphics));
-                            ev.Graphics.DrawString(barcode, printFontitemSSSS, Brushes.Black,
-                                0, yPos - 25, new StringFormat());
-                            cnt++;
+                                stringSize = TextRenderer.MeasureText(barcode, printFontitemSSSS, maxag);
+                                yPos = topMargin + ((float)cnt * printFonthead.GetHeight(ev.Graphics));
+                                ev.Graphics.DrawString(barcode, printFontitemSSSS, Brushes.Black,
+                                    0, yPos - 25, new StringFormat());
+                                cnt++;
+                            }
                         }
                     }
 
