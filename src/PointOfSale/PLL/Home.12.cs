@@ -86,8 +86,8 @@ namespace PointofSale.PLL
         private void paymodeloads()
         {
             txtpaygrandtot.Text = cls.decimals(Convert.ToDecimal(txtafterroundoff.Text));
-            txtpaybal.Text = cls.decimals(Convert.ToDecimal(txtafterroundoff.Text) - Convert.ToDecimal(txtpaypaid.Text));
             txtpaypaid.Text = cls.decimals(Convert.ToDecimal(paypaidamnt));
+            txtpaybal.Text = cls.decimals(Convert.ToDecimal(txtafterroundoff.Text) - Convert.ToDecimal(txtpaypaid.Text));
         }
         private void btnnumclick(object sender, EventArgs e)
         {
@@ -396,7 +396,7 @@ namespace PointofSale.PLL
 
         private void txtroundoff_Validated(object sender, EventArgs e)
         {
-            if (txtroundoff.Text == "")
+            if (txtroundoff.Text == "" || txtroundoff.Text == "-" || txtroundoff.Text == "." || txtroundoff.Text == "-.")
             {
                 txtroundoff.Text = "0";
             }
