@@ -102,6 +102,7 @@ namespace PointofSale.PLL
                     {
                         return;
                     }
+                    itemdisc.curamnt = (float.Parse(dttrans.Rows[selectedrow][15].ToString()) + float.Parse(dttrans.Rows[selectedrow][10].ToString()));
                     Form itmdisc = new itemdisc();
                     itmdisc.ShowDialog();
                     itmdisc.Close();                
@@ -113,7 +114,7 @@ namespace PointofSale.PLL
                         }
                         else if (itemdisc.discamnt != 0)
                         {
-                            dttrans.Rows[selectedrow][9] = itemdisc.discamnt / float.Parse(dttrans.Rows[selectedrow][8].ToString()) * 100;
+                            dttrans.Rows[selectedrow][9] = (itemdisc.discamnt * 100 / (100 + float.Parse(dttrans.Rows[selectedrow][12].ToString())) / float.Parse(dttrans.Rows[selectedrow][8].ToString())) * 100;
                         }
                         adrmveqty = 0;
                         addremoveqty();
@@ -184,7 +185,7 @@ namespace PointofSale.PLL
 
         private void editqtys()
         {
-            if (Gridtrans.Rows.Count > 0)
+            if (Gridtrans.Rows.Count > 0 && selectedrow >= 0 && selectedrow < dttrans.Rows.Count)
             {
                 string unitprice, grossamt, unittot;
                 string taxprice = "0";
@@ -585,11 +586,11 @@ namespace PointofSale.PLL
                 dttrans.Rows[j][18] = "";
                 dttrans.Rows[j][19] = "";
                 dttrans.Rows[j][20] = cls.decimals(Convert.ToDecimal(dt.Rows[j][14].ToString()));
-                dttrans.Rows[j][21] = dt.Rows[j][16].ToString();
-                dttrans.Rows[j][22] = dt.Rows[j][17].ToString();
+                dttrans.Rows[j][21] = dt.Rows[j][23].ToString();
+                dttrans.Rows[j][22] = dt.Rows[j][24].ToString();
                 dttrans.Rows[j][23] = dt.Rows[j][25].ToString();
                 dttrans.Rows[j][24] = dt.Rows[j][26].ToString();
-                dttrans.Rows[j][25] = dt.Rows[j][20].ToString(); ;
+                dttrans.Rows[j][25] = dt.Rows[j][27].ToString(); ;
                 dttrans.Rows[j][26] = cls.decimals(Convert.ToDecimal(Convert.ToDouble(dt.Rows[j][14].ToString()) * (Convert.ToDouble(100 + Convert.ToDouble(dt.Rows[j][19].ToString())) / 100)));
                 dttrans.Rows[j][27] = dttrans.Rows[j][6];
                 dttrans.Rows[j][28] = dttrans.Rows[j][8];
