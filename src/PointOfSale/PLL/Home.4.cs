@@ -564,7 +564,7 @@ namespace PointofSale.PLL
                 dttrans.Rows[cnt][7] = cls.decimals(Convert.ToDecimal(dt.Rows[i][6].ToString()));
                 dttrans.Rows[cnt][8] = cls.decimals(Convert.ToDecimal(dt.Rows[i][7].ToString()) * -1);
                 dttrans.Rows[cnt][9] = dt.Rows[i][8].ToString();
-                dttrans.Rows[cnt][10] = cls.decimals(Convert.ToDecimal(dt.Rows[i][9].ToString()));
+                dttrans.Rows[cnt][10] = cls.decimals(Convert.ToDecimal(dt.Rows[i][9].ToString()) * -1);
                 dttrans.Rows[cnt][11] = cls.decimals(Convert.ToDecimal(dt.Rows[i][10].ToString()) * -1);
                 dttrans.Rows[cnt][12] = dt.Rows[i][11].ToString();
                 dttrans.Rows[cnt][13] = dt.Rows[i][12].ToString();
