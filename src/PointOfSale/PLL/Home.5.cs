@@ -125,9 +125,9 @@ namespace PointofSale.PLL
                     returnsts = 1;
                 }
             }
-            Billprint.dt_data.Rows[0][9] = cls.decimals(Convert.ToDecimal(Single.Parse(txtamount.Text))).Replace(",","");
+            Billprint.dt_data.Rows[0][9] = cls.decimals(Convert.ToDecimal(txtamount.Text)).Replace(",","");
                       
-            Billprint.dt_data.Rows[0][10]=(cls.decimals(Convert.ToDecimal(Single.Parse(txtvatamnt.Text))).Replace(",", "" ));
+            Billprint.dt_data.Rows[0][10]=(cls.decimals(Convert.ToDecimal(txtvatamnt.Text)).Replace(",", "" ));
             Billprint.dt_data.Rows[0][11]=(cls.decimals(Convert.ToDecimal(txtafterroundoff.Text)).Replace(",", ""));
             Billprint.dt_data.Rows[0][12] = (cls.decimals(Convert.ToDecimal(editpaid)).Replace(",", ""));
             Billprint.dt_data.Rows[0][13] = (cls.decimals(Convert.ToDecimal(txtnetamnt.Text) - Convert.ToDecimal(editpaid)).Replace(",", ""));
