@@ -668,13 +668,12 @@ namespace PointofSale.PLL
                         // printed row for the printed figure to stay right.
                         PointofSale.PLL.Print.Billprint.dt_data.Rows[0][9] = cls.decimals(Convert.ToDecimal(PointofSale.PLL.Print.Billprint.dt_data.Rows[0][9]) - Convert.ToDecimal(PointofSale.PLL.Print.Billprint.dt_data.Rows[0][14]));
                         // Labels and values are split on newline and paired by position. Here the
-                        // first line of column 17 sits beside column 11 (the same value as Net
-                        // Amount), and its later lines take the lines of column 12. The trailing
+                        // lines of column 17 take the lines of column 12. The trailing
                         // zero lands on Balance only when the line counts agree.
                         address = "Total\nDiscount\nVat Exclusive\nVAT\nNet Amount\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][17].ToString().Replace("\r", "") + "\nBalance";
                         // The value order must match the label order in address exactly. Inserting
                         // a label without a matching value shifts every later figure one row.
-                        strtax = cls.decimals(itemtotal) + "\n" + Convert.ToDecimal(PointofSale.PLL.Print.Billprint.dt_data.Rows[0][14].ToString().Replace("\n", "")) + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][9].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][10].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][11].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][11].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][12].ToString().Replace("\r", "") + "\n" + cls.decimals(0);
+                        strtax = cls.decimals(itemtotal) + "\n" + Convert.ToDecimal(PointofSale.PLL.Print.Billprint.dt_data.Rows[0][14].ToString().Replace("\n", "")) + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][9].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][10].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][11].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][12].ToString().Replace("\r", "") + "\n" + cls.decimals(0);
                         // itpnt is the number of leading labels drawn here, before the VAT table.
                         // The rest, such as payment lines and Balance, are drawn by the second
                         // pass further down.
@@ -695,7 +694,7 @@ namespace PointofSale.PLL
                     {
                         PointofSale.PLL.Print.Billprint.dt_data.Rows[0][9] = cls.decimals(Convert.ToDecimal(PointofSale.PLL.Print.Billprint.dt_data.Rows[0][9]) - Convert.ToDecimal(PointofSale.PLL.Print.Billprint.dt_data.Rows[0][14]));
                         address = "Total\nDiscount\nNet Amount\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][17].ToString().Replace("\r", "") + "\nBalance";
-                        strtax = cls.decimals(itemtotal) + "\n" + Convert.ToDecimal(PointofSale.PLL.Print.Billprint.dt_data.Rows[0][14].ToString().Replace("\n", "")) + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][11].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][11].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][12].ToString().Replace("\r", "") + "\n" + cls.decimals(0);
+                        strtax = cls.decimals(itemtotal) + "\n" + Convert.ToDecimal(PointofSale.PLL.Print.Billprint.dt_data.Rows[0][14].ToString().Replace("\n", "")) + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][11].ToString().Replace("\n", "") + "\n" + PointofSale.PLL.Print.Billprint.dt_data.Rows[0][12].ToString().Replace("\r", "") + "\n" + cls.decimals(0);
                         itpnt = 5;
                     }
                     else
