@@ -674,8 +674,8 @@ namespace PointofSale.PLL
             }
             panel6.Visible = true;
             txtsearch.Focus();
-            fromdatepicker.Value = Convert.ToDateTime(DateTime.Now.ToString("dd/MM/yyyy"));
-            todatepicker.Value = Convert.ToDateTime(DateTime.Now.ToString("dd/MM/yyyy"));
+            fromdatepicker.Value = DateTime.Today;
+            todatepicker.Value = DateTime.Today;
 
         }
 
