@@ -395,7 +395,7 @@ namespace PointofSale.PLL
             {
                 // Any amount still in the box is recorded as a payment row before the balance
                 // checks run.
-                if (float.Parse(txtpayamnt.Text) != 0)
+                if (txtpayamnt.Text != "" && float.Parse(txtpayamnt.Text) != 0)
                 {
                     payadd();
                 }
