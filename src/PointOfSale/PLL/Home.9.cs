@@ -79,7 +79,15 @@ namespace PointofSale.PLL
 
                 if (searchsno != 0 || returnid != 0)
                 {
-                    transaction_id = returnid;
+                    if (returnid != 0)
+                    {
+                        transaction_id = returnid;
+                    }
+                    else if (dttrans.AsEnumerable().Count(row => row.Field<decimal>("Quantity1") < 0) > 0)
+                    {
+                        qry = "  insert into Tbl_Transactionid values ('" + transaction_id + "','" + returnvchno + "')";
+                        dl.excQry(qry);
+                    }
                     transactiondate = Convert.ToDateTime(editdate).ToString("dd/MM/yyyy H:mm:ss");
                     chdate = Convert.ToDateTime(editdate).ToString("MM/dd/yyyy H:mm:ss");
                 }
