@@ -112,6 +112,7 @@ namespace PointofSale.PLL
 
         void weightscale()
         {
+            itemid = "";
             if (txtitemsearch.Text.Length >= Convert.ToInt32(totdigits))
             {
                 plucode = txtitemsearch.Text.Substring(identitycode.Length, WEIGNCOUNT);
@@ -266,6 +267,7 @@ namespace PointofSale.PLL
 
         void stkcheck()
         {
+            negstk = 0;
             try
             {
                 if (itemid != "")
