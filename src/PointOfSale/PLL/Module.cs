@@ -184,6 +184,7 @@ namespace PointofSale.PLL
                             primarygrp = Convert.ToString(sreader.GetValue(1));
                         }
                     }
+                    sreader.Close();
                 }
                 while (primarygrp == "Y");
             }
@@ -956,11 +957,11 @@ namespace PointofSale.PLL
                 {
                     if (saletyp == "")
                     {
-                        this.qry = "select vatex from tbl_cust_saleprice where cust_type='2' and (item_id='" + itemid + "' and unit ='" + unitid + "' and barcode ='" + safebarcode + "') or (item_id='" + itemid + "' and unit ='" + unitid + "' )";
+                        this.qry = "select vatex from tbl_cust_saleprice where cust_type='2' and ((item_id='" + itemid + "' and unit ='" + unitid + "' and barcode ='" + safebarcode + "') or (item_id='" + itemid + "' and unit ='" + unitid + "' ))";
                     }
                     else
                     {
-                        this.qry = "select vatincl from tbl_cust_saleprice where cust_type='2' and (item_id='" + itemid + "' and unit ='" + unitid + "' and barcode ='" + safebarcode + "') or (item_id='" + itemid + "' and unit ='" + unitid + "' )";
+                        this.qry = "select vatincl from tbl_cust_saleprice where cust_type='2' and ((item_id='" + itemid + "' and unit ='" + unitid + "' and barcode ='" + safebarcode + "') or (item_id='" + itemid + "' and unit ='" + unitid + "' ))";
                     }
                     str = this.dl.excScalar(this.qry);
                     if ((str == "") || (ps == "P"))
