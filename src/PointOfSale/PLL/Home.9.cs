@@ -274,7 +274,7 @@ namespace PointofSale.PLL
                     }
                     if (chdate.Contains("0001"))
                     {
-                        chdate = DateTime.Now.ToString("dd/MM/yyyy H:mm:ss");
+                        chdate = DateTime.Now.ToString("MM/dd/yyyy H:mm:ss");
                       }
                     
                     

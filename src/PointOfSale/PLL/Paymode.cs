@@ -405,7 +405,7 @@ namespace PointofSale.PLL
                     k = i;
                     paymodename = paymodename.Replace(dtpaid.Rows[k][2].ToString(), "").Replace("\n", "");
                     txtpaid.Text = cls.decimals(Convert.ToDecimal(float.Parse(txtpaid.Text) - float.Parse(dtpaid.Rows[i][2].ToString())));
-                    txtpaid.Text = cls.decimals(Convert.ToDecimal(float.Parse(txtbal.Text) - float.Parse(txtpaid.Text)));
+                    txtbal.Text = cls.decimals(Convert.ToDecimal(float.Parse(txtgrandtot.Text) - float.Parse(txtpaid.Text)));
 
                     break;                    
                 }
@@ -484,7 +484,8 @@ namespace PointofSale.PLL
         {
             if (e.KeyCode == Keys.Return)
             {
-                if (float.Parse(txtamnt.Text) != 0 && float.Parse(txtamnt.Text) > 0)
+                float enteredamnt;
+                if (float.TryParse(txtamnt.Text, out enteredamnt) && enteredamnt > 0)
                 {
                     if (dtpaid.Rows.Count == 0)
                     {
@@ -835,7 +836,7 @@ namespace PointofSale.PLL
 
                 if(transdate.Contains("0001"))
                 {
-                    transdate = DateTime.Now.ToString("dd/MM/yyyy H:mm:ss");                                  
+                    transdate = DateTime.Now.ToString("MM/dd/yyyy H:mm:ss");                                  
                 }
 
                 salessts = 0;
