@@ -34,6 +34,9 @@ namespace CrystalDecisions.CrystalReports.Engine
         /// <summary>The report file loaded; null until Load.</summary>
         internal virtual string ReportName { get { return fileName; } }
 
+        /// <summary>True once Load has found its file.</summary>
+        public bool IsLoaded { get { return ReportName != null; } }
+
         public void Load(string filename)
         {
             if (!File.Exists(filename))

@@ -41,7 +41,6 @@ namespace PointofSale.PLL.Print
                     // Rows are cleared before the merge so that loading again does not append this
                     // bill's items to the previous ones.
                     dt_reports.Rows.Clear();
-                    dt_data.Rows.Clear();
 
                     dt_reports.Merge(dttrans);
                     report.Database.Tables["itemtbl"].SetDataSource(dt_reports);
@@ -60,7 +59,6 @@ namespace PointofSale.PLL.Print
                         report.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Crystalsalesprnt.rpt"));
 
                         dt_reports.Rows.Clear();
-                        dt_data.Rows.Clear();
                         dt_reports.Merge(dttrans);
                         report.Database.Tables["itemtbl"].SetDataSource(dt_reports);
                         report.Database.Tables["saledata"].SetDataSource(dt_data);
@@ -154,13 +152,13 @@ namespace PointofSale.PLL.Print
             }
             catch (Exception)
             {
-                // On any failure the report is printed the configured number of times with
+                // On any failure a loaded report is printed the configured number of times with
                 // whatever template and settings it had reached, then the form closes.
                 PrinterSettings ps = new PrinterSettings();
                 Console.WriteLine(ps.PrinterName);
                 qry = "select printcopies from restoconfig";
                 int copies = dl.intscalar(qry);
-                for (int i = 0; i < copies; i++)
+                for (int i = 0; report.IsLoaded && i < copies; i++)
                 {
                     report.PrintToPrinter(1, false, 0, 0);
                 }
