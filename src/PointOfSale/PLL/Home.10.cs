@@ -256,6 +256,7 @@ namespace PointofSale.PLL
                         entry1 = entry2 = entry3 = entry4 = entry5 = entry6 = cutsts = itemrowcnt = 0;
                         newwcnt = 0;
                         arraycnt = 0;
+                        Print.Billprint.dt_data.Rows[0][9] = cls.decimals(Convert.ToDecimal((this.netval - this.payreturnnetval + discamnt))).Replace(",", "");
 
 
                         StreamReader str = new StreamReader(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "printerconfig.txt"));

@@ -1348,6 +1348,7 @@ namespace PointofSale.PLL
                             entry1 = entry2 = entry3 = entry4 = entry5 = entry6 = cutsts = itemrowcnt = 0;
                             newwcnt = 0;
                             arraycnt = 0;
+                            Billprint.dt_data.Rows[0][9] = cls.decimals(Convert.ToDecimal(tottaxableamnt - returnnetval + itemdisc)).Replace(",", "");
                             StreamReader sr1 = new StreamReader(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "printerconfig.txt"));
                             string thePrinter = sr1.ReadLine();
                             thePrinter = thePrinter.Replace("\n", "");

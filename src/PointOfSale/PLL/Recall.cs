@@ -479,8 +479,8 @@ namespace PointofSale.PLL
 
             // These fields hold text with commas removed. pd_PrintPages parses Total, Vat, Netamt
             // and Discount back with Convert.ToDecimal.
-            PLL.Print.Billprint.dt_data.Rows[0][9] = (cls.decimals(Convert.ToDecimal(float.Parse(txtamount))).Replace(",", ""));
-            PLL.Print.Billprint.dt_data.Rows[0][10] = (cls.decimals(Convert.ToDecimal(float.Parse(txtvatamnt))).Replace(",", ""));
+            PLL.Print.Billprint.dt_data.Rows[0][9] = (cls.decimals(Convert.ToDecimal(txtamount)).Replace(",", ""));
+            PLL.Print.Billprint.dt_data.Rows[0][10] = (cls.decimals(Convert.ToDecimal(txtvatamnt)).Replace(",", ""));
             PLL.Print.Billprint.dt_data.Rows[0][11] = (cls.decimals(Convert.ToDecimal(txtafterroundoff)).Replace(",", ""));
             // editpaid is only read in this class, so it stays 0. Paid prints as zero and Balance
             // equals txtnetamnt, which is the total before round-off.
@@ -496,7 +496,7 @@ namespace PointofSale.PLL
             dt = dl.dts(qry);
             if (Convert.ToString(dt.Rows[0][0]).Trim() == "Yes")
             {
-                PLL.Print.Billprint.dt_data.Rows[0][15] = "No of Items :" + Home.dttrans.Rows.Count;
+                PLL.Print.Billprint.dt_data.Rows[0][15] = "No of Items :" + dttrans.Rows.Count;
             }
 
             if (Convert.ToString(dt.Rows[0][0]).Trim() == "Yes")
@@ -507,7 +507,7 @@ namespace PointofSale.PLL
                     PLL.Print.Billprint.dt_data.Rows[0][15] = PLL.Print.Billprint.dt_data.Rows[0][15] + "\n\nCustomer Signature\n\n";
             }
 
-            qry = "select trn from tblaccounts where id ='" + sqltext(Home.customerid) + "'";
+            qry = "select trn from tblaccounts where id ='" + sqltext(customerid) + "'";
             PLL.Print.Billprint.dt_data.Rows[0][26] = (dl.excScalar(qry));
 
             StreamReader filenn = new StreamReader(System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "printerconfig.txt"));
@@ -592,6 +592,7 @@ namespace PointofSale.PLL
                             // start with newwcnt at 6 and skip the header and items.
                             entry1 = entry2 = entry3 = entry4 = entry5 = entry6 = itemrowcnt = cutsts = 0;
                             newwcnt = 0; arraycnt = 0;
+                            PLL.Print.Billprint.dt_data.Rows[0][9] = (cls.decimals(Convert.ToDecimal(txtamount)).Replace(",", ""));
 
                             filenn = new StreamReader(System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "printerconfig.txt"));
                             // The printer name is the raw first line from ReadLine. Unlike the
@@ -985,7 +986,7 @@ namespace PointofSale.PLL
                     cnt++;
                 }
 
-                // The VAT No row appears only when a TRN was found for Home.customerid.
+                // The VAT No row appears only when a TRN was found for the bill's customer.
                 if (Convert.ToString(PLL.Print.Billprint.dt_data.Rows[0][26].ToString()) != "")
                 {
                     stringSize = TextRenderer.MeasureText("VAT No", printFontother, maxag);
