@@ -86,6 +86,7 @@ namespace PointofSale.PLL
             cmbclctnexec.ValueMember = "Id";
             cmbclctnexec.SelectedIndex = -1;
             searchnum = 0;
+            lbltransid.Text = "";
             txtnarration.Text = "";
             txtref.Text = "";
             txtbank.Text = "";
@@ -290,7 +291,7 @@ namespace PointofSale.PLL
                         i = Convert.ToInt32(db.insert_transactions(vch_type, 1, txtvchno.Text, ac_id,
                             dr_cr, amount, txtnarration.Text, grp_id, primary_grp_id, invdate.ToString("MM/dd/yyyy"), transaction_id, sts, Home.fyid));
 
-                        qry = "insert into Tbl_payment values ('" + txtvchno.Text + "','" + sqltext(txtref.Text) + "'," +
+                        qry = "insert into Tbl_payment values ('" + sqltext(txtvchno.Text) + "','" + sqltext(txtref.Text) + "'," +
                             "'" + account + "','" + dr_cr + "','" + invdate.ToString("MM/dd/yyyy") + "','" + sqltext(txtnarration.Text) + "'," +
                             "'" + amount + "','" + transaction_id + "','" + collectionexecu + "','" + sqltext(dt_trans.Rows[j][1].ToString()) + "')";
                         i = dl.excQry(qry);
@@ -299,12 +300,12 @@ namespace PointofSale.PLL
                     // 1,250.00 is stored as 1250.00.
                     qry = "insert into Tbl_paymentdetails values ('" + invdate.ToString("MM/dd/yyyy") + "','" + debitacnt + "'," +
                         "'" + lbldebit.Text.Replace(",", "") + "','" + creditacnt + "','" + lblcredit.Text.Replace(",", "") + "'," +
-                        "'" + txtvchno.Text + "','" + transaction_id + "','" + sqltext(txtnarration.Text) + "'," +
-                        "'" + Home.counter + "','" + Home.userid + "','','" + Home.dayid + "','" + Home.shiftid + "','" + Home.location + "','1','" + txtvchno.Text + "')";
+                        "'" + sqltext(txtvchno.Text) + "','" + transaction_id + "','" + sqltext(txtnarration.Text) + "'," +
+                        "'" + Home.counter + "','" + Home.userid + "','','" + Home.dayid + "','" + Home.shiftid + "','" + Home.location + "','1','" + sqltext(txtvchno.Text) + "')";
                     i = dl.excQry(qry);
                     // Links the transaction id to the voucher number. Only the new-voucher path
                     // writes it, and Btndelete removes it.
-                    qry = "insert into Tbl_Transactionid values ('" + transaction_id + "','" + txtvchno.Text + "')";
+                    qry = "insert into Tbl_Transactionid values ('" + transaction_id + "','" + sqltext(txtvchno.Text) + "')";
                     i = dl.excQry(qry);
 
                     // The cheque row takes the credit total as its amount and starts as Pending
@@ -312,7 +313,7 @@ namespace PointofSale.PLL
                     if (rdbcheck.Checked)
                     {
                         qry = "Insert into Tbl_pdc values ('" + sqltext(txtcheckno.Text) + "','" + sqltext(txtbank.Text) + "','" + datepickercheck.Value.ToString("MM/dd/yyyy") + "'," +
-                            "'" + lblcredit.Text.Replace(",", "") + "','" + transaction_id + "','" + txtvchno.Text + "','" + sqltext(txtref.Text) + "'," +
+                            "'" + lblcredit.Text.Replace(",", "") + "','" + transaction_id + "','" + sqltext(txtvchno.Text) + "','" + sqltext(txtref.Text) + "'," +
                             "'Pending','" + pdcflg + "','Payment','" + datePickervch.Value.ToString("MM/dd/yyyy") + "','" + debitacnt + "','1900-01-01','"+creditacnt+"')";
                         i = dl.excQry(qry);
                     }
@@ -424,21 +425,21 @@ namespace PointofSale.PLL
                         i = Convert.ToInt32(db.insert_transactions(vch_type, 1, txtvchno.Text, ac_id,
                             dr_cr, amount, txtnarration.Text, grp_id, primary_grp_id, invdate.ToString("MM/dd/yyyy"), transaction_id, sts, Home.fyid));
 
-                        qry = "insert into Tbl_payment values ('" + txtvchno.Text + "','" + sqltext(txtref.Text) + "'," +
+                        qry = "insert into Tbl_payment values ('" + sqltext(txtvchno.Text) + "','" + sqltext(txtref.Text) + "'," +
                             "'" + account + "','" + dr_cr + "','" + invdate.ToString("MM/dd/yyyy") + "','" + sqltext(txtnarration.Text) + "'," +
                             "'" + amount + "','" + transaction_id + "','" + collectionexecu + "','" + sqltext(dt_trans.Rows[j][1].ToString()) + "')";
                         i = dl.excQry(qry);
                     }
                     qry = "insert into Tbl_paymentdetails values ('" + invdate.ToString("MM/dd/yyyy") + "','" + debitacnt + "'," +
                         "'" + lbldebit.Text.Replace(",", "") + "','" + creditacnt + "','" + lblcredit.Text.Replace(",", "") + "'," +
-                        "'" + txtvchno.Text + "','" + transaction_id + "','" + sqltext(txtnarration.Text) + "'," +
-                        "'" + Home.counter + "','" + Home.userid + "','','" + Home.dayid + "','" + Home.shiftid + "','" + Home.location + "','1','" + txtvchno.Text + "')";
+                        "'" + sqltext(txtvchno.Text) + "','" + transaction_id + "','" + sqltext(txtnarration.Text) + "'," +
+                        "'" + Home.counter + "','" + Home.userid + "','','" + Home.dayid + "','" + Home.shiftid + "','" + Home.location + "','1','" + sqltext(txtvchno.Text) + "')";
                     i = dl.excQry(qry);
 
                     if (rdbcheck.Checked)
                     {
                         qry = "Insert into Tbl_pdc values ('" + sqltext(txtcheckno.Text) + "','" + sqltext(txtbank.Text) + "','" + datepickercheck.Value.ToString("MM/dd/yyyy") + "'," +
-                            "'" + lblcredit.Text.Replace(",", "") + "','" + transaction_id + "','" + txtvchno.Text + "','" + sqltext(txtref.Text) + "'," +
+                            "'" + lblcredit.Text.Replace(",", "") + "','" + transaction_id + "','" + sqltext(txtvchno.Text) + "','" + sqltext(txtref.Text) + "'," +
                             "'Pending','" + pdcflg + "','Payment','" + datePickervch.Value.ToString("MM/dd/yyyy") + "','" + debitacnt + "','1900-01-01','"+creditacnt+"')";
                         i = dl.excQry(qry);
                     }

@@ -138,6 +138,7 @@ namespace PointofSale.PLL
             cmbclctnexec.SelectedIndex = -1;
 
             searchnum = 0;
+            lbltransid.Text = "";
             txtnarration.Text = "";
             txtref.Text = "";
             txtbank.Text = "";
@@ -446,25 +447,25 @@ namespace PointofSale.PLL
                         }
                         i = Convert.ToInt32(db.insert_transactions(vch_type, 1, txtvchno.Text, ac_id, dr_cr, amount, txtnarration.Text, grp_id, primary_grp_id, invdate.ToString("MM/dd/yyyy"), transaction_id, sts, Home.fyid));
 
-                        qry = "insert into Tbl_Receipt values ('" + txtvchno.Text + "','" + sqlstr(txtref.Text) + "','" + account + "','" + dr_cr + "','" + invdate.ToString("MM/dd/yyyy") + "','" + sqlstr(txtnarration.Text) + "','" + amount + "','" + transaction_id + "','" + collectionexecu + "','" + sqlstr(dt_trans.Rows[j][1].ToString()) + "')"; 
+                        qry = "insert into Tbl_Receipt values ('" + sqlstr(txtvchno.Text) + "','" + sqlstr(txtref.Text) + "','" + account + "','" + dr_cr + "','" + invdate.ToString("MM/dd/yyyy") + "','" + sqlstr(txtnarration.Text) + "','" + amount + "','" + transaction_id + "','" + collectionexecu + "','" + sqlstr(dt_trans.Rows[j][1].ToString()) + "')";
                         i = dl.excQry(qry);
                     }
 
                     // One summary row per receipt. Commas are stripped from the formatted totals,
                     // so "1,250.000" is stored as "1250.000".
-                    qry = "insert into Tbl_receiptdetails values ('" + invdate.ToString("MM/dd/yyyy") + "','" + debitacnt + "','" + lbldebit.Text.Replace(",", "") + "','" + creditacnt + "','" + lblcredit.Text.Replace(",", "") + "','" + txtvchno.Text + "','" + transaction_id + "','" + Home.counter + "','" + Home.userid + "','" + sqlstr(txtref.Text) + "','" + Home.dayid + "','" + Home.shiftid + "','" + Home.location + "','1','"+txtvchno.Text+"')"; 
+                    qry = "insert into Tbl_receiptdetails values ('" + invdate.ToString("MM/dd/yyyy") + "','" + debitacnt + "','" + lbldebit.Text.Replace(",", "") + "','" + creditacnt + "','" + lblcredit.Text.Replace(",", "") + "','" + sqlstr(txtvchno.Text) + "','" + transaction_id + "','" + Home.counter + "','" + Home.userid + "','" + sqlstr(txtref.Text) + "','" + Home.dayid + "','" + Home.shiftid + "','" + Home.location + "','1','"+sqlstr(txtvchno.Text)+"')";
                     i = dl.excQry(qry);
           
                     // Links the transaction id to its voucher number. Btndelete removes this row,
                     // but an update keeps it.
-                    qry = "insert into Tbl_Transactionid values ('" + transaction_id + "','" + txtvchno.Text + "')";
+                    qry = "insert into Tbl_Transactionid values ('" + transaction_id + "','" + sqlstr(txtvchno.Text) + "')";
                     i = dl.excQry(qry);
 
                     // A cheque row is written only for cheque receipts, with status Pending and
                     // the current pdcflg value.
                     if (rdbcheck.Checked)
                     {
-                        qry = "Insert into Tbl_pdc values ('" + sqlstr(txtcheckno.Text) + "','" + sqlstr(txtbank.Text) + "','" + datepickercheck.Value.ToString("MM/dd/yyyy") + "','" + lblcredit.Text.Replace(",", "") + "','" + transaction_id + "','"+txtvchno.Text+"','" + sqlstr(txtref.Text) + "','Pending','" + pdcflg + "','Receipt','" + datePickervch.Value.ToString("MM/dd/yyyy") + "','" + creditacnt + "','1900-01-01','" + debitacnt + "')"; 
+                        qry = "Insert into Tbl_pdc values ('" + sqlstr(txtcheckno.Text) + "','" + sqlstr(txtbank.Text) + "','" + datepickercheck.Value.ToString("MM/dd/yyyy") + "','" + lblcredit.Text.Replace(",", "") + "','" + transaction_id + "','"+sqlstr(txtvchno.Text)+"','" + sqlstr(txtref.Text) + "','Pending','" + pdcflg + "','Receipt','" + datePickervch.Value.ToString("MM/dd/yyyy") + "','" + creditacnt + "','1900-01-01','" + debitacnt + "')";
                         i = dl.excQry(qry);
                     }
 
@@ -581,16 +582,16 @@ namespace PointofSale.PLL
                         }
                         i = Convert.ToInt32(db.insert_transactions(vch_type, 1, txtvchno.Text, ac_id, dr_cr, amount, txtnarration.Text, grp_id, primary_grp_id, invdate.ToString("MM/dd/yyyy"), transaction_id, sts, Home.fyid));
 
-                        qry = "insert into Tbl_Receipt values ('" + txtvchno.Text + "','" + sqlstr(txtref.Text) + "','" + account + "','" + dr_cr + "','" + invdate.ToString("MM/dd/yyyy") + "','" + sqlstr(txtnarration.Text) + "','" + amount + "','" + transaction_id + "','" + collectionexecu + "','" + sqlstr(dt_trans.Rows[j][1].ToString()) + "')";
+                        qry = "insert into Tbl_Receipt values ('" + sqlstr(txtvchno.Text) + "','" + sqlstr(txtref.Text) + "','" + account + "','" + dr_cr + "','" + invdate.ToString("MM/dd/yyyy") + "','" + sqlstr(txtnarration.Text) + "','" + amount + "','" + transaction_id + "','" + collectionexecu + "','" + sqlstr(dt_trans.Rows[j][1].ToString()) + "')";
                         i = dl.excQry(qry);
                     }
 
-                    qry = "insert into Tbl_receiptdetails values ('" + invdate.ToString("MM/dd/yyyy") + "','" + debitacnt + "','" + lbldebit.Text.Replace(",", "") + "','" + creditacnt + "','" + lblcredit.Text.Replace(",", "") + "','" + txtvchno.Text + "','" + transaction_id + "','" + Home.counter + "','" + Home.userid + "','" + sqlstr(txtref.Text) + "','" + Home.dayid + "','" + Home.shiftid + "','" + Home.location + "','1','"+txtvchno.Text+"')"; 
+                    qry = "insert into Tbl_receiptdetails values ('" + invdate.ToString("MM/dd/yyyy") + "','" + debitacnt + "','" + lbldebit.Text.Replace(",", "") + "','" + creditacnt + "','" + lblcredit.Text.Replace(",", "") + "','" + sqlstr(txtvchno.Text) + "','" + transaction_id + "','" + Home.counter + "','" + Home.userid + "','" + sqlstr(txtref.Text) + "','" + Home.dayid + "','" + Home.shiftid + "','" + Home.location + "','1','"+sqlstr(txtvchno.Text)+"')";
                     i = dl.excQry(qry);
 
                     if (rdbcheck.Checked)
                     {
-                        qry = "Insert into Tbl_pdc values ('" + sqlstr(txtcheckno.Text) + "','" + sqlstr(txtbank.Text) + "','" + datepickercheck.Value.ToString("MM/dd/yyyy") + "','" + lblcredit.Text.Replace(",", "") + "','" + transaction_id + "','"+txtvchno.Text+"','" + sqlstr(txtref.Text) + "','Pending','" + pdcflg + "','Receipt','" + datePickervch.Value.ToString("MM/dd/yyyy") + "','" + creditacnt + "','1900-01-01','" + debitacnt + "')"; 
+                        qry = "Insert into Tbl_pdc values ('" + sqlstr(txtcheckno.Text) + "','" + sqlstr(txtbank.Text) + "','" + datepickercheck.Value.ToString("MM/dd/yyyy") + "','" + lblcredit.Text.Replace(",", "") + "','" + transaction_id + "','"+sqlstr(txtvchno.Text)+"','" + sqlstr(txtref.Text) + "','Pending','" + pdcflg + "','Receipt','" + datePickervch.Value.ToString("MM/dd/yyyy") + "','" + creditacnt + "','1900-01-01','" + debitacnt + "')";
                         i = dl.excQry(qry);
                     }
 
@@ -762,8 +763,11 @@ namespace PointofSale.PLL
                         dt_trans.Rows[i][3] = cls.decimals(Convert.ToDecimal(0));
                         credit = credit + float.Parse(edit_trans.Rows[j][6].ToString());
                         party = Convert.ToInt32(edit_trans.Rows[j][3]);
+                        customer = edit_trans.Rows[j][4].ToString();
+                        custid = party;
                     }
                 }
+                totamnt = credit;
                 totdis();
                 cmbdrcr.Focus();
                 gridtrans.DataSource = dt_trans;
@@ -1053,8 +1057,8 @@ namespace PointofSale.PLL
         }
         private void print()
         {
-            // customer, custid and totamnt are set during save, so the slip reflects the last
-            // saved receipt.
+            // customer, custid and totamnt are set during save and edit_load, so the slip
+            // reflects the last saved or loaded receipt.
             print("CASH  RECEIPT", customer, custid, totamnt, txtvchno.Text, datePickervch.Value);
         }
         /// <summary>
