@@ -146,7 +146,7 @@ namespace PointofSale.PLL
                         {
 
                             temp = ConvertTens(p) + thou[count];
-                            MyNumber = MyNumber.Substring(0, MyNumber.Length);
+                            MyNumber = MyNumber.Substring(0, MyNumber.Length - 2);
                         }
                         else
                         {
