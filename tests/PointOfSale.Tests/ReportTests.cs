@@ -123,6 +123,14 @@ namespace PointOfSale.Tests
             Assert.Equal(vch, Ui.Get<TextBox>(form, "txtvchno").Text);
             Assert.Equal(2, Ui.Get<DataGridView>(form, "gridtrans").Rows.Count);
 
+            // An update leaves a blank form, whose Delete finds no receipt to remove.
+            Ui.Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
+            Ui.Click(form, "btnsave_Click");
+            Ui.Answer(DialogResult.Yes, DialogResult.OK);
+            Ui.Click(form, "Btndelete_Click");
+            Assert.Equal("150", db.excScalar("select Debitamnt from Tbl_receiptdetails where transactionid=@p0", transid));
+
+            Ui.Pick<ViewReceipt>(form, "Btnsearch_Click", "Gridvoucher", transid);
             Ui.Answer(DialogResult.Yes, DialogResult.OK);
             Ui.Click(form, "Btndelete_Click");
             Assert.Equal("0", db.excScalar("select count(*) from Tbl_receiptdetails where transactionid=@p0", transid));

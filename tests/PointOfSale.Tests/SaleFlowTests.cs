@@ -192,6 +192,11 @@ namespace PointOfSale.Tests
             Assert.Equal(vchno, Ui.Get<TextBox>(home, "txtvchno").Text);
             Assert.Equal(new[] { "1", "2" }, Home.dttrans.Rows.Cast<DataRow>().Select(r => r[2].ToString()));
             Assert.Equal(10.0, Convert.ToDouble(Home.dttrans.Rows[1][9]));
+            // A return taken on the opened bill is saved under a transaction id of its own.
+            Ui.Click(home, "btnreturn_Click");
+            Pos.Scan(home, "1002");
+            Pos.Pay(home);
+            Assert.Equal("0", dp.excScalar("select count(*) from Tbl_salesreturnmaster where Transactionid=0"));
             Pos.Close(home);
         }
 
