@@ -356,7 +356,7 @@ CREATE TABLE Tbl_itembalance (
 )
 GO
 
--- Every stock movement. Inserted with VALUES in this column order (Home.9, Paymode).
+-- Every stock movement. Inserted with VALUES in this column order (Home.Save, Paymode).
 CREATE TABLE Tbl_itemtransactionlog (
     Trans_type nvarchar(50) NOT NULL,
     item int NOT NULL,
@@ -493,7 +493,7 @@ CREATE TABLE Tbl_salemaster (
 )
 GO
 
--- Return lines. Inserted with VALUES in this column order (Home.9, Paymode).
+-- Return lines. Inserted with VALUES in this column order (Home.Save, Paymode).
 CREATE TABLE Tbl_salesreturnmaster (
     voucher_seriesid int NOT NULL DEFAULT 0,
     vch_no nvarchar(50) NOT NULL DEFAULT '',
@@ -571,7 +571,7 @@ CREATE TABLE Tbl_billsundry (
 )
 GO
 
--- Held bills. Both are inserted with VALUES in this column order (Home.3).
+-- Held bills. Both are inserted with VALUES in this column order (Home.DiscountHold).
 CREATE TABLE Holdbilldetails (
     Transid int IDENTITY(1,1) PRIMARY KEY,
     customer int NOT NULL DEFAULT 0,
