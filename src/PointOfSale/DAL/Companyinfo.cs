@@ -35,7 +35,7 @@ namespace PointofSale.DAL
                 string[] Confg = a.Split('|');
                 if (Configcontent.Contains('|'))
                 {
-                    int numberOf = 0; ;
+                    int numberOf = 0;
                     numberOf = Configcontent.Split('|').Length - 1;
                     if (numberOf == 0)
                     {

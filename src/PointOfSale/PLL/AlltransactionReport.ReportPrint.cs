@@ -152,7 +152,7 @@ namespace PointofSale.PLL
 
             float a = ev.Graphics.DpiX;
 
-            StringBuilder msg = new StringBuilder(); ;
+            StringBuilder msg = new StringBuilder();
 
             msg.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
             msg.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
@@ -335,7 +335,7 @@ namespace PointofSale.PLL
 
             float a = ev.Graphics.DpiX;
 
-            StringBuilder msg = new StringBuilder(); ;
+            StringBuilder msg = new StringBuilder();
 
             msg.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
             msg.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
@@ -490,7 +490,7 @@ namespace PointofSale.PLL
 
             float a = ev.Graphics.DpiX;
 
-            StringBuilder msg = new StringBuilder(); ;
+            StringBuilder msg = new StringBuilder();
 
             msg.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
             msg.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));

@@ -579,7 +579,7 @@ namespace PointofSale.PLL
             int num = 0;
             float y = 0f;
             string s = "";
-            this.linesPerPage = float.Parse("6.768");
+            this.linesPerPage = 6.768f;
             Size proposedSize = new Size(int.MaxValue, int.MinValue);
             num = 0;
             s = Dayend.dt_data.Rows[0][0].ToString();

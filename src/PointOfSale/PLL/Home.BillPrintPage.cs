@@ -42,7 +42,7 @@ namespace PointofSale.PLL
             sb.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
             sb.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
             sb.AppendLine(ev.PageSettings.PrinterResolution.ToString());
-            linesPerPage = float.Parse("6.768");
+            linesPerPage = 6.768f;
             Size proposedSize = new Size(2147483647, -2147483648);
             // The logo is queried on every call, so it is drawn at the top of every page.
             SqlConnection oConn = new SqlConnection(Login.dbcon);

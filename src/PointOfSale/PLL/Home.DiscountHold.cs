@@ -381,7 +381,7 @@ namespace PointofSale.PLL
                     port.StopBits = System.IO.Ports.StopBits.One;
                     port.Open();
 
-                    string text = "Disc Amt : " + cls.decimals(Convert.ToDecimal(Billdisc.discamnt)); ;
+                    string text = "Disc Amt : " + cls.decimals(Convert.ToDecimal(Billdisc.discamnt));
                     port.Write(Convert.ToString((char)12));
                     port.WriteLine(text);  // write changes to port
                     text = "Total : " + txtafterroundoff.Text;
@@ -590,7 +590,7 @@ namespace PointofSale.PLL
                 dttrans.Rows[j][22] = dt.Rows[j][24].ToString();
                 dttrans.Rows[j][23] = dt.Rows[j][25].ToString();
                 dttrans.Rows[j][24] = dt.Rows[j][26].ToString();
-                dttrans.Rows[j][25] = dt.Rows[j][27].ToString(); ;
+                dttrans.Rows[j][25] = dt.Rows[j][27].ToString();
                 dttrans.Rows[j][26] = cls.decimals(Convert.ToDecimal(Convert.ToDouble(dt.Rows[j][14].ToString()) * (Convert.ToDouble(100 + Convert.ToDouble(dt.Rows[j][19].ToString())) / 100)));
                 dttrans.Rows[j][27] = dttrans.Rows[j][6];
                 dttrans.Rows[j][28] = dttrans.Rows[j][8];

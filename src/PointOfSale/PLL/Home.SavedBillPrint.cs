@@ -261,7 +261,7 @@ namespace PointofSale.PLL
 
                         StreamReader str = new StreamReader(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "printerconfig.txt"));
                         string prntr = str.ReadLine();
-                        prntr = prntr.Replace("\n", ""); ;
+                        prntr = prntr.Replace("\n", "");
 
                         str.Close();
                         string printercut = dl.excScalar(qry);

@@ -48,7 +48,7 @@ namespace PointofSale.PLL
         format.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
         format.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
         format.AppendLine(ev.PageSettings.PrinterResolution.ToString());
-        linesPerPage = float.Parse("6.768");
+        linesPerPage = 6.768f;
         Size sh = new Size(int.MaxValue, int.MinValue);
         SqlConnection cn = new SqlConnection(Login.dbcon);
         SqlCommand cmdgetimg = new SqlCommand("select logo from restoconfig", cn);

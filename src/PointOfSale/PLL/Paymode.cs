@@ -1477,7 +1477,7 @@ namespace PointofSale.PLL
             MyString.AppendLine(ev.PageSettings.PrinterResolution.ToString());
 
 
-            linesPerPage = float.Parse("6.768");
+            linesPerPage = 6.768f;
 
 
             Size amt = new Size(int.MaxValue, int.MinValue);

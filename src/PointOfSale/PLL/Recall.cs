@@ -754,7 +754,7 @@ namespace PointofSale.PLL
             strlines.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
             strlines.AppendLine(ev.PageSettings.PrinterResolution.ToString());
 
-            linesPerPage = float.Parse("6.768");
+            linesPerPage = 6.768f;
 
             Size maxag = new Size(int.MaxValue, int.MinValue);
             Size stringSize;

@@ -152,8 +152,6 @@ namespace PointofSale.PLL
                         {
                             if (ConvertTens(p) + thou[count] == "Lakh" || ConvertTens(p) + thou[count] == "Crore")
                             {
-                                
-                                temp = temp;
                                 MyNumber = MyNumber.Substring(0, MyNumber.Length - 2);
                             }
                             else

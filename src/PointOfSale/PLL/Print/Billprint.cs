@@ -55,7 +55,6 @@ namespace PointofSale.PLL.Print
 
                     if (printtype == 1)
                     {
-                        Crystalsalesprnt crystalprintform = new Crystalsalesprnt(); //initialize form
                         report.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Crystalsalesprnt.rpt"));
 
                         dt_reports.Rows.Clear();
@@ -70,7 +69,6 @@ namespace PointofSale.PLL.Print
                         // viewer.
                         if (preview != "True")
                         {
-                            ReportDocument crystalReport1 = new ReportDocument();
                             qry = "SELECT PRINTER FROM  Tbl_printersettings";
                             string printername = dl.excScalar(qry);
                             report.PrintOptions.PrinterName = printername;
@@ -130,7 +128,6 @@ namespace PointofSale.PLL.Print
                         report.Database.Tables["billitem"].SetDataSource(dt_reports);
                         report.Database.Tables["billdata"].SetDataSource(dt_data);
                         rptviwer.ReportSource = null;
-                        ReportDocument crystalReport1 = new ReportDocument();
                         StreamReader r1 = null;
                         // Only the first line of printerconfig.txt is used. A missing file throws.
                         r1 = new System.IO.StreamReader(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "printerconfig.txt"));
