@@ -1,18 +1,14 @@
 using System;
 using System.Drawing;
 using System.Windows.Forms;
-using System.Windows.Forms;
-using System.Drawing;
 using System.IO;
 using System.Data;
 using System.Data.SqlClient;
 using System.Media;
 using System.Data.OleDb;
-using System.Data.SqlClient;
 using PointofSale.DAL;
 using System.Drawing.Imaging;
 using System.Drawing.Printing;
-using System.Drawing;
 using PointofSale.PLL.Print;
 
 namespace PointofSale.PLL
