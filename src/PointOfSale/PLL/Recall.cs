@@ -1084,7 +1084,7 @@ namespace PointofSale.PLL
             decimal subtot = 0;
             if (newwcnt == 5)
             {
-                string barcode = "";
+                string itemname = "";
                 string qty = "";
                 string amt = "";
                 string price = "";
@@ -1095,7 +1095,7 @@ namespace PointofSale.PLL
                     // quantity, rate and amount.
                     if (File.Exists(System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "newprint.txt")))
                     {
-                        barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString();
+                        itemname = PLL.Print.Billprint.dttrans.Rows[i][1].ToString();
                         qty = PLL.Print.Billprint.dttrans.Rows[i][6].ToString();
                         amt = cls.decimals(Convert.ToDecimal(PLL.Print.Billprint.dttrans.Rows[i][15].ToString()));
                         // The printed rate is vatincl plus its VAT %: 10.00 at 5 gives 10.50. When
@@ -1123,9 +1123,9 @@ namespace PointofSale.PLL
                         if (qty.Length == 2)
                             qty = " " + qty;
 
-                        stringSize = TextRenderer.MeasureText(barcode, printFontitemSSSS, maxag);
+                        stringSize = TextRenderer.MeasureText(itemname, printFontitemSSSS, maxag);
                         yPos = topMargin + ((float)cnt * printFonthead.GetHeight(ev.Graphics));
-                        ev.Graphics.DrawString(barcode, printFontitemSSSS, Brushes.Black,
+                        ev.Graphics.DrawString(itemname, printFontitemSSSS, Brushes.Black,
                             0, yPos - 25, new StringFormat());
                         cnt++;
 
@@ -1160,7 +1160,7 @@ namespace PointofSale.PLL
                     }
                     else
                     {
-                        barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString();
+                        itemname = PLL.Print.Billprint.dttrans.Rows[i][1].ToString();
                         qty = PLL.Print.Billprint.dttrans.Rows[i][6].ToString();
                         amt = cls.decimals(Convert.ToDecimal(PLL.Print.Billprint.dttrans.Rows[i][15].ToString()));
 
@@ -1188,11 +1188,11 @@ namespace PointofSale.PLL
                         // row. The rest, from position 22, goes on the rows below, 21 characters
                         // each (22 on the last).
                         if (PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Length > 22)
-                            barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(0, 22);
+                            itemname = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(0, 22);
 
-                        stringSize = TextRenderer.MeasureText(barcode, printFontitemSSSS, maxag);
+                        stringSize = TextRenderer.MeasureText(itemname, printFontitemSSSS, maxag);
                         yPos = topMargin + ((float)cnt * printFonthead.GetHeight(ev.Graphics));
-                        ev.Graphics.DrawString(barcode, printFontitemSSSS, Brushes.Black,
+                        ev.Graphics.DrawString(itemname, printFontitemSSSS, Brushes.Black,
                             0, yPos - 25, new StringFormat());
 
                         stringSize = TextRenderer.MeasureText(qty, printFontother, maxag);
@@ -1224,16 +1224,16 @@ namespace PointofSale.PLL
                         {
                             int length = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Length;
 
-                            for (int st = 22; st < length; st += barcode.Length)
+                            for (int st = 22; st < length; st += itemname.Length)
                             {
                                 if (length - st > 22)
-                                    barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(st, 21);
+                                    itemname = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(st, 21);
                                 else
-                                    barcode = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(st, length - st);
+                                    itemname = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(st, length - st);
 
-                                stringSize = TextRenderer.MeasureText(barcode, printFontitemSSSS, maxag);
+                                stringSize = TextRenderer.MeasureText(itemname, printFontitemSSSS, maxag);
                                 yPos = topMargin + ((float)cnt * printFonthead.GetHeight(ev.Graphics));
-                                ev.Graphics.DrawString(barcode, printFontitemSSSS, Brushes.Black,
+                                ev.Graphics.DrawString(itemname, printFontitemSSSS, Brushes.Black,
                                     0, yPos - 25, new StringFormat());
                                 cnt++;
                             }
