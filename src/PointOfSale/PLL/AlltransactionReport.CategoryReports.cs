@@ -26,14 +26,6 @@ namespace PointofSale.PLL
 			float num2 = 0f;
 			string text = null;
 			string text2 = "";
-			float dpiX = ev.Graphics.DpiX;
-			StringBuilder stringBuilder = new StringBuilder();
-			stringBuilder.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
-			stringBuilder.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-			stringBuilder.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-			stringBuilder.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-			stringBuilder.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-			stringBuilder.AppendLine(ev.PageSettings.PrinterResolution.ToString());
 			// linesPerPage is the margin height divided by the address font's line height.
 			linesPerPage = (float)ev.MarginBounds.Height / printFontaddress.GetHeight(ev.Graphics);
 			Size proposedSize = new Size(2147483647, -2147483648);

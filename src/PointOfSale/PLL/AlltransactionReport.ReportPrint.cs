@@ -152,16 +152,7 @@ namespace PointofSale.PLL
 
             float a = ev.Graphics.DpiX;
 
-            StringBuilder msg = new StringBuilder();
-
-            msg.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
-            msg.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-            msg.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-            msg.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-            msg.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-            msg.AppendLine(ev.PageSettings.PrinterResolution.ToString());
-
-            linesPerPage = float.Parse(("6.768"));
+            linesPerPage = 6.768f;
 
             //adding header
 
@@ -335,16 +326,7 @@ namespace PointofSale.PLL
 
             float a = ev.Graphics.DpiX;
 
-            StringBuilder msg = new StringBuilder();
-
-            msg.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
-            msg.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-            msg.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-            msg.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-            msg.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-            msg.AppendLine(ev.PageSettings.PrinterResolution.ToString());
-
-            linesPerPage = float.Parse(("6.768"));
+            linesPerPage = 6.768f;
 
             //adding header
 
@@ -490,16 +472,7 @@ namespace PointofSale.PLL
 
             float a = ev.Graphics.DpiX;
 
-            StringBuilder msg = new StringBuilder();
-
-            msg.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
-            msg.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-            msg.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-            msg.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-            msg.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-            msg.AppendLine(ev.PageSettings.PrinterResolution.ToString());
-
-            linesPerPage = float.Parse(("6.768"));
+            linesPerPage = 6.768f;
 
             //adding header
 

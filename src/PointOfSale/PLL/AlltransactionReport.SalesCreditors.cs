@@ -36,17 +36,8 @@ public partial class AlltransactionReport : System.Windows.Forms.Form
 
 
         string text;
-        Single fontHeight = ev.Graphics.DpiX;
 
-        System.Text.StringBuilder strLine = new System.Text.StringBuilder();
-        strLine.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
-        strLine.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-        strLine.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-        strLine.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-        strLine.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-        strLine.AppendLine(ev.PageSettings.PrinterResolution.ToString());
-
-        linesPerPage = Single.Parse("6.768");
+        linesPerPage = 6.768f;
         // print params
         System.Drawing.Size sz = new System.Drawing.Size(int.MaxValue, int.MinValue);
 
@@ -214,17 +205,8 @@ public partial class AlltransactionReport : System.Windows.Forms.Form
         string text;
       
       
-        Single fontHeight = ev.Graphics.DpiX;
 
-        System.Text.StringBuilder strLine = new System.Text.StringBuilder();
-        strLine.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
-        strLine.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-        strLine.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-        strLine.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-        strLine.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-        strLine.AppendLine(ev.PageSettings.PrinterResolution.ToString());
-
-        linesPerPage = Single.Parse("6.768");
+        linesPerPage = 6.768f;
         // print params
         System.Drawing.Size sz = new System.Drawing.Size(int.MaxValue, int.MinValue);
 

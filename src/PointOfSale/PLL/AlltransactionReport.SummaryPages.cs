@@ -25,8 +25,6 @@ namespace PointofSale.PLL
 
 
             int c = 0; float y = 0; int i; String empqty; string q = ""; string a;
-            float fontheight = ev.Graphics.DpiX;
-            System.Text.StringBuilder strBuilder = new System.Text.StringBuilder(); strBuilder.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F")); strBuilder.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F")); strBuilder.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString()); strBuilder.AppendLine(ev.PageSettings.HardMarginX.ToString("F")); strBuilder.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F")); strBuilder.AppendLine(ev.PageSettings.PrinterResolution.ToString());
             linesPerPage = 6.768f;
             Size sz = new Size(int.MaxValue, int.MinValue);
             c = 0;
@@ -190,8 +188,6 @@ namespace PointofSale.PLL
 
 
             int c = 0; float y = 0; int i; String empqty; string q = ""; string a; string b;
-            float fontheight = ev.Graphics.DpiX;
-            System.Text.StringBuilder strBuilder = new System.Text.StringBuilder(); strBuilder.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F")); strBuilder.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F")); strBuilder.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString()); strBuilder.AppendLine(ev.PageSettings.HardMarginX.ToString("F")); strBuilder.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F")); strBuilder.AppendLine(ev.PageSettings.PrinterResolution.ToString());
             linesPerPage = 6.768f;
             Size sz = new Size(int.MaxValue, int.MinValue);
             c = 0;
@@ -306,8 +302,6 @@ namespace PointofSale.PLL
 
 
             int c = 0; float y = 0; int i; String empqty; string q = ""; string a; string b;
-            float fontheight = ev.Graphics.DpiX;
-            System.Text.StringBuilder strBuilder = new System.Text.StringBuilder(); strBuilder.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F")); strBuilder.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F")); strBuilder.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString()); strBuilder.AppendLine(ev.PageSettings.HardMarginX.ToString("F")); strBuilder.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F")); strBuilder.AppendLine(ev.PageSettings.PrinterResolution.ToString());
             linesPerPage = 6.768f;
             Size sz = new Size(int.MaxValue, int.MinValue);
             c = 0;
@@ -417,8 +411,6 @@ namespace PointofSale.PLL
         {
 
             int c = 0; float y = 0; int i; string empqty; string q = ""; string a; string b;
-            float fontheight = ev.Graphics.DpiX;
-            System.Text.StringBuilder strBuilder = new System.Text.StringBuilder(); strBuilder.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F")); strBuilder.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F")); strBuilder.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString()); strBuilder.AppendLine(ev.PageSettings.HardMarginX.ToString("F")); strBuilder.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F")); strBuilder.AppendLine(ev.PageSettings.PrinterResolution.ToString());
             linesPerPage = 6.768f;
             Size sz = new Size(int.MaxValue, int.MinValue);
             c = 0;

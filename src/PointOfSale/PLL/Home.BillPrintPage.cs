@@ -34,14 +34,6 @@ namespace PointofSale.PLL
             float h = 0f;
             string address = null;
             string str = "";
-            float dpiX = ev.Graphics.DpiX;
-            System.Text.StringBuilder sb = new System.Text.StringBuilder();
-            sb.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
-            sb.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-            sb.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-            sb.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-            sb.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-            sb.AppendLine(ev.PageSettings.PrinterResolution.ToString());
             linesPerPage = 6.768f;
             Size proposedSize = new Size(2147483647, -2147483648);
             // The logo is queried on every call, so it is drawn at the top of every page.

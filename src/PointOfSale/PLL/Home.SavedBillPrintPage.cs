@@ -39,15 +39,6 @@ namespace PointofSale.PLL
         float j = 0;
         string name = null;
         string amt = "";
-        float dpi = ev.Graphics.DpiX;
-        StringBuilder format = new StringBuilder();
-
-        format.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
-        format.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-        format.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-        format.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-        format.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-        format.AppendLine(ev.PageSettings.PrinterResolution.ToString());
         linesPerPage = 6.768f;
         Size sh = new Size(int.MaxValue, int.MinValue);
         SqlConnection cn = new SqlConnection(Login.dbcon);

@@ -1464,17 +1464,6 @@ namespace PointofSale.PLL
             float tokeny = 0;
             string tst = null;
             string strArrayprint = "";
-            Rectangle m_Margins = ev.PageBounds;
-            float dpix = ev.Graphics.DpiX;
-
-            StringBuilder MyString = new StringBuilder();
-
-            MyString.AppendLine("Pagew" + m_Margins.Width.ToString("F"));
-            MyString.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-            MyString.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-            MyString.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-            MyString.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-            MyString.AppendLine(ev.PageSettings.PrinterResolution.ToString());
 
 
             linesPerPage = 6.768f;

@@ -744,15 +744,6 @@ namespace PointofSale.PLL
 
             string strFont = null;
             string strTemp = "";
-            float dpi = ev.Graphics.DpiX;
-
-            StringBuilder strlines = new StringBuilder();
-            strlines.AppendLine("Pagew" + ev.PageBounds.Width.ToString("F"));
-            strlines.AppendLine("leftMargin" + ev.MarginBounds.Left.ToString("F"));
-            strlines.AppendLine("kind" + ev.PageSettings.PaperSize.Kind.ToString());
-            strlines.AppendLine(ev.PageSettings.HardMarginX.ToString("F"));
-            strlines.AppendLine(ev.PageSettings.PrintableArea.Width.ToString("F"));
-            strlines.AppendLine(ev.PageSettings.PrinterResolution.ToString());
 
             linesPerPage = 6.768f;
 
