@@ -201,6 +201,22 @@ namespace PointOfSale.Tests
         }
 
         [Fact]
+        public void ReprintsAnOpenedBillWithItsBillDiscount()
+        {
+            Home home = Pos.Bill();
+            Pos.Scan(home, "1002");
+            Ui.OnDialog<Billdisc>(f => { Ui.Get<TextBox>(f, "txtdiscamnt").Text = "1"; Ui.Call(f, "ok"); });
+            Ui.Click(home, "btnbilldisc_Click");
+            int transid = Pos.Pay(home, 1);
+            Ui.Pick<searchsale>(home, "btnsearch_Click", "Gridsearch", transid);
+            string bill = Pos.Printed(() => Ui.Click(home, "btnprint_Click")).Single();
+            // Bread 4.20 less 1.00 is paid in cash, so nothing is left to pay.
+            Assert.Matches(@"CASH\s+3\.20", bill);
+            Assert.Matches(@"Balance\s+0\.00", bill);
+            Pos.Close(home);
+        }
+
+        [Fact]
         public void CancelsASavedBill()
         {
             Home home = Pos.Bill();
