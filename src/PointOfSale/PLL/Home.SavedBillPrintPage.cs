@@ -595,17 +595,9 @@ namespace PointofSale.PLL
                     itemrowcnt++;
                     if (Print.Billprint.dttrans.Rows[x][1].ToString().Length > 22)
                     {
-                        int lnmx = Print.Billprint.dttrans.Rows[x][1].ToString().Length;
-                        for (int st = 22; st < lnmx; st += desc.Length)
+                        foreach (string part in cls.namecontinuation(Print.Billprint.dttrans.Rows[x][1].ToString()))
                         {
-                            if (lnmx - st > 22)
-                            {
-                                desc = Print.Billprint.dttrans.Rows[x][1].ToString().Substring(st, 21);
-                            }
-                            else
-                            {
-                                desc = Print.Billprint.dttrans.Rows[x][1].ToString().Substring(st, lnmx - st);
-                            }
+                            desc = part;
                             Size s1 = TextRenderer.MeasureText(desc, printFontitemSSSS, sh);
                             float yPos1 = topMargin + (itemcount * printFonthead.GetHeight(ev.Graphics));
                             ev.Graphics.DrawString(desc, printFontitemSSSS, Brushes.Black, 0, yPos1 - 25, new StringFormat());

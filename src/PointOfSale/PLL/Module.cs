@@ -137,6 +137,20 @@ namespace PointofSale.PLL
             return stk;
         }
 
+        /// <summary>
+        /// The rows a bill prints under an item whose name is over 22 characters: the item row
+        /// holds the first 22, and the rest follows 21 to a row, or 22 on the last.
+        /// </summary>
+        public System.Collections.Generic.List<string> namecontinuation(string name)
+        {
+            var rows = new System.Collections.Generic.List<string>();
+            for (int st = 22; st < name.Length; st += rows[rows.Count - 1].Length)
+            {
+                rows.Add(name.Length - st > 22 ? name.Substring(st, 21) : name.Substring(st));
+            }
+            return rows;
+        }
+
         public int selecttransid()
         {
             int tranid = 0;

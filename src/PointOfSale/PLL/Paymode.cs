@@ -2049,18 +2049,9 @@ namespace PointofSale.PLL
 
                         if (Billprint.dttrans.Rows[k][1].ToString().Length > 22)
                         {
-                            int length1 = Billprint.dttrans.Rows[k][1].ToString().Length;
-                            for (int st = 22; st < length1; st += itemname.Length)
+                            foreach (string part in cls.namecontinuation(Billprint.dttrans.Rows[k][1].ToString()))
                             {
-                                if (length1 - st > 22)
-                                {
-                                    itemname = Billprint.dttrans.Rows[k][1].ToString().Substring(st, 21);
-                                }
-                                else
-                                {
-                                    itemname = Billprint.dttrans.Rows[k][1].ToString().Substring(st, length1 - st);
-                                }
-
+                                itemname = part;
                                 nh1 = TextRenderer.MeasureText(itemname, printFontitemSSSS, amt);
 
                                 tokeny = topMargin + (total * printFonthead.GetHeight(ev.Graphics));

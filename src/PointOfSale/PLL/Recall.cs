@@ -1213,15 +1213,9 @@ namespace PointofSale.PLL
 
                         if (PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Length > 22)
                         {
-                            int length = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Length;
-
-                            for (int st = 22; st < length; st += itemname.Length)
+                            foreach (string part in cls.namecontinuation(PLL.Print.Billprint.dttrans.Rows[i][1].ToString()))
                             {
-                                if (length - st > 22)
-                                    itemname = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(st, 21);
-                                else
-                                    itemname = PLL.Print.Billprint.dttrans.Rows[i][1].ToString().Substring(st, length - st);
-
+                                itemname = part;
                                 stringSize = TextRenderer.MeasureText(itemname, printFontitemSSSS, maxag);
                                 yPos = topMargin + ((float)cnt * printFonthead.GetHeight(ev.Graphics));
                                 ev.Graphics.DrawString(itemname, printFontitemSSSS, Brushes.Black,
