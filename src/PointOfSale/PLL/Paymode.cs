@@ -405,7 +405,6 @@ namespace PointofSale.PLL
                     k = i;
                     paymodename = paymodename.Replace(dtpaid.Rows[k][2].ToString(), "").Replace("\n", "");
                     txtpaid.Text = cls.decimals(Convert.ToDecimal(float.Parse(txtpaid.Text) - float.Parse(dtpaid.Rows[i][2].ToString())));
-                    txtbal.Text = cls.decimals(Convert.ToDecimal(float.Parse(txtgrandtot.Text) - float.Parse(txtpaid.Text)));
 
                     break;                    
                 }
