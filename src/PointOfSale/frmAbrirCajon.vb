@@ -62,6 +62,8 @@ Public Class frmAbrirCajon
         e.Graphics.DrawString("ABRIR CAJON", fontNormal, Brushes.Black, 0, 170)
         e.Graphics.DrawString(" ", fontNormal, Brushes.Black, 120, 190)
         e.Graphics.DrawString(" ", fontNormal, Brushes.Black, 120, 210)
+        fontBold.Dispose()
+        fontNormal.Dispose()
 
         e.HasMorePages = False
     End Sub
