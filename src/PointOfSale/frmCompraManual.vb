@@ -181,8 +181,8 @@ Public Class frmCompraManual
         txtNombreProveedor.Text = ""
         dgvDatos.Rows.Clear()
         txtCodigo.Focus()
-        ' The save button is disabled in btnCobro_Click and turned back on only here.
-        ' LimpiarParaReenevio does not turn it back on.
+        ' The save button is disabled in btnCobro_Click and turned back on here, or there when the
+        ' save fails. LimpiarParaReenevio does not turn it back on.
         btnCobro.Enabled = True
     End Sub
     ''' <summary>
@@ -653,6 +653,7 @@ Public Class frmCompraManual
             MessageBox.Show("Documento se guardó con éxito...!!!", "Atención", MessageBoxButtons.OK)
         Catch ex As Exception
             MsgBox("Error: " & ex.Message)
+            Throw
         Finally
             ConexionDB.Desconectar()
         End Try
@@ -1023,15 +1024,17 @@ Public Class frmCompraManual
         iva = txtImpuesto.Text
         Total = txtTotal.Text
         Dim tituloDocumento As String = ""
-        ' The title depends only on the combo value. Value "5" prints no title.
+        ' The title depends only on the combo value.
         If cmbDocumento.SelectedValue = "1" Then
-            tituloDocumento = "FACTURA"
+            tituloDocumento = "COMPRA"
         ElseIf cmbDocumento.SelectedValue = "2" Then
-            tituloDocumento = "NOTA DEBITO"
+            tituloDocumento = "COTIZACION"
         ElseIf cmbDocumento.SelectedValue = "3" Then
-            tituloDocumento = "NOTA CREDITO"
+            tituloDocumento = "ENTRADA DE MERCADERIA"
         ElseIf cmbDocumento.SelectedValue = "4" Then
-            tituloDocumento = "TIQUETE"
+            tituloDocumento = "SALIDA DE MERCADERIA"
+        ElseIf cmbDocumento.SelectedValue = "5" Then
+            tituloDocumento = "NOTA CREDITO"
         End If
         Dim esquina As New StringFormat
         esquina.Alignment = StringAlignment.Far
@@ -1042,8 +1045,10 @@ Public Class frmCompraManual
 
         Try
             Dim fuente As New Font("Arial", 15, FontStyle.Bold)
+            fuente.Dispose()
             fuente = New Font("Arial", 14, FontStyle.Bold)
             e.Graphics.DrawString(Empresa.NombreComercial, fuente, Brushes.Black, 0, 85)
+            fuente.Dispose()
             fuente = New Font("Arial", 8, FontStyle.Regular)
             e.Graphics.DrawString(Empresa.Representante, fuente, Brushes.Black, 0, 105)
             e.Graphics.DrawString(Empresa.Cedula, fuente, Brushes.Black, 0, 120)
@@ -1051,6 +1056,7 @@ Public Class frmCompraManual
             e.Graphics.DrawString(Empresa.Direccion1, fuente, Brushes.Black, 0, 150)
             e.Graphics.DrawString(Empresa.Direccion2, fuente, Brushes.Black, 0, 165)
             e.Graphics.DrawString(Empresa.CorreoElectronico, fuente, Brushes.Black, 0, 180)
+            fuente.Dispose()
             fuente = New Font("Arial", 8, FontStyle.Regular)
             e.Graphics.DrawString("========================================", fuente, Brushes.Black, 0, 200)
             e.Graphics.DrawString(tituloDocumento & " :", fuente, Brushes.Black, 0, 215)
@@ -1058,11 +1064,13 @@ Public Class frmCompraManual
             ' left in them.
             e.Graphics.DrawString(NumeroConsecutivo, fuente, Brushes.Black, 70, 215)
             e.Graphics.DrawString("CLAVE NUMERICA :", fuente, Brushes.Black, 0, 230)
+            fuente.Dispose()
             fuente = New Font("Arial", 7, FontStyle.Regular)
             e.Graphics.DrawString(Clave, fuente, Brushes.Black, 0, 245)
+            fuente.Dispose()
             fuente = New Font("Arial", 8, FontStyle.Regular)
             e.Graphics.DrawString("CLIENTE :", fuente, Brushes.Black, 0, 260)
-            e.Graphics.DrawString(Cliente.NombreComercial, fuente, Brushes.Black, 70, 260)
+            e.Graphics.DrawString(Proveedor.NombreComercial, fuente, Brushes.Black, 70, 260)
             e.Graphics.DrawString("VENTA :", fuente, Brushes.Black, 0, 275)
             e.Graphics.DrawString(Mid(cmbPago.Text, 1, 8), fuente, Brushes.Black, 70, 275)
             e.Graphics.DrawString("FECHA :", fuente, Brushes.Black, 150, 275)
@@ -1123,6 +1131,7 @@ Public Class frmCompraManual
             e.Graphics.DrawString("========================================", fuente, Brushes.Black, 10, Z)
             Y = 0
             Z = Z + 15
+            fuente.Dispose()
             fuente = New Font("Arial", 8, FontStyle.Regular)
             e.Graphics.DrawString("GRACIAS POR SU COMPRA", fuente, Brushes.Black, Y, Z)
             Z = Z + 15
@@ -1135,6 +1144,7 @@ Public Class frmCompraManual
             e.Graphics.DrawString("DTG-R-033-2019 Del 20-06-2019", fuente, Brushes.Black, Y, Z)
             ' Everything is drawn on one page, and lines past the bottom edge do not continue on
             ' another page.
+            fuente.Dispose()
             e.HasMorePages = False
         Catch ex As Exception
 
@@ -1313,6 +1323,7 @@ Public Class frmCompraManual
             LimpiarFactura()
         Catch ex As Exception
             MessageBox.Show("Error al guardar los datos...!!!", "Atención", MessageBoxButtons.OK)
+            btnCobro.Enabled = True
         End Try
     End Sub
 
@@ -1468,6 +1479,7 @@ Public Class frmCompraManual
             Call SumarTotales()
             txtCodigo.Focus()
         Catch ex As Exception
+            MessageBox.Show("No se pudo editar la línea: " & ex.Message, "Atención", MessageBoxButtons.OK)
         End Try
 
     End Sub
