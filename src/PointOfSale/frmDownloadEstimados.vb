@@ -146,6 +146,10 @@ Public Class frmDownloadEstimados
 
         Catch e As Exception
             MsgBox(e.Message.ToString)
+        Finally
+            If response IsNot Nothing Then
+                response.Close()
+            End If
         End Try
         ' This runs after the Try even on failure, so the count always matches what the grid
         ' holds. A failure before the clear keeps the previous rows.
@@ -192,6 +196,10 @@ Public Class frmDownloadEstimados
 
         Catch e As Exception
             MsgBox(e.Message.ToString)
+        Finally
+            If response IsNot Nothing Then
+                response.Close()
+            End If
         End Try
         dgvLista.Columns(3).DefaultCellStyle.Format = "dd/MM/yyyy"
         dgvLista.Columns(6).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -378,11 +386,11 @@ Public Class frmDownloadEstimados
                             MessageBox.Show("No es posible obtener respuesta del servidor.")
                         End Try
 
-                        ' A failed lookup ends the whole method, so ticked rows after it are not
-                        ' sent. A failed PUT or POST only shows its message, and the loop
-                        ' continues.
+                        ' A failed lookup skips only this row, and the loop continues with the
+                        ' next ticked row. A failed PUT or POST only shows its message, and the
+                        ' loop continues.
                         If Not actualizarRegistro Then
-                            Exit Sub
+                            Continue For
 
                         Else
                             If actualizarRegistro = True Then
@@ -519,10 +527,13 @@ Public Class frmDownloadEstimados
                         ' order must hold.
                         Variables.PasaCodigo = CStr(row.Cells(1).Value)
                         CargarDatosCliente()
-                        ' Fills dtDetalleNube for IdFactura. Respuesta is not checked here, so
-                        ' after a failed download the loop below runs over whatever dtDetalleNube
-                        ' already held.
+                        ' Fills dtDetalleNube for IdFactura. After a failed download the row is
+                        ' unticked and skipped, so it is neither saved nor marked on the server.
                         GetAllEstimadoDetallePHP()
+                        If Not Respuesta Then
+                            row.Cells(9).Value = False
+                            Continue For
+                        End If
 
                         'Meto los datos a una datatable para poder cargar el precio correcto de la nube
 
@@ -775,6 +786,7 @@ Public Class frmDownloadEstimados
                             ficticio = True
                         Catch ex As MySqlException
                             MsgBox(ex.Message)
+                            row.Cells(9).Value = False
                         Finally
                             Desconectar()
                         End Try
@@ -785,8 +797,8 @@ Public Class frmDownloadEstimados
 
         End If
         ' Actualizar_EstimadosPHP must run before GetAllEstimadoPHP. It reads the ticks in column
-        ' 9, and the reload clears and rebuilds every row, which drops them. It walks all ticked
-        ' rows again, whether or not each one was saved above.
+        ' 9, and the reload clears and rebuilds every row, which drops them. It walks the rows
+        ' still ticked, since rows that failed above were unticked.
         If ficticio Then
             MessageBox.Show("El proceso se ha completado correctamente.", "Operación Finalizada", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Actualizar_EstimadosPHP()

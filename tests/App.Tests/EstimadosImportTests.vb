@@ -63,6 +63,25 @@ Public Class EstimadosImportTests
         Assert.Equal({2, 2}, enServidor.Select(Function(e) CInt(e("Sit"))))
     End Sub
 
+    <Fact>
+    Public Sub BajarConElServidorCaido_NoGuardaNingunEstimadoYLosDesmarca()
+        Using frm As New frmDownloadEstimados
+            frm.Show()
+            Boton(frm, "btnActualizar").PerformClick()
+            Dim grilla = CType(frm.Controls.Find("dgvLista", True)(0), DataGridView)
+            For Each fila As DataGridViewRow In grilla.Rows
+                fila.Cells(9).Value = True
+            Next
+            servidor.Kill()
+            servidor.WaitForExit()
+            Boton(frm, "btnBajar").PerformClick()
+
+            Assert.Equal({"No es posible obtener Respusta del servidor:", "No es posible obtener Respusta del servidor:"}, ventanas.Mensajes)
+            Assert.Equal({False, False}, grilla.Rows.Cast(Of DataGridViewRow).Select(Function(f) CBool(f.Cells(9).Value)))
+        End Using
+        Assert.Equal(0, CInt(Consultar("SELECT COUNT(*) FROM estimado")))
+    End Sub
+
     <Theory>
     <InlineData("clientes", "SELECT GROUP_CONCAT(CONCAT_WS('|', NombreComercial, Condicion, Precio, CreditoMaximo, Exoneracion) ORDER BY Id SEPARATOR ';') FROM clientes",
                 "Pulperia La Esquina|Contado|Precio 1|0|0;Abastecedor El Sol|Crédito|Precio 2|150000.5|1")>
@@ -120,7 +139,7 @@ Public Class EstimadosImportTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ventanas.Dispose()
-        servidor.Kill()
+        If Not servidor.HasExited Then servidor.Kill()
         servidor.WaitForExit()
         File.Delete(datosServidor)
     End Sub
