@@ -25,7 +25,7 @@ Public Class frmImportarClientes
     Public Function ImportExcellToDataGridView(ByRef path As String, ByVal Datagrid As DataGridView)
         Try
             Dim i As Integer
-            Dim cnn As New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + path + ";Extended Properties=""Excel 12.0;Xml;HDR=YES;IMEX=2"";")
+            Using cnn As New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + path + ";Extended Properties=""Excel 12.0;Xml;HDR=YES;IMEX=2"";")
             Dim cmd As New OleDbCommand("Select * From [Hoja1$]")
             Dim ds As New DataSet
             Dim da As New OleDbDataAdapter
@@ -38,6 +38,7 @@ Public Class frmImportarClientes
             Datagrid.Columns.Clear()
             Datagrid.DataSource = dt
             cnn.Close()
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
         End Try
@@ -67,18 +68,18 @@ Public Class frmImportarClientes
                 t = ds.Tables("MyData")
                 tabla.DataSource = ds
                 tabla.DataMember = "MyData"
+                MsgBox("Se ha cargado la importacion correctamente", vbInformation, "Importado con exito")
             Catch
                 MsgBox("Inserte un nombre valido de la Hoja que desea importar", vbInformation, "Informacion")
             Finally
                 excelConnection.Close()
             End Try
         End If
-        MsgBox("Se ha cargado la importacion correctamente", vbInformation, "Importado con exito")
     End Sub
     Private Sub GuardarDatosClientes()
         Try
             For Each row As DataGridViewRow In DataGridView1.Rows
-                Dim cn As New OleDbConnection(ConexionDB.CadenaConexion)
+                Using cn As New OleDbConnection(ConexionDB.CadenaConexion)
                 Dim cmd As New OleDbCommand("INSERT INTO Clientes VALUES(@Id, @NombreComercial, @Representante, @Cedula, @TipoCedula, @Telefono, @CorreoElectronico, @MedioPago, @Condicion, @Precio, @Plazo, @CreditoMaximo, @Direccion)", cn)
                 cmd.Parameters.AddWithValue("@Id", row.Cells("Id").Value)
                 cmd.Parameters.AddWithValue("@NombreComercial", row.Cells("NombreComercial").Value)
@@ -96,6 +97,7 @@ Public Class frmImportarClientes
                 cn.Open()
                 cmd.ExecuteNonQuery()
                 cn.Close()
+                End Using
             Next
             MessageBox.Show("CLIENTES GUARDADOS CON EXITO")
         Catch ex As Exception
