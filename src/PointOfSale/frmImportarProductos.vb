@@ -33,7 +33,7 @@ Public Class frmImportarProductos
     Public Function ImportExcellToDataGridView(ByRef path As String, ByVal Datagrid As DataGridView) As Object
         Try
             Dim conStr As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & path & ";Extended Properties=""Excel 12.0;Xml;HDR=YES;IMEX=2"";"
-            Dim connection As OleDbConnection = New OleDbConnection(conStr)
+            Using connection As OleDbConnection = New OleDbConnection(conStr)
             Dim cmd As OleDbCommand = New OleDbCommand("Select * From [Hoja1$]")
             Dim ds As DataSet = New DataSet()
             Dim oda As OleDbDataAdapter = New OleDbDataAdapter()
@@ -47,6 +47,7 @@ Public Class frmImportarProductos
             ' kept beside the new ones.
             Datagrid.Columns.Clear()
             Datagrid.DataSource = dt
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
         End Try
@@ -85,6 +86,7 @@ Public Class frmImportarProductos
                 'Aqui le decimos que el datagrid va abtener sus datos desde el dataset (ds) 
                 tabla.DataSource = ds
                 tabla.DataMember = "MyData"
+                MsgBox("Se ha cargado la importacion correctamente", MsgBoxStyle.Information, "Importado con exito")
             Catch ex As Exception
                 MsgBox("Inserte un nombre valido de la Hoja que desea importar", MsgBoxStyle.Information, "Informacion")
             Finally
@@ -93,7 +95,6 @@ Public Class frmImportarProductos
 
         End If
 
-        MsgBox("Se ha cargado la importacion correctamente", MsgBoxStyle.Information, "Importado con exito")
     End Sub
 
     ''' <summary>
@@ -105,7 +106,7 @@ Public Class frmImportarProductos
         Try
 
             For Each row As DataGridViewRow In DataGridView1.Rows
-                Dim cn As New OleDbConnection(ConexionDB.CadenaConexion)
+                Using cn As New OleDbConnection(ConexionDB.CadenaConexion)
                 Dim com As OleDbCommand = New OleDbCommand("INSERT INTO Productos VALUES(@Codigo, @Detalle, @Cabys, @Costo, @Utilidad1, @Utilidad2, @Utilidad3, " _
                 & "@Tarifa, @Precio1, @Precio2, @Precio3, @Pvp, @Existencia, @Minimo, @Maximo, @Descuento, @Factsinexistencia, @Estado, " _
                 & "@UnidadMedida, @CodigoTarifa, @CodigoImpuesto,  @CodigoPs, @IdProveedor, @IdCategoria, @Peso, @Foto, @RegistroMedicamento, @FormaFarmaceutica)", cn)
@@ -143,6 +144,7 @@ Public Class frmImportarProductos
                 cn.Open()
                 com.ExecuteNonQuery()
                 cn.Close()
+                End Using
             Next
             MessageBox.Show("PRODUCTOS GUARDADOS CON EXITO")
         Catch ex As Exception
