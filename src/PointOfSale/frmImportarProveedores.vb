@@ -37,9 +37,10 @@ Public Class frmImportarProveedores
     End Sub
 
     Function ImportExcellToDataGridView(ByRef path As String, ByVal Datagrid As DataGridView)
+        Dim myconn As OleDb.OleDbConnection = Nothing
         Try
             Dim mystr As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & path & ";Extended Properties=""Excel 12.0;Xml;HDR=YES;IMEX=2"";"
-            Dim myconn As New OleDb.OleDbConnection(mystr)
+            myconn = New OleDb.OleDbConnection(mystr)
             ' HDR=YES treats the first sheet row as column names. Only the sheet Hoja1 is read.
             Dim mycmd As New OleDb.OleDbCommand("Select * From [Hoja1$]")
             Dim myds As New DataSet
@@ -54,6 +55,8 @@ Public Class frmImportarProveedores
             Datagrid.DataSource = dt
         Catch ex As Exception
             MsgBox(ex.Message, vbCritical, "Error")
+        Finally
+            If myconn IsNot Nothing Then myconn.Dispose()
         End Try
         ' This returns True even when the Catch ran.
         Return True
@@ -90,6 +93,7 @@ Public Class frmImportarProveedores
                 Dim dt As DataTable = ds.Tables("MyData")
                 tabla.DataSource = ds
                 tabla.DataMember = "MyData"
+                MsgBox("Se ha cargado la importacion correctamente", vbInformation, "Importado con exito")
             Catch
                 ' Any failure in the Try shows this message, not only a wrong sheet name.
                 MsgBox("Inserte un nombre valido de la Hoja que desea importar", vbInformation + vbOKOnly, "Informacion")
@@ -98,8 +102,6 @@ Public Class frmImportarProveedores
             End Try
 
         End If
-
-        MsgBox("Se ha cargado la importacion correctamente", vbInformation, "Importado con exito")
     End Sub
 
     Private Sub GuardarDatosProveedores()
@@ -125,9 +127,12 @@ Public Class frmImportarProveedores
                 comando.Parameters.AddWithValue("@CreditoMaximo", row.Cells("CreditoMaximo").Value)
                 comando.Parameters.AddWithValue("@Direccion", row.Cells("Direccion").Value)
 
-                conexion.Open()
-                comando.ExecuteNonQuery()
-                conexion.Close()
+                Try
+                    conexion.Open()
+                    comando.ExecuteNonQuery()
+                Finally
+                    conexion.Close()
+                End Try
             Next
             MessageBox.Show("PROVEEDORES GUARDADOS CON EXITO")
         Catch ex As Exception
