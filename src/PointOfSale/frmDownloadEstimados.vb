@@ -113,7 +113,7 @@ Public Class frmDownloadEstimados
 
             ' ServicePointManager.SecurityProtocol is process-wide, so this setting also applies
             ' to every later request in the application.
-            ServicePointManager.SecurityProtocol = DirectCast(3072, SecurityProtocolType)
+            ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
             request = DirectCast(WebRequest.Create(siteUrlstring), HttpWebRequest)
 
@@ -249,7 +249,7 @@ Public Class frmDownloadEstimados
     Private Sub GetAllEstimadoDetallePHP()
 
         Try
-            ServicePointManager.SecurityProtocol = DirectCast(3072, SecurityProtocolType)
+            ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
 
             ' IdFactura must be set before calling, since it is the only input to the query.
@@ -293,7 +293,7 @@ Public Class frmDownloadEstimados
     Private Sub GetAllEstimadoDetalle()
 
         Try
-            ServicePointManager.SecurityProtocol = DirectCast(3072, SecurityProtocolType)
+            ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
             Dim url As String = httpURL & "/api/EstimadoDetalle/" & IdFactura
             Dim TokenRequest As WebRequest = System.Net.WebRequest.Create(url)
 
@@ -350,7 +350,7 @@ Public Class frmDownloadEstimados
                         Dim actualizarRegistro As Boolean = False
 
                         Try
-                            ServicePointManager.SecurityProtocol = DirectCast(3072, SecurityProtocolType)
+                            ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
                             Dim url As String = Variables.httpURL & siteUrlstring & "?Id=" & Variables.PasaCodigo
                             Dim TokenRequest As WebRequest = System.Net.WebRequest.Create(url)
