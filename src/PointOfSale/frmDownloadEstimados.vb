@@ -272,13 +272,12 @@ Public Class frmDownloadEstimados
             Using streamReader = New StreamReader(httpResponse.GetResponseStream())
                 Dim stream As System.IO.Stream = Tokenhttprequest.GetResponse().GetResponseStream()
                 result = streamReader.ReadToEnd()
-                Dim datos As String = result
 
                 dtDetalleNube = New DataTable
 
                 ' The DataTable columns come from the JSON field names. The caller reads
                 ' IdProducto and Cantidad, so the service must return both.
-                dtDetalleNube = Newtonsoft.Json.JsonConvert.DeserializeObject(Of DataTable)(datos)
+                dtDetalleNube = Newtonsoft.Json.JsonConvert.DeserializeObject(Of DataTable)(result)
 
                 Respuesta = True
                 streamReader.Close()
@@ -312,11 +311,10 @@ Public Class frmDownloadEstimados
             Using streamReader = New StreamReader(httpResponse.GetResponseStream())
                 Dim stream As System.IO.Stream = Tokenhttprequest.GetResponse().GetResponseStream()
                 result = streamReader.ReadToEnd()
-                Dim datos As String = result
 
                 dtDetalleNube = New DataTable
 
-                dtDetalleNube = Newtonsoft.Json.JsonConvert.DeserializeObject(Of DataTable)(datos)
+                dtDetalleNube = Newtonsoft.Json.JsonConvert.DeserializeObject(Of DataTable)(result)
 
                 Respuesta = True
                 streamReader.Close()
