@@ -1015,7 +1015,7 @@ Public Class frmCompraManual
     End Sub
 
     Private Sub prinTicket_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles prinTicket.PrintPage
-        Dim cant, Descripcion, foo As String
+        Dim cant, Descripcion, marca As String
         Dim importe, descuento, sTotal, exento, gravado, iva, Total, impuesto As Double
         sTotal = txtSubTotal.Text
         descuento = txtDescuento.Text
@@ -1095,13 +1095,13 @@ Public Class frmCompraManual
                 impuesto = Convert.ToDouble(dr.Cells(8).Value)
                 importe = Convert.ToDouble(dr.Cells(10).Value)
                 If impuesto > 0 Then
-                    foo = "*"
+                    marca = "*"
                 Else
-                    foo = " "
+                    marca = " "
                 End If
                 ' Taxed lines get a "*" after the quantity, which matches the legend printed at
                 ' the bottom.
-                cant = cant & foo
+                cant = cant & marca
                 e.Graphics.DrawString(cant, fuente, Brushes.Black, Y, Z, esquina)
                 e.Graphics.DrawString(Mid(Descripcion, 1, 18), fuente, Brushes.Black, p, Z)
                 e.Graphics.DrawString(Format(importe, "###,##0.00"), fuente, Brushes.Black, X, Z, esquina)

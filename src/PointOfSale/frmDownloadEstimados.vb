@@ -506,7 +506,7 @@ Public Class frmDownloadEstimados
     ''' reloads the list.
     ''' </summary>
     Private Sub btnBajar_Click(sender As Object, e As EventArgs) Handles btnBajar.Click
-        Dim ficticio As Boolean = False
+        Dim algunoGuardado As Boolean = False
         IdFactura = 0
         If dgvLista.RowCount > 0 Then
             'Recorremos todas las filas, y nos devolvera la fila recorrida (row.cells(0).value)
@@ -781,7 +781,7 @@ Public Class frmDownloadEstimados
                             ' Set only after the header and every line of this estimate were
                             ' inserted. One such estimate is enough to run the server update
                             ' below.
-                            ficticio = True
+                            algunoGuardado = True
                         Catch ex As MySqlException
                             MsgBox(ex.Message)
                             row.Cells(9).Value = False
@@ -797,7 +797,7 @@ Public Class frmDownloadEstimados
         ' Actualizar_EstimadosPHP must run before GetAllEstimadoPHP. It reads the ticks in column
         ' 9, and the reload clears and rebuilds every row, which drops them. It walks the rows
         ' still ticked, since rows that failed above were unticked.
-        If ficticio Then
+        If algunoGuardado Then
             MessageBox.Show("El proceso se ha completado correctamente.", "Operación Finalizada", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Actualizar_EstimadosPHP()
             GetAllEstimadoPHP()
