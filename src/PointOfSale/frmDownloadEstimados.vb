@@ -145,7 +145,7 @@ Public Class frmDownloadEstimados
             response.Close()
 
         Catch e As Exception
-            MsgBox(e.Message.ToString)
+            MsgBox(e.Message)
         Finally
             If response IsNot Nothing Then
                 response.Close()
@@ -195,7 +195,7 @@ Public Class frmDownloadEstimados
             response.Close()
 
         Catch e As Exception
-            MsgBox(e.Message.ToString)
+            MsgBox(e.Message)
         Finally
             If response IsNot Nothing Then
                 response.Close()
@@ -706,14 +706,14 @@ Public Class frmDownloadEstimados
                                                             "@CodigoPago, " &
                                                             "@Plazo" &
                                                             ")", Conexion)
-                            cmdFact.Parameters.AddWithValue("@IdCliente", CStr(VariablesClases.Factura.IdCliente))
+                            cmdFact.Parameters.AddWithValue("@IdCliente", VariablesClases.Factura.IdCliente)
                             cmdFact.Parameters.AddWithValue("@MedioPago", If(VariablesClases.Factura.MedioPago, ""))
                             cmdFact.Parameters.AddWithValue("@Fecha", If(VariablesClases.Factura.Fecha, ""))
                             cmdFact.Parameters.AddWithValue("@Hora", If(VariablesClases.Factura.Hora, ""))
                             cmdFact.Parameters.AddWithValue("@Condicion", If(VariablesClases.Factura.Condicion, ""))
                             cmdFact.Parameters.AddWithValue("@Estado", If(VariablesClases.Factura.Estado, ""))
-                            cmdFact.Parameters.AddWithValue("@IdCaja", CStr(VariablesClases.Factura.IdCaja))
-                            cmdFact.Parameters.AddWithValue("@IdCajero", CStr(VariablesClases.Factura.IdCajero))
+                            cmdFact.Parameters.AddWithValue("@IdCaja", VariablesClases.Factura.IdCaja)
+                            cmdFact.Parameters.AddWithValue("@IdCajero", VariablesClases.Factura.IdCajero)
                             cmdFact.Parameters.AddWithValue("@SubTotal", CStr(VariablesClases.Factura.SubTotal))
                             cmdFact.Parameters.AddWithValue("@DescTotal", CStr(VariablesClases.Factura.TotalDescuento))
                             cmdFact.Parameters.AddWithValue("@Exento", CStr(VariablesClases.Factura.TotalExento) & " ")

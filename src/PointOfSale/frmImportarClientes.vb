@@ -50,8 +50,8 @@ Public Class frmImportarClientes
         openfile.Title = "Open File"
         openfile.ShowDialog()
         Dim fileexcel As String = ""
-        If openfile.FileName.ToString <> "" Then
-            Dim ruta As String = openfile.FileName.ToString
+        If openfile.FileName <> "" Then
+            Dim ruta As String = openfile.FileName
             Dim ds As New DataSet
             fileexcel = InputBox("Digite el nombre de la Hoja que desea importar", "Complete", "Hoja1")
             Dim adapter As OleDbDataAdapter

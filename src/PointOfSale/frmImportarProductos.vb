@@ -65,9 +65,9 @@ Public Class frmImportarProductos
         End With
 
         ' A cancelled dialog leaves FileName empty, and then no sheet is loaded.
-        If fichero.FileName.ToString <> "" Then
+        If fichero.FileName <> "" Then
 
-            Dim Ruta As String = fichero.FileName.ToString
+            Dim Ruta As String = fichero.FileName
             Dim ds As New DataSet
             Dim Da As OleDb.OleDbDataAdapter
             Dim Dt As DataTable

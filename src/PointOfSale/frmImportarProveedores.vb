@@ -71,8 +71,8 @@ Public Class frmImportarProveedores
             .ShowDialog()
         End With
         ' A cancelled dialog leaves FileName empty, so nothing is loaded.
-        If (Not abrir.FileName.ToString() = "") Then
-            Dim strArchivo As String = abrir.FileName.ToString()
+        If (Not abrir.FileName = "") Then
+            Dim strArchivo As String = abrir.FileName
 
             'Declaramos nuestro data set y lo nombramos MyData
             Dim ds As New DataSet
