@@ -26,7 +26,6 @@ Public Class frmAbout
         ' present, the selection runs from 40 to 40 + urlText.Length.
         Dim linkStart As Integer = richTextBoxAbout.Text.Length
         richTextBoxAbout.AppendText(urlText)
-        Dim linkEnd As Integer = richTextBoxAbout.Text.Length
 
         ' Seleccionar el texto del enlace para aplicarle el formato de hipervínculo
         richTextBoxAbout.Select(linkStart, urlText.Length)

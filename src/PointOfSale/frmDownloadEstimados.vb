@@ -105,10 +105,8 @@ Public Class frmDownloadEstimados
 
         Dim request As HttpWebRequest = Nothing
         Dim response As HttpWebResponse = Nothing
-        Dim strjson As String
         Dim siteUrlstring As String = Variables.httpURL & "json_estimado.php"
 
-        Dim dtFacturas As DataTable
         Try
 
             ' ServicePointManager.SecurityProtocol is process-wide, so this setting also applies
@@ -126,12 +124,10 @@ Public Class frmDownloadEstimados
             ' A JSON null gives Nothing here, and the loop below throws into the Catch. An empty
             ' array just leaves zero rows.
             Dim listings() As Estimado = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Estimado())(searchResult)
-            dtFacturas = New DataTable
             ' Rows.Add throws on a grid that has a DataSource, so the binding is cleared first and
             ' the rows are added unbound.
             dgvLista.DataSource = Nothing
             dgvLista.Rows.Clear()
-            dtFacturas.Clear()
 
             For Each post As Estimado In listings
                 ' Values must follow the designer column order 0 to 8. Column 9, the checkbox,
@@ -166,10 +162,8 @@ Public Class frmDownloadEstimados
 
         Dim request As HttpWebRequest = Nothing
         Dim response As HttpWebResponse = Nothing
-        Dim jsonString As String
         Dim siteUrlstring As String = httpURL & "/api/Estimado/"
 
-        Dim dtFacturas As DataTable
         Try
 
             request = DirectCast(WebRequest.Create(siteUrlstring), HttpWebRequest)
@@ -182,10 +176,8 @@ Public Class frmDownloadEstimados
 
             Dim searchResult As String = client.DownloadString(siteUrlstring)
             Dim listings() As Estimado = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Estimado())(searchResult)
-            dtFacturas = New DataTable
             dgvLista.DataSource = Nothing
             dgvLista.Rows.Clear()
-            dtFacturas.Clear()
 
             For Each post As Estimado In listings
                 dgvLista.Rows.Add(post.Id, post.IdCliente, post.Nombre, post.Fecha, post.IdVendedor, post.NombreVendedor, post.Total, post.IdRuta, post.Sit)
@@ -435,8 +427,6 @@ Public Class frmDownloadEstimados
 
                                         Using sr As New System.IO.StreamReader(response2.GetResponseStream())
                                             Dim responseText = sr.ReadToEnd
-                                            Dim codigoHTTP = response2.StatusCode.ToString 'Ej: 200 '201 CREADO
-                                            Dim estadoHTTP = response2.StatusDescription 'Ej: OK
                                             sr.Close()
                                         End Using
                                     End Using
@@ -554,7 +544,6 @@ Public Class frmDownloadEstimados
 
                             Dim CodigoProducto As String 'Del Codigo de Barras
                             Dim Cantidad As Double
-                            Dim numRecords As Integer
                             CodigoProducto = dr("IdProducto").ToString
                             Cantidad = Convert.ToDouble(dr("Cantidad"))
                             ' The price level must match one of these three strings exactly. Any

@@ -24,7 +24,6 @@ Public Class frmImportarClientes
 
     Public Function ImportExcellToDataGridView(ByRef path As String, ByVal Datagrid As DataGridView)
         Try
-            Dim i As Integer
             Using cnn As New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + path + ";Extended Properties=""Excel 12.0;Xml;HDR=YES;IMEX=2"";")
             Dim cmd As New OleDbCommand("Select * From [Hoja1$]")
             Dim ds As New DataSet
@@ -55,7 +54,6 @@ Public Class frmImportarClientes
             Dim ds As New DataSet
             fileexcel = InputBox("Digite el nombre de la Hoja que desea importar", "Complete", "Hoja1")
             Dim adapter As OleDbDataAdapter
-            Dim t As DataTable
             Dim excelConnection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;" & _
                                                                         "data source=" & ruta & _
                                                                         "; Extended Properties='Excel 12.0 Xml;HDR=Yes'")
@@ -65,7 +63,6 @@ Public Class frmImportarClientes
                 adapter = New OleDbDataAdapter("SELECT * FROM  [" & Replace(fileexcel, "]", "") & "$]", excelConnection)
                 excelConnection.Open()
                 adapter.Fill(ds, "MyData")
-                t = ds.Tables("MyData")
                 tabla.DataSource = ds
                 tabla.DataMember = "MyData"
                 MsgBox("Se ha cargado la importacion correctamente", vbInformation, "Importado con exito")

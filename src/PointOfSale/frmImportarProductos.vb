@@ -70,7 +70,6 @@ Public Class frmImportarProductos
             Dim Ruta As String = fichero.FileName
             Dim ds As New DataSet
             Dim Da As OleDb.OleDbDataAdapter
-            Dim Dt As DataTable
             Dim cnnConn As OleDb.OleDbConnection
 
             strNombreHoja = InputBox("Digite el nombre de la Hoja que desea importar", "Complete", "Hoja1")
@@ -82,7 +81,6 @@ Public Class frmImportarProductos
                 Da = New OleDb.OleDbDataAdapter("SELECT * FROM  [" + strNombreHoja + "$]", cnnConn)
                 cnnConn.Open()
                 Da.Fill(ds, "MyData")
-                Dt = ds.Tables("MyData")
                 'Aqui le decimos que el datagrid va abtener sus datos desde el dataset (ds) 
                 tabla.DataSource = ds
                 tabla.DataMember = "MyData"

@@ -90,7 +90,6 @@ Public Class frmImportarProveedores
                 'Abrimos la conexion, con el dataAdapter llenamos nuestro data set y declaramos su tabla que lo llamaremos MyData por siempre sera ese nombre, despues pasamos el DataSet a nuestra DataGridView y por ultimo le damos el Datamember Mydata
                 conn.Open()
                 dataAdapter.Fill(ds, "MyData")
-                Dim dt As DataTable = ds.Tables("MyData")
                 tabla.DataSource = ds
                 tabla.DataMember = "MyData"
                 MsgBox("Se ha cargado la importacion correctamente", vbInformation, "Importado con exito")
