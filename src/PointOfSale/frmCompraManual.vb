@@ -1044,9 +1044,7 @@ Public Class frmCompraManual
         izquierda.Alignment = StringAlignment.Near
 
         Try
-            Dim fuente As New Font("Arial", 15, FontStyle.Bold)
-            fuente.Dispose()
-            fuente = New Font("Arial", 14, FontStyle.Bold)
+            Dim fuente As New Font("Arial", 14, FontStyle.Bold)
             e.Graphics.DrawString(Empresa.NombreComercial, fuente, Brushes.Black, 0, 85)
             fuente.Dispose()
             fuente = New Font("Arial", 8, FontStyle.Regular)
