@@ -930,18 +930,17 @@ Public Class frmCompraManual
     ''' discount at 13% gives tax 234 and a total of 3034.
     ''' </summary>
     Private Sub SumarTotales()
-        Dim desc, prec, sub_total As Double
+        Dim desc, tarifa, sub_total As Double
         Dim subTotal As Double = 0
         Dim exento As Double = 0
         Dim gravado As Double = 0
         Dim descuento As Double = 0
         Dim impuesto As Double = 0
-        Dim total As Double = 0
 
         Dim subt As Double = 0
         Dim impt As Double = 0
 
-        Dim des As Double = 0
+        Dim total As Double = 0
 
         ' After an edit in dgvDatos_CellDoubleClick the cells hold "0.000" strings instead of
         ' Doubles, so every read goes through a conversion that uses the current culture.
@@ -953,9 +952,9 @@ Public Class frmCompraManual
                 gravado = gravado + subt
                 sub_total = Convert.ToDouble(dr.Cells(10).Value)
                 desc = Convert.ToDouble(dr.Cells(9).Value)
-                prec = Convert.ToDouble(dr.Cells(8).Value)
+                tarifa = Convert.ToDouble(dr.Cells(8).Value)
                 sub_total = sub_total - desc
-                impuesto = (Double.Parse(sub_total) * Double.Parse(prec)) / 100
+                impuesto = (Double.Parse(sub_total) * Double.Parse(tarifa)) / 100
                 impt = impt + impuesto
             End If
             ' A line with a negative tariff counts toward neither exento nor gravado, but its
@@ -969,10 +968,10 @@ Public Class frmCompraManual
         txtDescuento.Text = descuento.ToString("###,##0.00")
         txtExento.Text = exento.ToString("###,##0.00")
         txtGravado.Text = gravado.ToString("###,##0.00")
-        des = subTotal - descuento
-        des = des + impt
+        total = subTotal - descuento
+        total = total + impt
 
-        txtTotal.Text = des.ToString("###,##0.00")
+        txtTotal.Text = total.ToString("###,##0.00")
     End Sub
     ''' <summary>
     ''' PasaCodigo must be set before CargarProducto runs.

@@ -48,11 +48,11 @@ Public Class frmImportarClientes
         openfile.Filter = "Excel Files |*.xlsx"
         openfile.Title = "Open File"
         openfile.ShowDialog()
-        Dim fileexcel As String = ""
+        Dim nombreHoja As String = ""
         If openfile.FileName <> "" Then
             Dim ruta As String = openfile.FileName
             Dim ds As New DataSet
-            fileexcel = InputBox("Digite el nombre de la Hoja que desea importar", "Complete", "Hoja1")
+            nombreHoja = InputBox("Digite el nombre de la Hoja que desea importar", "Complete", "Hoja1")
             Dim adapter As OleDbDataAdapter
             Dim excelConnection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;" & _
                                                                         "data source=" & ruta & _
@@ -60,7 +60,7 @@ Public Class frmImportarClientes
             'Se carga la consulta del libro abierto.
             Try
 
-                adapter = New OleDbDataAdapter("SELECT * FROM  [" & Replace(fileexcel, "]", "") & "$]", excelConnection)
+                adapter = New OleDbDataAdapter("SELECT * FROM  [" & Replace(nombreHoja, "]", "") & "$]", excelConnection)
                 excelConnection.Open()
                 adapter.Fill(ds, "MyData")
                 tabla.DataSource = ds

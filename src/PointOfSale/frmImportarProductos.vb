@@ -18,13 +18,13 @@ Public Class frmImportarProductos
     Private rutaArchivo As String
 
     Private Sub frmImportarProductos_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim MenuStrip As Integer
+        Dim hMenu As Integer
         Dim result As Integer
         ' With MF_BYPOSITION, RemoveMenu takes the index 1 as a zero-based position in the
         ' window's system menu, not as a command ID. The result is not checked.
         Const MF_BYPOSITION As Integer = &H400
-        MenuStrip = GetSystemMenu(Me.Handle, 0)
-        result = RemoveMenu(MenuStrip, 1, MF_BYPOSITION)
+        hMenu = GetSystemMenu(Me.Handle, 0)
+        result = RemoveMenu(hMenu, 1, MF_BYPOSITION)
     End Sub
     ''' <summary>
     ''' HDR=YES turns the first sheet row into column names. Only the sheet Hoja1 is read. The
