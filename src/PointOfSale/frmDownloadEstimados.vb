@@ -137,9 +137,6 @@ Public Class frmDownloadEstimados
                 dgvLista.Rows.Add(post.Id, post.IdCliente, post.Nombre, post.Fecha, post.IdVendedor, post.NombreVendedor, post.Total.ToString("0.00"), post.IdRuta, post.Sit)
             Next
 
-            ' Close the response.
-            response.Close()
-
         Catch e As Exception
             MsgBox(e.Message)
         Finally
@@ -182,9 +179,6 @@ Public Class frmDownloadEstimados
             For Each post As Estimado In listings
                 dgvLista.Rows.Add(post.Id, post.IdCliente, post.Nombre, post.Fecha, post.IdVendedor, post.NombreVendedor, post.Total, post.IdRuta, post.Sit)
             Next
-
-            ' Close the response.
-            response.Close()
 
         Catch e As Exception
             MsgBox(e.Message)
