@@ -37,10 +37,9 @@ Public Class frmImportarProveedores
     End Sub
 
     Function ImportExcellToDataGridView(ByRef path As String, ByVal Datagrid As DataGridView)
-        Dim myconn As OleDb.OleDbConnection = Nothing
         Try
             Dim mystr As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & path & ";Extended Properties=""Excel 12.0;Xml;HDR=YES;IMEX=2"";"
-            myconn = New OleDb.OleDbConnection(mystr)
+            Using myconn As New OleDb.OleDbConnection(mystr)
             ' HDR=YES treats the first sheet row as column names. Only the sheet Hoja1 is read.
             Dim mycmd As New OleDb.OleDbCommand("Select * From [Hoja1$]")
             Dim myds As New DataSet
@@ -53,10 +52,9 @@ Public Class frmImportarProveedores
             dt = myds.Tables(0)
             Datagrid.Columns.Clear()
             Datagrid.DataSource = dt
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, vbCritical, "Error")
-        Finally
-            If myconn IsNot Nothing Then myconn.Dispose()
         End Try
         ' This returns True even when the Catch ran.
         Return True
@@ -106,7 +104,7 @@ Public Class frmImportarProveedores
     Private Sub GuardarDatosProveedores()
         Try
             For Each row As DataGridViewRow In DataGridView1.Rows
-                Dim conexion As New OleDbConnection(ConexionDB.CadenaConexion)
+                Using conexion As New OleDbConnection(ConexionDB.CadenaConexion)
                 ' No column list is given, and OLE DB binds parameters by position. The twelve
                 ' AddWithValue calls must therefore follow the table's column order.
                 Dim comando As New OleDbCommand("INSERT INTO Proveedores VALUES(@Id, @NombreComercial, @Representante, @Cedula, @TipoCedula, @Telefono, @CorreoElectronico, @MedioPago, @Condicion, @Plazo, @CreditoMaximo, @Direccion)", conexion)
@@ -126,12 +124,10 @@ Public Class frmImportarProveedores
                 comando.Parameters.AddWithValue("@CreditoMaximo", row.Cells("CreditoMaximo").Value)
                 comando.Parameters.AddWithValue("@Direccion", row.Cells("Direccion").Value)
 
-                Try
-                    conexion.Open()
-                    comando.ExecuteNonQuery()
-                Finally
-                    conexion.Close()
-                End Try
+                conexion.Open()
+                comando.ExecuteNonQuery()
+                conexion.Close()
+                End Using
             Next
             MessageBox.Show("PROVEEDORES GUARDADOS CON EXITO")
         Catch ex As Exception
