@@ -104,6 +104,10 @@ namespace PointOfSale.Tests
             int customer = Convert.ToInt32(db.excScalar("select id from tblAccounts where name=@p0", name));
             var form = new Receipts();
             form.Show();
+            // An amount that is no number reads as zero once the box is left.
+            Ui.Get<TextBox>(form, "txtamnt").Text = "1..2";
+            Ui.Click(form, "txtamnt_Validated");
+            Assert.Equal(0m, Convert.ToDecimal(Ui.Get<TextBox>(form, "txtamnt").Text));
             var cmbaccount = Ui.Get<ComboBox>(form, "cmbaccount");
             Ui.Get<TextBox>(form, "txtref").Text = "R-" + Guid.NewGuid().ToString("N").Substring(0, 8);
             cmbaccount.SelectedValue = customer;
@@ -165,9 +169,112 @@ namespace PointOfSale.Tests
             Assert.Equal(transid.ToString(), Ui.Get<Label>(form, "lbltransid").Text);
             Assert.Equal(2, Ui.Get<DataGridView>(form, "gridtrans").Rows.Count);
 
+            // New leaves a blank form, whose Delete finds no voucher to remove.
+            Ui.Click(form, "btnnew_Click");
+            Ui.Answer(DialogResult.Yes, DialogResult.OK);
+            Ui.Click(form, "Btndelete_Click");
+            Assert.Equal("1", db.excScalar("select count(*) from Tbl_paymentdetails where transactionid=@p0", transid));
+
+            Ui.Pick<Viewpayment>(form, "Btnsearch_Click", "Gridvoucher", transid);
             Ui.Answer(DialogResult.Yes, DialogResult.OK);
             Ui.Click(form, "Btndelete_Click");
             Assert.Equal("0", db.excScalar("select count(*) from Tbl_payment where Transactionid=@p0", transid));
+            form.Close();
+        }
+
+        /// <summary>Adds a payment or receipt line: its side (blank for none), account and amount.</summary>
+        static void Line(Form form, string side, int account, string amount)
+        {
+            Ui.Get<ComboBox>(form, "cmbdrcr").Text = side;
+            Ui.Call(form, "updateaccounts");
+            Ui.Get<ComboBox>(form, "cmbaccount").SelectedValue = account;
+            Ui.Get<TextBox>(form, "txtamnt").Text = amount;
+            Ui.Click(form, "btnadd_Click");
+        }
+
+        /// <summary>An active account outside cash, bank and PDC RECEIVABLE: on both vouchers' lists.</summary>
+        static int Other()
+        {
+            return Convert.ToInt32(db.excScalar("select min(id) from tblAccounts where grp<>'11' and grp<>'13' and id<>53 and status<>'Inactive'"));
+        }
+
+        static Form Voucher(string type)
+        {
+            Form form = type == "Payment" ? (Form)new Payment() : new Receipts();
+            form.Show();
+            return form;
+        }
+
+        [Theory]
+        [InlineData("Payment")]
+        [InlineData("Receipt")]
+        public void Voucher_line_without_a_side_is_saved_as_the_credit_it_shows_and_a_blank_amount_is_refused(string type)
+        {
+            int other = Other();
+            Form form = Voucher(type);
+            var grid = Ui.Get<DataGridView>(form, "gridtrans");
+            Ui.Get<TextBox>(form, "txtref").Text = "B-" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            Ui.Answer(DialogResult.OK);
+            Line(form, "Dr", 53, "");
+            Assert.Equal(0, grid.Rows.Count);
+
+            Line(form, "", other, "40");
+            Assert.Equal("Cr", grid.Rows[0].Cells[0].Value);
+            Line(form, "Dr", 53, "40");
+            Ui.Call(form, "gridtrans_CellClick", grid, new DataGridViewCellEventArgs(0, 1));
+            Ui.Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
+            Ui.Click(form, "btnsave_Click");
+            string transid = db.excScalar("select max(Trans_id) from Tbl_transactions where vch_type=@p0", type);
+            Assert.Equal("C", db.excScalar("select dr_cr from Tbl_transactions where ac_id=@p0 and Trans_id=@p1", other, transid));
+            Assert.Equal("40", db.excScalar("select amount_rs from Tbl_transactions where ac_id=@p0 and Trans_id=@p1", other, transid));
+            // Delete on the emptied grid, with the row clicked before the save gone.
+            Ui.Call(form, "deleterow");
+            Assert.Equal(0, grid.Rows.Count);
+            form.Close();
+        }
+
+        [Theory]
+        [InlineData("Payment")]
+        [InlineData("Receipt")]
+        public void Cheque_voucher_opened_after_a_post_dated_one_stays_not_post_dated(string type)
+        {
+            int other = Other();
+            Form form = Voucher(type);
+            var cheques = new[] { "PDC-" + Guid.NewGuid().ToString("N").Substring(0, 8), "CHQ-" + Guid.NewGuid().ToString("N").Substring(0, 8) };
+            var ids = new int[2];
+            for (int k = 0; k < 2; k++)
+            {
+                Ui.Get<TextBox>(form, "txtref").Text = cheques[k];
+                Ui.Get<RadioButton>(form, "rdbcheck").Checked = true;
+                Ui.Get<TextBox>(form, "txtcheckno").Text = cheques[k];
+                Ui.Get<TextBox>(form, "txtbank").Text = "City Bank";
+                if (k == 0)
+                {
+                    Ui.Click(form, "btnpdc_Click");
+                }
+                Line(form, type == "Payment" ? "Dr" : "Cr", other, "25");
+                Line(form, type == "Payment" ? "Cr" : "Dr", 6, "25");
+                Ui.Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
+                Ui.Click(form, "btnsave_Click");
+                ids[k] = Convert.ToInt32(db.excScalar("select Transid from Tbl_pdc where Checkno=@p0", cheques[k]));
+            }
+
+            foreach (int id in ids)
+            {
+                if (type == "Payment")
+                {
+                    Ui.Pick<Viewpayment>(form, "Btnsearch_Click", "Gridvoucher", id);
+                }
+                else
+                {
+                    Ui.Pick<ViewReceipt>(form, "Btnsearch_Click", "Gridvoucher", id);
+                }
+            }
+            Ui.Answer(DialogResult.Yes, DialogResult.OK, DialogResult.No);
+            Ui.Click(form, "btnsave_Click");
+            Assert.Equal("0", db.excScalar("select pdc from Tbl_pdc where Transid=@p0", ids[1]));
+            Assert.Equal("0", db.excScalar("select count(*) from Tbl_transactions where Trans_id=@p0 and cancel_sts='PDC'", ids[1]));
+            Assert.Equal("1", db.excScalar("select pdc from Tbl_pdc where Transid=@p0", ids[0]));
             form.Close();
         }
 

@@ -118,7 +118,7 @@ namespace PointofSale.PLL
                 cls.warning_msg(errMsg, status);
                 cmbaccount.Focus();
             }
-            else if (float.Parse(txtamnt.Text) == 0)
+            else if (!float.TryParse(txtamnt.Text, out float amnt) || amnt == 0)
             {
                 errMsg = "Amount cannot be zero";
                 status = "Can't Add";
@@ -130,7 +130,7 @@ namespace PointofSale.PLL
                 lblcrdr.Visible = false;
                 int q = dt_trans.Rows.Count;
                 dt_trans.Rows.Add();
-                dt_trans.Rows[q][0] = cmbdrcr.Text;
+                dt_trans.Rows[q][0] = cmbdrcr.Text == "Dr" ? "Dr" : "Cr";
                 dt_trans.Rows[q][1] = cmbaccount.Text;
                 dt_trans.Rows[q][2] = cmbaccount.SelectedValue;
                 
@@ -514,8 +514,9 @@ namespace PointofSale.PLL
                             {
                                 rdbcash.Checked = true;
                             }
-                            // When the stored flag is not 1, pdcflg and the cheque date are left
-                            // as the radio button handlers set them.
+                            // A stored flag of 1 turns PDC entry on with the stored cheque date;
+                            // any other flag turns it off here, since checking a radio button that
+                            // is already checked raises no CheckedChanged.
                             if (Convert.ToInt32(edit_trans.Rows[j][12]) == 1)
                             {
                                 pdcflg = Convert.ToInt32(edit_trans.Rows[j][12]);
@@ -530,6 +531,12 @@ namespace PointofSale.PLL
                                     btnpdc.Text = "Enable PDC entry";
                                 }
                                 datepickercheck.Value = Convert.ToDateTime(edit_trans.Rows[j][10]);
+                            }
+                            else
+                            {
+                                pdcflg = 0;
+                                datepickercheck.Enabled = false;
+                                btnpdc.Text = "Enable PDC entry";
                             }
 
                             txtnarration.Text = edit_trans.Rows[j][11].ToString();
@@ -889,8 +896,9 @@ namespace PointofSale.PLL
         }
         public void deleterow()
         {
-            // rowno comes from the last clicked cell; header clicks give -1 and are ignored.
-            if (rowno >= 0)
+            // rowno comes from the last clicked cell; header clicks give -1, and an index left
+            // over after rows were removed or reloaded points past the table, so both are ignored.
+            if (rowno >= 0 && rowno < dt_trans.Rows.Count)
             {
                 if (dt_trans.Rows[rowno][0].ToString() == "Dr")
                 {

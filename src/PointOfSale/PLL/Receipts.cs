@@ -222,7 +222,7 @@ namespace PointofSale.PLL
                 cls.warning_msg(mag, capt);
                 cmbaccount.Focus();
             }
-            else if (float.Parse(txtamnt.Text) == 0)
+            else if (!float.TryParse(txtamnt.Text, out float amnt) || amnt == 0)
             {
                 string mag = "Amount cannot be zero";
                 string capt = "Can't Add";
@@ -234,7 +234,7 @@ namespace PointofSale.PLL
                 // The row count before Add is the index of the new row.
                 int j = dt_trans.Rows.Count;
                 dt_trans.Rows.Add();
-                dt_trans.Rows[j][0] = cmbdrcr.Text;
+                dt_trans.Rows[j][0] = cmbdrcr.Text == "Dr" ? "Dr" : "Cr";
                 dt_trans.Rows[j][1] = cmbaccount.Text;
                 dt_trans.Rows[j][2] = cmbaccount.SelectedValue;
                 if (cmbdrcr.Text == "Dr")
@@ -305,8 +305,9 @@ namespace PointofSale.PLL
 
         private void txtamnt_Validated(object sender, EventArgs e)
         {
-            // An empty box becomes 0 so that Convert.ToDecimal has something to parse.
-            if (txtamnt.Text == "")
+            // An empty box, or one that is no number (two dots), becomes 0 so that
+            // Convert.ToDecimal has something to parse.
+            if (!decimal.TryParse(txtamnt.Text, out decimal amnt))
             {
                 txtamnt.Text = "0";
             }
@@ -698,9 +699,10 @@ namespace PointofSale.PLL
                         {
                             txtbank.Text = edit_trans.Rows[j][9].ToString();
                             txtcheckno.Text = edit_trans.Rows[j][8].ToString();
-                            // Setting Checked raises CheckedChanged, and checkrd then resets
-                            // pdcflg to 0 and disables the cheque date picker. The PDC state below
-                            // must therefore be restored after this, never before it.
+                            // Setting Checked raises CheckedChanged only when it changes the
+                            // button, and checkrd then resets pdcflg to 0 and disables the cheque
+                            // date picker. The PDC state below is therefore set after this, never
+                            // before it, for either stored flag.
                             if (txtcheckno.Text != "")
                             {
                                 rdbcheck.Checked = true;
@@ -725,6 +727,12 @@ namespace PointofSale.PLL
                                 }
 
                                 datepickercheck.Value = Convert.ToDateTime(edit_trans.Rows[j][10]);
+                            }
+                            else
+                            {
+                                pdcflg = 0;
+                                datepickercheck.Enabled = false;
+                                btnpdc.Text = "Enable PDC entry";
                             }
                             txtnarration.Text = edit_trans.Rows[j][11].ToString();
                         }
