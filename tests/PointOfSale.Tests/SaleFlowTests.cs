@@ -98,6 +98,11 @@ namespace PointOfSale.Tests
             // 25% of 2 x 4.00 before VAT: 6.00 + 0.30 VAT.
             Assert.Equal(2.0, Convert.ToDouble(Home.dttrans.Rows[0][10]));
             Assert.Equal(6.3, Pos.Total(home));
+            // Closing the bill discount dialog leaves the line discount as it was.
+            Ui.OnDialog<Billdisc>(f => Ui.Click(f, "btnclose_Click"));
+            Ui.Click(home, "btnbilldisc_Click");
+            Assert.Equal(2.0, Convert.ToDouble(Home.dttrans.Rows[0][10]));
+            Assert.Equal(6.3, Pos.Total(home));
             // Billdisc is the item discount dialog, so its boxes are the base form's.
             Ui.OnDialog<Billdisc>(f =>
             {

@@ -401,9 +401,9 @@ namespace PointofSale.PLL
             Form bdisc = new Billdisc();
             bdisc.ShowDialog();
             bdisc.Close();
-            discreverse();
             if (Billdisc.sts == 1)
             {
+                discreverse();
                 if (Billdisc.discper != 0)
                 {
                     billdiscper = Billdisc.discper;
