@@ -185,6 +185,7 @@ Public Class frmAjusteInventario
         Catch ex As Exception
             Call ConexionDB.Desconectar()
             MessageBox.Show("Error al guardar el ajuste: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Throw
         End Try
     End Sub
 
@@ -251,7 +252,8 @@ Public Class frmAjusteInventario
             VariablesClases.Kardex.Nota = row.Cells(8).Value.ToString
             VariablesClases.Kardex.Venta = 0
 
-            VariablesClases.Kardex.Total = Convert.ToDouble(row.Cells(6).Value)
+            ' Total values that posted quantity at cost, as on the other kardex rows.
+            VariablesClases.Kardex.Total = VariablesClases.Kardex.Cantidad * VariablesClases.Kardex.Costo
 
             Call ConexionDB.Conectar()
 

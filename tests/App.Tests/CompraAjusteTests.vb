@@ -100,7 +100,7 @@ Public Class CompraAjusteTests
         Assert.Equal("1|P001|10|12|2;1|P002|20|18|-2",
                      Consultar("SELECT GROUP_CONCAT(CONCAT_WS('|', IdAjuste, IdProducto, ExistenciaSistema, ExistenciaFisica, Diferencia) ORDER BY Id SEPARATOR ';') FROM ajusteinventariodetalle"))
         Assert.Equal("P001|12;P002|18", Consultar("SELECT GROUP_CONCAT(CONCAT_WS('|', Codigo, Existencia) ORDER BY Codigo SEPARATOR ';') FROM productos"))
-        Assert.Equal("3|1|P001|2|1000|12000|Inventario inicial;3|1|P002|-2|500|9000|Ajuste de Inventario",
+        Assert.Equal("3|1|P001|2|1000|2000|Inventario inicial;3|1|P002|-2|500|-1000|Ajuste de Inventario",
                      Consultar("SELECT GROUP_CONCAT(CONCAT_WS('|', IdTransaccion, IdFactura, IdProducto, Cantidad, Costo, Total, Nota) ORDER BY Id SEPARATOR ';') FROM kardex WHERE Doc = 'Ajuste' AND Id > 2"))
     End Sub
 
@@ -121,6 +121,25 @@ Public Class CompraAjusteTests
         ajuste.btnCobro.PerformClick()
 
         Assert.Equal("P001|1;P002|-2", Consultar("SELECT GROUP_CONCAT(CONCAT_WS('|', IdProducto, Cantidad) ORDER BY Id SEPARATOR ';') FROM kardex WHERE Id > 2"))
+    End Sub
+
+    <Fact>
+    Public Sub AjusteCuyoEncabezadoNoSeGuarda_NoGuardaLineasNiExistenciasNiKardex()
+        Dim ajuste = Abrir(Of frmAjusteInventario)(principal.mnuAjusteInventario)
+        Elegir(Of frmListaProductos)(ajuste.btnProductos, "Codigo", "P001")
+        ajuste.txtCantidad.Text = "12"
+        Enter(ajuste.txtCantidad)
+        db.Ejecutar("RENAME TABLE ajusteinventario TO ajusteinventario_fuera")
+        Try
+            ajuste.btnCobro.PerformClick()
+        Finally
+            db.Ejecutar("RENAME TABLE ajusteinventario_fuera TO ajusteinventario")
+        End Try
+
+        Assert.StartsWith("Error al guardar el ajuste: ", modales.Mensajes.First())
+        Assert.DoesNotContain("Documento se guardó con éxito...!!!", modales.Mensajes)
+        Assert.Equal(0L, Consultar("SELECT COUNT(*) FROM ajusteinventariodetalle") + Consultar("SELECT COUNT(*) FROM kardex"))
+        Assert.Equal("10", Consultar("SELECT Existencia FROM productos WHERE Codigo = 'P001'").ToString())
     End Sub
 
     <Fact>
