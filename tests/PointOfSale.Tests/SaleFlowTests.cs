@@ -120,6 +120,12 @@ namespace PointOfSale.Tests
         {
             Home home = Pos.Bill();
             Pos.Scan(home, "1001");
+            // A line of 1,000.00 or more is held as well: its amounts are stored without the
+            // thousands separator they are shown with.
+            Ui.OnDialog<Qtypriceset>(f => { Ui.Get<TextBox>(f, "txtvalue").Text = "1000"; Ui.Click(f, "btnok_Click"); });
+            Ui.Answer(DialogResult.Yes);
+            Ui.Click(home, "btnqty_Click");
+            Ui.Answer(DialogResult.OK);
             Ui.OnDialog<Holdmsg>(f => { Ui.Get<TextBox>(f, "txtmsg").Text = "Table 4"; Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnhold_Click");
             Assert.Equal(0, Home.dttrans.Rows.Count);
@@ -128,6 +134,12 @@ namespace PointOfSale.Tests
             Ui.OnDialog<Recall>(f => { Home.recallid = Convert.ToInt32(transid); Ui.Click(f, "btnok_Click"); });
             Ui.Click(home, "btnrecall_Click");
             Assert.Equal("1", Home.dttrans.Rows[0][2].ToString());
+            Assert.Equal(1000.0, Convert.ToDouble(Home.dttrans.Rows[0][6]));
+            // Closing the list again leaves the recalled bill tied to its hold, which settling or
+            // holding it replaces.
+            Ui.OnDialog<Recall>(f => Ui.Click(f, "btnclose_Click"));
+            Ui.Click(home, "btnrecall_Click");
+            Assert.Equal(transid, Home.recallid.ToString());
             Pos.Close(home);
         }
 

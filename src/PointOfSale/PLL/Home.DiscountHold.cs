@@ -127,12 +127,18 @@ namespace PointofSale.PLL
             }
             else if (e.KeyCode == Keys.F3)
             {
+                int held = recallid;
                 Form rec = new Recall();
                 rec.ShowDialog();
                 rec.Close();
                 if (recallid != 0)
                 {
                     recall();
+                }
+                else
+                {
+                    // Nothing chosen in the list: the bill on screen keeps its recalled hold.
+                    recallid = held;
                 }
             }
             else if (e.KeyCode == Keys.F5)
@@ -531,7 +537,7 @@ namespace PointofSale.PLL
                 for (int j = 0; j < dttrans.Rows.Count; j++)
                 {
                     qry = "insert into Billholdmaster values ('" + tmpcnt + "','" + dttrans.Rows[j][2] + "','" + escapesql(Convert.ToString(dttrans.Rows[j][3])) + "','" + dttrans.Rows[j][5] + "','" + dttrans.Rows[j][6] + "' ,'" +
-                    dttrans.Rows[j][7] + "','" + dttrans.Rows[j][8] + "','" + dttrans.Rows[j][9] + "','" + dttrans.Rows[j][10] + "','" + dttrans.Rows[j][11] + "','" + dttrans.Rows[j][13] + "','" + dttrans.Rows[j][14] + "','" + dttrans.Rows[j][15] + "','" + dttrans.Rows[j][21] + "','" + dttrans.Rows[j][22] + "','" + escapesql(Convert.ToString(dttrans.Rows[j][23])) + "','" + escapesql(Convert.ToString(dttrans.Rows[j][24])) + "','" + dttrans.Rows[j][25] + "')";
+                    dttrans.Rows[j][7].ToString().Replace(",", "") + "','" + dttrans.Rows[j][8].ToString().Replace(",", "") + "','" + dttrans.Rows[j][9] + "','" + dttrans.Rows[j][10] + "','" + dttrans.Rows[j][11].ToString().Replace(",", "") + "','" + dttrans.Rows[j][13] + "','" + dttrans.Rows[j][14] + "','" + dttrans.Rows[j][15] + "','" + dttrans.Rows[j][21] + "','" + dttrans.Rows[j][22] + "','" + escapesql(Convert.ToString(dttrans.Rows[j][23])) + "','" + escapesql(Convert.ToString(dttrans.Rows[j][24])) + "','" + dttrans.Rows[j][25] + "')";
                     dl.excQry(qry);
                 }
                 loads();
@@ -539,12 +545,18 @@ namespace PointofSale.PLL
         }
         private void btnrecall_Click(object sender, EventArgs e)
         {
+            int held = recallid;
             Form rec = new Recall();
             rec.ShowDialog();
             rec.Close();
             if (recallid != 0)
             {
                 recall();
+            }
+            else
+            {
+                // Nothing chosen in the list: the bill on screen keeps its recalled hold.
+                recallid = held;
             }
             txtitemsearch.Focus();
         }
