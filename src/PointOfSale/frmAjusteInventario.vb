@@ -398,6 +398,8 @@ Public Class frmAjusteInventario
             ' after CargarProducto, not from the file's text.
             Variables.PasaCodigo = codigo
             Call CargarProducto()
+            ' A code that is no product is skipped like a malformed line.
+            If VariablesClases.Producto.Codigo = "" Then Continue For
 
             Dim xCantidad As Double = txtCantidad.Text.Trim
             txtCantidad.Text = Format(xCantidad, "#,###,##0.000")
@@ -425,7 +427,8 @@ Public Class frmAjusteInventario
                     ' Example: entradas 50, salidas 20, initial inventory 10 and earlier
                     ' adjustments summing to -3 give 37. A count of 35 then posts -2. Adjustments
                     ' and initial inventory are stored with Doc "Ajuste", which is outside both
-                    ' Doc lists, so they are counted only here, through their Nota.
+                    ' Doc lists, so they are counted only here, through their Nota on an "Ajuste"
+                    ' row. An Entrada or Salida carrying the same Nota is counted in its list.
                     StockTeorico = TotalEntradas - TotalSalidas
                     StockTeorico = StockTeorico + InvInicial
                     StockTeorico = StockTeorico + Ajustes
@@ -571,6 +574,7 @@ Public Class frmAjusteInventario
         FROM kardex 
         WHERE IdProducto = @IdProducto 
         AND Nota = 'Inventario inicial' 
+        AND Doc = 'Ajuste' 
         LIMIT 1; "
 
             Dim cmd As New MySqlCommand(sql, Conexion)
@@ -617,6 +621,7 @@ Public Class frmAjusteInventario
             FROM kardex 
             WHERE IdProducto = @IdProducto 
             AND Nota = 'Inventario inicial' 
+            AND Doc = 'Ajuste' 
             LIMIT 1;
         "
 
@@ -662,6 +667,12 @@ Public Class frmAjusteInventario
         ' otherwise throw.
         If Not IsNumeric(txtCantidad.Text.Trim) OrElse Not IsNumeric(txtPrecio.Text.Trim) Then
             MessageBox.Show("Cantidad, Precio o Descuento no son numéricos...!!!", "Atención", MessageBoxButtons.OK)
+            Exit Sub
+        End If
+        ' A code that is no product leaves VariablesClases.Producto without one, and a line without
+        ' a code stops the save halfway.
+        If VariablesClases.Producto.Codigo = "" Then
+            MessageBox.Show("El producto no existe...!!!", "Atención", MessageBoxButtons.OK)
             Exit Sub
         End If
         Dim xCantidad As Double = txtCantidad.Text.Trim
@@ -845,12 +856,13 @@ Public Class frmAjusteInventario
         End If
 
         Try
-            ' Buscar si hay algún registro en el kardex con la nota 'Ajuste de Inventario'
+            ' Buscar si hay algún ajuste en el kardex con la nota 'Ajuste de Inventario'
             Dim sql As String = "
             SELECT SUM(Cantidad) as TotalAjuste
             FROM kardex 
             WHERE IdProducto = @IdProducto 
-            AND Nota = 'Ajuste de Inventario';"
+            AND Nota = 'Ajuste de Inventario'
+            AND Doc = 'Ajuste';"
 
             Dim cmd As New MySqlCommand(sql, Conexion)
             cmd.Parameters.AddWithValue("@IdProducto", idProducto)

@@ -82,7 +82,7 @@ Public Class CompraAjusteTests
         db.Ejecutar("INSERT INTO kardex (Fecha, IdTransaccion, IdFactura, Doc, IdProducto, Cantidad, Nota) VALUES " &
                     "(NOW(), 1, 1, 'Compra', 'P001', 10, 'Compra de merdaderia'), (NOW(), 3, 1, 'Ajuste', 'P002', 20, 'Inventario inicial')")
         Dim archivo = Path.Combine(Path.GetTempPath(), "conteo_" & db.Nombre & ".txt")
-        File.WriteAllText(archivo, "P001,12" & vbLf & "linea sin conteo" & vbLf & "P002,18" & vbLf)
+        File.WriteAllText(archivo, "P001,12" & vbLf & "linea sin conteo" & vbLf & "P999,4" & vbLf & "P002,18" & vbLf)
         Try
             Dim ajuste = Abrir(Of frmAjusteInventario)(principal.mnuAjusteInventario)
             modales.Archivo = archivo
@@ -121,6 +121,26 @@ Public Class CompraAjusteTests
         ajuste.btnCobro.PerformClick()
 
         Assert.Equal("P001|1;P002|-2", Consultar("SELECT GROUP_CONCAT(CONCAT_WS('|', IdProducto, Cantidad) ORDER BY Id SEPARATOR ';') FROM kardex WHERE Id > 2"))
+    End Sub
+
+    <Fact>
+    Public Sub ConteoManual_RechazaUnCodigoQueNoExisteYCuentaUnaEntradaAnotadaComoAjusteUnaVez()
+        ' P001 tiene un inventario inicial de 10 y una entrada de 5 anotada "Ajuste de Inventario".
+        db.Ejecutar("INSERT INTO kardex (Fecha, IdTransaccion, IdFactura, Doc, IdProducto, Cantidad, Nota) VALUES " &
+                    "(NOW(), 3, 1, 'Ajuste', 'P001', 10, 'Inventario inicial'), (NOW(), 2, 1, 'Entrada', 'P001', 5, 'Ajuste de Inventario')")
+        Dim ajuste = Abrir(Of frmAjusteInventario)(principal.mnuAjusteInventario)
+        ajuste.txtCodigo.Text = "P999"
+        Enter(ajuste.txtCodigo)
+        ajuste.txtCantidad.Text = "3"
+        Enter(ajuste.txtCantidad)
+        Assert.Equal({"El producto no existe...!!!"}, modales.Mensajes)
+        Assert.Equal(0, ajuste.dgvDatos.RowCount)
+
+        ajuste.txtCodigo.Text = "P001"
+        Enter(ajuste.txtCodigo)
+        ajuste.txtCantidad.Text = "15"
+        Enter(ajuste.txtCantidad)
+        Assert.Equal(0.0, CDbl(ajuste.dgvDatos.Rows(0).Cells(7).Value))
     End Sub
 
     <Fact>
