@@ -307,7 +307,7 @@ namespace PointofSale.PLL
         {
             // An empty box, or one that is no number (two dots), becomes 0 so that
             // Convert.ToDecimal has something to parse.
-            if (!decimal.TryParse(txtamnt.Text, out decimal amnt))
+            if (!decimal.TryParse(txtamnt.Text, out _))
             {
                 txtamnt.Text = "0";
             }
