@@ -149,11 +149,7 @@ namespace PointOfSale.Tests
             var form = new Payment();
             form.Show();
             Ui.Get<TextBox>(form, "txtref").Text = "P-" + Guid.NewGuid().ToString("N").Substring(0, 8);
-            Ui.Get<ComboBox>(form, "cmbdrcr").Text = "Dr";
-            Ui.Call(form, "updateaccounts");
-            Ui.Get<ComboBox>(form, "cmbaccount").SelectedValue = expense;
-            Ui.Get<TextBox>(form, "txtamnt").Text = "40";
-            Ui.Click(form, "btnadd_Click");
+            Line(form, "Dr", expense, "40");
             // The cash credit line comes preselected with the balance.
             Ui.Click(form, "btnadd_Click");
             Ui.Answer(DialogResult.Yes, DialogResult.OK, DialogResult.Yes);
